@@ -1,0 +1,178 @@
+Imports IXNEBEX
+
+Public Class CLayers
+
+    Private bLayersFilled_ As Boolean
+    Private view_ As IXNEBEXView
+    Private lbLayers_ As CheckedListBox
+    Private bShowDetails_ As Boolean
+
+    Sub New()
+        bLayersFilled_ = False
+    End Sub
+
+    Public Property IXNEBEXView() As IXNEBEXView
+        Get
+            Return view_
+        End Get
+        Set(ByVal Value As IXNEBEXView)
+            view_ = Value
+        End Set
+    End Property
+
+    Public Property ListBox() As CheckedListBox
+        Get
+            Return lbLayers_
+        End Get
+        Set(ByVal Value As CheckedListBox)
+            lbLayers_ = Value
+            AddHandler lbLayers_.ItemCheck, AddressOf Me.lbLayers_ItemCheck
+        End Set
+    End Property
+
+    Public Property ShowDetails() As Boolean
+        Get
+            Return bShowDetails_
+        End Get
+        Set(ByVal Value As Boolean)
+            bShowDetails_ = Value
+        End Set
+    End Property
+
+    Public Sub UpdateLayers()
+        Dim nIndex, i, j As Integer
+        Dim layer As IXNEBEXLayer
+        Dim vector As IXNEBEXVector
+        Dim viewLayer As IXNEBEXViewLayer
+        Dim exc As Exception
+        Dim cast As IXNEBEXCast
+
+        Try
+            cast = New IXNEBEXCast
+
+            lbLayers_.Items.Clear()
+
+            For i = 0 To view_.Layers.Size - 1
+                viewLayer = view_.Layers.GetByIndex(i)
+                ' Item text is the name, a space, then the code, for example "Roads VL".
+                nIndex = lbLayers_.Items.Add(viewLayer.Name + " " + getLayerCode(viewLayer.Visible, viewLayer.Locateable, viewLayer.WorldCoordinates))
+                ' Items always start checked, whatever the layer's current Visible value.
+                lbLayers_.SetItemChecked(nIndex, True)
+
+                If True = cast.CanCastToIXNEBEXVector(viewLayer.InterfaceITHBObject) Then
+                    vector = cast.CastToIXNEBEXVector(viewLayer.InterfaceITHBObject)
+                    For j = 0 To vector.Layers.Size - 1
+                        layer = vector.Layers.GetAtIndex(j)
+                        If bShowDetails_ = True Then
+                            nIndex = lbLayers_.Items.Add(" " + layer.Name + _
+                                                         " (" + layer.Count.ToString + ")" + _
+                                                         getLayerCode(layer.Visible, layer.Locateable, layer.Boundary))
+                        Else
+                            nIndex = lbLayers_.Items.Add(" " + layer.Name)
+                        End If
+                        lbLayers_.SetItemChecked(nIndex, True)
+                    Next
+                End If
+            Next
+
+            bLayersFilled_ = True
+        Catch exc
+            ' On an error the list can be left partly filled.
+            MessageBox.Show(exc.Message)
+        End Try
+    End Sub
+
+    Private Sub lbLayers_ItemCheck(ByVal sender As Object, ByVal args As ItemCheckEventArgs)
+        Dim i, j As Integer
+        Dim layer As IXNEBEXLayer
+        Dim vector As IXNEBEXVector
+        Dim viewLayer As IXNEBEXViewLayer
+        Dim exc As Exception
+        Dim cast As IXNEBEXCast
+
+        Try
+            cast = New IXNEBEXCast
+
+            ' SetItemChecked in UpdateLayers raises ItemCheck. Until a fill has completed, those
+            ' calls return here without touching the view.
+            If False = bLayersFilled_ Then
+                Return
+            End If
+
+            For i = 0 To view_.Layers.Size - 1
+                viewLayer = view_.Layers.GetByIndex(i)
+                ' Every layer's visibility is recomputed from the whole list, not only the clicked
+                ' item.
+                viewLayer.Visible = IsLayerSelected(viewLayer.Name, args.Index, args.NewValue)
+
+                If True = cast.CanCastToIXNEBEXVector(viewLayer.InterfaceITHBObject) Then
+                    vector = cast.CastToIXNEBEXVector(viewLayer.InterfaceITHBObject)
+                    For j = 0 To vector.Layers.Size - 1
+                        layer = vector.Layers.GetAtIndex(j)
+                        ' Sublayer items start with a space, so the name is matched with that
+                        ' space prepended.
+                        layer.Visible = IsLayerSelected(" " + layer.Name, args.Index, args.NewValue)
+                        viewLayer.SetIsDirty(True)
+                    Next
+                End If
+            Next
+
+            view_.Redraw()
+        Catch exc
+            MessageBox.Show(exc.Message)
+        End Try
+    End Sub
+
+    Private Function IsLayerSelected(ByVal strLayerName As String, ByVal nIndex As Integer, ByVal csNewValue As CheckState) As Boolean
+        Dim i As Integer
+        Dim csState As CheckState
+        Dim strTest As String
+
+        i = 0
+        While i < lbLayers_.Items.Count
+            csState = lbLayers_.GetItemCheckState(i)
+            ' ItemCheck fires before the box stores the new state, so the item being changed takes
+            ' its state from the event.
+            If i = nIndex Then
+               csState = csNewValue
+            End If
+
+            strTest = lbLayers_.Items.Item(i).ToString
+            If strTest.Length >= strLayerName.Length Then
+                ' Prefix match: the first item, in list order, whose text begins with the name
+                ' decides the state. Later items with the same prefix are never consulted.
+                If strTest.Substring(0, strLayerName.Length) = strLayerName Then
+                    Return (csState = CheckState.Checked)
+                End If
+            End If
+            i += 1
+        End While
+
+        ' A name with no matching item counts as visible.
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' Returns two characters: "V" or a space, then "L" or a space. Visible but not locatable gives
+    ''' "V ".
+    ''' </summary>
+    Private Function getLayerCode(ByVal bVisible As Boolean, ByVal bLocateable As Boolean, ByVal rcWorld As IXNEBEXRectd) As String
+        Dim str As String
+
+        str = ""
+
+        If True = bVisible Then
+            str = str + "V"
+        Else
+            str = str + " "
+        End If
+
+        If True = bLocateable Then
+            str = str + "L"
+        Else
+            str = str + " "
+        End If
+
+        Return str
+    End Function
+End Class
