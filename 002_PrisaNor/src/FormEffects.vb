@@ -262,7 +262,7 @@ Public Class FormEffects
         UpdateInfo()
     End Sub
 
-    Private Sub butDropShadow_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub butDropShadow_Click(ByVal sender As Object, ByVal e As EventArgs) Handles butDropShadow.Click
         Try
             Dim nAngle As Integer = Integer.Parse(tbShadowAngle.Text)
             Dim nDistance As Integer = Integer.Parse(tbShadowDistance.Text)
@@ -374,7 +374,7 @@ Public Class FormEffects
 
     Private uf_ As THB.THBUtilsFactory = Nothing
 
-    Private Sub butReplColNew_Click(ByVal sender As Object, ByVal e As EventArgs) Handles butReplColNew.Click
+    Private Sub butReplColNew_Click(ByVal sender As Object, ByVal e As EventArgs) Handles butReplColNew.Click, butReplColOld.Click
         ' The dialog opens on the button's current colour, so Cancel leaves that colour
         ' unchanged.
         Me.colorDialog1.Color = CType(sender, System.Windows.Forms.Button).BackColor

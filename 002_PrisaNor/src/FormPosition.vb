@@ -1,7 +1,7 @@
 #Region "Imports"
 
 Imports THB
-Imports THB.FileUtils
+Imports PrisaNor
 
 #End Region
 
@@ -41,7 +41,7 @@ Public Class FormPosition
 
 #End Region
 
-    Private Sub cbKeepAspect_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cbKeepAspect_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cbKeepAspect.CheckedChanged
         imgstd.KeepAspect = cbKeepAspect.Checked
         DrawToPanel()
         thbView1.Redraw()
@@ -96,7 +96,7 @@ Public Class FormPosition
         thbView1.Redraw()
     End Sub
 
-    Private Sub cbScrolling_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cbScrolling_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cbScrolling.CheckedChanged
         thbView1.Scroll.Enabled = cbScrolling.Checked
         DrawToPanel()
         thbView1.Redraw()
