@@ -1,9 +1,9 @@
-Imports IXNEBEX
+Imports THB
 
 Public Class CLayers
 
     Private bLayersFilled_ As Boolean
-    Private view_ As IXNEBEXView
+    Private view_ As THBView
     Private lbLayers_ As CheckedListBox
     Private bShowDetails_ As Boolean
 
@@ -11,11 +11,11 @@ Public Class CLayers
         bLayersFilled_ = False
     End Sub
 
-    Public Property IXNEBEXView() As IXNEBEXView
+    Public Property THBView() As THBView
         Get
             Return view_
         End Get
-        Set(ByVal Value As IXNEBEXView)
+        Set(ByVal Value As THBView)
             view_ = Value
         End Set
     End Property
@@ -41,14 +41,14 @@ Public Class CLayers
 
     Public Sub UpdateLayers()
         Dim nIndex, i, j As Integer
-        Dim layer As IXNEBEXLayer
-        Dim vector As IXNEBEXVector
-        Dim viewLayer As IXNEBEXViewLayer
+        Dim layer As THBLayer
+        Dim vector As THBVector
+        Dim viewLayer As THBViewLayer
         Dim exc As Exception
-        Dim cast As IXNEBEXCast
+        Dim cast As THBCast
 
         Try
-            cast = New IXNEBEXCast
+            cast = New THBCast
 
             lbLayers_.Items.Clear()
 
@@ -59,8 +59,8 @@ Public Class CLayers
                 ' Items always start checked, whatever the layer's current Visible value.
                 lbLayers_.SetItemChecked(nIndex, True)
 
-                If True = cast.CanCastToIXNEBEXVector(viewLayer.InterfaceITHBObject) Then
-                    vector = cast.CastToIXNEBEXVector(viewLayer.InterfaceITHBObject)
+                If True = cast.CanCastToTHBVector(viewLayer.InterfaceITHBObject) Then
+                    vector = cast.CastToTHBVector(viewLayer.InterfaceITHBObject)
                     For j = 0 To vector.Layers.Size - 1
                         layer = vector.Layers.GetAtIndex(j)
                         If bShowDetails_ = True Then
@@ -84,14 +84,14 @@ Public Class CLayers
 
     Private Sub lbLayers_ItemCheck(ByVal sender As Object, ByVal args As ItemCheckEventArgs)
         Dim i, j As Integer
-        Dim layer As IXNEBEXLayer
-        Dim vector As IXNEBEXVector
-        Dim viewLayer As IXNEBEXViewLayer
+        Dim layer As THBLayer
+        Dim vector As THBVector
+        Dim viewLayer As THBViewLayer
         Dim exc As Exception
-        Dim cast As IXNEBEXCast
+        Dim cast As THBCast
 
         Try
-            cast = New IXNEBEXCast
+            cast = New THBCast
 
             ' SetItemChecked in UpdateLayers raises ItemCheck. Until a fill has completed, those
             ' calls return here without touching the view.
@@ -105,8 +105,8 @@ Public Class CLayers
                 ' item.
                 viewLayer.Visible = IsLayerSelected(viewLayer.Name, args.Index, args.NewValue)
 
-                If True = cast.CanCastToIXNEBEXVector(viewLayer.InterfaceITHBObject) Then
-                    vector = cast.CastToIXNEBEXVector(viewLayer.InterfaceITHBObject)
+                If True = cast.CanCastToTHBVector(viewLayer.InterfaceITHBObject) Then
+                    vector = cast.CastToTHBVector(viewLayer.InterfaceITHBObject)
                     For j = 0 To vector.Layers.Size - 1
                         layer = vector.Layers.GetAtIndex(j)
                         ' Sublayer items start with a space, so the name is matched with that
@@ -156,7 +156,7 @@ Public Class CLayers
     ''' Returns two characters: "V" or a space, then "L" or a space. Visible but not locatable gives
     ''' "V ".
     ''' </summary>
-    Private Function getLayerCode(ByVal bVisible As Boolean, ByVal bLocateable As Boolean, ByVal rcWorld As IXNEBEXRectd) As String
+    Private Function getLayerCode(ByVal bVisible As Boolean, ByVal bLocateable As Boolean, ByVal rcWorld As THBRectd) As String
         Dim str As String
 
         str = ""

@@ -522,7 +522,7 @@ Partial Class FormCapabilities
     ''' <summary>
     ''' Sets the capability with the value currently stored in the "Value" TextBox.
     ''' </summary>
-    Private Sub butSetCapability_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub butSetCapability_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butSetCapability.Click
         Dim param As THBArrayAny
 
         ' currentCapability_ is set only by FillCapabilityDetails, so this guards against setting
@@ -599,7 +599,7 @@ Partial Class FormCapabilities
     ''' <summary>
     ''' Sets the value in the "value" textbox when a radiobutton gets checked.
     ''' </summary>
-    Private Sub rb_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub rb_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rb1.CheckedChanged, rb2.CheckedChanged, rb3_1.CheckedChanged, rb3_2.CheckedChanged, rb3_3.CheckedChanged
         Dim rb As RadioButton
 
         ' Shared by all five radio buttons, so sender decides which text is copied.
@@ -611,7 +611,7 @@ Partial Class FormCapabilities
     ''' <summary>
     ''' Sets the value in the "value" textbox when a a listbox selection changes
     ''' </summary>
-    Private Sub lbValues_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub lbValues_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lbValues.SelectedIndexChanged
         ' Cleared first so that a removed selection leaves the box empty rather than keeping the
         ' old value.
         Me.tbValue.Text = ""
@@ -625,7 +625,7 @@ Partial Class FormCapabilities
     ''' <summary>
     ''' Sets the value in the "value" TrackValue.
     ''' </summary>
-    Private Sub tbValues_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub tbValues_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tbValues.ValueChanged
         ' TrackBar values are always integers, even for a Double range.
         Me.tbValue.Text = Me.tbValues.Value.ToString()
     End Sub

@@ -116,7 +116,7 @@ Public Class FormPosition
             Try
                 With pan.ClientRectangle
                     ' ClientRectangle starts at 0,0, so a 488x152 panel is drawn into 0,0,488,152.
-                    ieImage.DrawPic(hdc.ToInt32, thbGraphicsUnit.UNIT_PIXEL, .Left, .Top, .Right, .Bottom)
+                    ieImage.DrawPic(hdc.ToInt64, thbGraphicsUnit.UNIT_PIXEL, .Left, .Top, .Right, .Bottom)
                 End With
             Finally
                 ' ReleaseHdc runs in Finally, so the HDC is handed back even when DrawPic throws.

@@ -131,7 +131,7 @@ Public Class Utils
                 Dim lHdc As IntPtr = lGraphics.GetHdc()
                 Try
                     With pan.ClientRectangle
-                        ieImage.DrawPicAligned(lHdc.ToInt32, THB.thbGraphicsUnit.thbUnitPixel, _
+                        ieImage.DrawPicAligned(lHdc.ToInt64, THB.thbGraphicsUnit.thbUnitPixel, _
                             .Left, .Top, .Right, .Bottom, True, THB.thbPosition.thbPosCenterMiddle, THB.thbStretch.thbStretchResize)
                     End With
                 Finally

@@ -45,6 +45,8 @@ namespace THB
         public int Top { get; set; }
         public int Right { get; set; }
         public int Bottom { get; set; }
+        public int Width { get { return Right - Left; } }
+        public int Height { get { return Bottom - Top; } }
     }
 
     public class THBRectd : THBObject
@@ -59,7 +61,14 @@ namespace THB
     {
         public string Name { get; set; }
         public double Size { get; set; }
-        internal Font ToFont() { return new Font(Name ?? "Arial", (float)(Size > 0 ? Size : 10), GraphicsUnit.Point); }
+        public bool Bold { get; set; }
+        public bool Italic { get; set; }
+        public bool Underline { get; set; }
+        internal Font ToFont()
+        {
+            var style = (Bold ? FontStyle.Bold : 0) | (Italic ? FontStyle.Italic : 0) | (Underline ? FontStyle.Underline : 0);
+            return new Font(Name ?? "Arial", (float)(Size > 0 ? Size : 10), style, GraphicsUnit.Point);
+        }
     }
 
     public enum thbArrayDataType

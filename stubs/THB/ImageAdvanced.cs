@@ -1,0 +1,379 @@
+// Stand-in for the THB imaging component: AdvancedImgProc, the image processing library part of
+// THBImageEdit; every operation works on the pixels in managed code.
+using System;
+using System.Collections.Generic;
+using System.Drawing;
+using System.Drawing.Drawing2D;
+
+namespace THB
+{
+    public class THBAdvancedImgProc : THBObject
+    {
+        internal readonly THBImageEdit Ie;
+        internal THBAdvancedImgProc(THBImageEdit ie)
+        {
+            Ie = ie;
+            Logic = new THBAipLogic(this); Arithmetic = new THBAipArithmetic(this); Transformation = new THBAipTransformation(this);
+            Color = new THBAipColor(this); Filter = new THBAipFilter(this); Thresholding = new THBAipThresholding(this); ImageProcessing = new THBAipImageProcessing(this);
+        }
+
+        public THBAipLogic Logic { get; }
+        public THBAipArithmetic Arithmetic { get; }
+        public THBAipTransformation Transformation { get; }
+        public THBAipColor Color { get; }
+        public THBAipFilter Filter { get; }
+        public THBAipThresholding Thresholding { get; }
+        public THBAipImageProcessing ImageProcessing { get; }
+
+        public string ProcessorDetected { get { return (Environment.Is64BitProcess ? "64-bit" : "32-bit") + " processor, " + Environment.ProcessorCount + " cores"; } }
+        public string ProcessorCodeUsed { get { return "portable managed code (no processor specific paths)"; } }
+
+        /// <summary>Combines each channel of this picture with the one of other over their common area.</summary>
+        internal void Combine(THBImageEdit a, THBImageEdit b, Func<int, int, int> f)
+        {
+            int w = Math.Min(a.Width, b.Width), h = Math.Min(a.Height, b.Height), aw = a.Width, bw = b.Width;
+            int[] pa = a.Argb(), pb = b.Argb(), o = new int[w * h];
+            for (int y = 0; y < h; y++)
+                for (int x = 0; x < w; x++)
+                {
+                    int c = pa[y * aw + x], d = pb[y * bw + x];
+                    o[y * w + x] = Px.Rgb(Px.A(c), f(Px.R(c), Px.R(d)), f(Px.G(c), Px.G(d)), f(Px.B(c), Px.B(d)));
+                }
+            Ie.SetArgb(o, w, h, Math.Max(24, THBImageStandard.Bpp(a.Bmp)));
+        }
+
+        /// <summary>The sampling of Px.Transform for an interpolation: nearest, bilinear (normal, linear), bicubic, supersampling.</summary>
+        internal static int Mode(thbInterpolation i)
+        {
+            switch (i)
+            {
+                case thbInterpolation.thbIntNearestNeighbour: return 0;
+                case thbInterpolation.thbIntCubic: return 2;
+                case thbInterpolation.thbIntSuperSampling: return 3;
+                default: return 1;
+            }
+        }
+    }
+
+    public class THBAipLogic : THBObject
+    {
+        private readonly THBAdvancedImgProc a_;
+        internal THBAipLogic(THBAdvancedImgProc a) { a_ = a; }
+
+        public void Invert() { a_.Ie.ImageProcessing.Invert(); }
+        public void AndIE(THBImageEdit other) { a_.Combine(a_.Ie, other, (x, y) => x & y); }
+        public void OrIE(THBImageEdit other) { a_.Combine(a_.Ie, other, (x, y) => x | y); }
+        public void XorIE(THBImageEdit other) { a_.Combine(a_.Ie, other, (x, y) => x ^ y); }
+
+        /// <summary>Multiplies the red, green and blue channels by the factors; wrap lets results run over 255 modulo 256 instead of clipping.</summary>
+        public void Scale(double red, double green, double blue, bool wrap)
+        {
+            var p = a_.Ie.Argb();
+            Func<double, int> f = v => wrap ? ((int)Math.Round(v)) & 255 : Px.Clamp(v);
+            for (int i = 0; i < p.Length; i++) { int c = p[i]; p[i] = Px.Rgb(Px.A(c), f(Px.R(c) * red), f(Px.G(c) * green), f(Px.B(c) * blue)); }
+            a_.Ie.SetArgb(p, a_.Ie.Width, a_.Ie.Height);
+        }
+    }
+
+    public class THBAipArithmetic : THBObject
+    {
+        private readonly THBAdvancedImgProc a_;
+        internal THBAipArithmetic(THBAdvancedImgProc a) { a_ = a; }
+
+        public void AddIE(THBImageEdit other) { a_.Combine(a_.Ie, other, (x, y) => Math.Min(255, x + y)); }
+        public void SubtractIE(THBImageEdit other) { a_.Combine(a_.Ie, other, (x, y) => Math.Max(0, x - y)); }
+        public void MultiplyIE(THBImageEdit other) { a_.Combine(a_.Ie, other, (x, y) => (x * y + 127) / 255); }
+        /// <summary>x * 255 / y, clipped; a zero divisor gives 255 (0 for 0 / 0).</summary>
+        public void DivideIE(THBImageEdit other) { a_.Combine(a_.Ie, other, (x, y) => y == 0 ? (x == 0 ? 0 : 255) : Math.Min(255, x * 255 / y)); }
+        /// <summary>This picture becomes |a - b|.</summary>
+        public void DifferenceIE(THBImageEdit a, THBImageEdit b) { a_.Combine(a, b, (x, y) => Math.Abs(x - y)); }
+    }
+
+    public class THBAipTransformation : THBObject
+    {
+        private readonly THBAdvancedImgProc a_;
+        internal THBAipTransformation(THBAdvancedImgProc a) { a_ = a; }
+
+        private void Set(THBImageEdit src, Bitmap b) { a_.Ie.SetArgb(THBImageStandard.Argb(b), b.Width, b.Height, Math.Max(24, THBImageStandard.Bpp(src.Bmp))); b.Dispose(); }
+
+        public void ResizeIE(THBImageEdit src, int width, int height, thbInterpolation mode)
+        {
+            if (width <= 0 || height <= 0) throw new ArgumentException("The new size must be at least 1x1 pixel.");
+            var m = new Matrix();
+            m.Scale((float)width / src.Width, (float)height / src.Height);
+            Set(src, Px.Transform(src.Bmp, width, height, m, THBAdvancedImgProc.Mode(mode), System.Drawing.Color.White));
+        }
+
+        public void MirrorHorizontal() { a_.Ie.ImageProcessing.MirrorHorizontal(); }
+        public void MirrorVertical() { a_.Ie.ImageProcessing.MirrorVertical(); }
+
+        /// <summary>This picture becomes src turned by angle degrees (clockwise) on a canvas that holds all of it.</summary>
+        public void RotateIE(THBImageEdit src, double angle, thbInterpolation mode)
+        {
+            Set(src, THBImageEditImageProcessing.Rotated(src.Bmp, angle, THBAdvancedImgProc.Mode(mode)));
+        }
+
+        /// <summary>This picture becomes src sheared: x' = x + shearX * y, y' = y + shearY * x.</summary>
+        public void ShearIE(THBImageEdit src, double shearX, double shearY, thbInterpolation mode)
+        {
+            int w = src.Width, h = src.Height;
+            var m = new Matrix(1, (float)shearY, (float)shearX, 1, 0, 0);
+            var pts = new[] { new PointF(0, 0), new PointF(w, 0), new PointF(0, h), new PointF(w, h) };
+            m.TransformPoints(pts);
+            float minX = float.MaxValue, minY = float.MaxValue, maxX = float.MinValue, maxY = float.MinValue;
+            foreach (var p in pts) { minX = Math.Min(minX, p.X); minY = Math.Min(minY, p.Y); maxX = Math.Max(maxX, p.X); maxY = Math.Max(maxY, p.Y); }
+            m.Translate(-minX, -minY, MatrixOrder.Append);
+            Set(src, Px.Transform(src.Bmp, (int)Math.Ceiling(maxX - minX), (int)Math.Ceiling(maxY - minY), m, THBAdvancedImgProc.Mode(mode), System.Drawing.Color.White));
+        }
+
+        /// <summary>This picture becomes src mapped through the 3x3 perspective matrix (row by row: (x, y, 1) * M); pixels outside src are white.</summary>
+        public void WarpPerspectiveIE(THBImageEdit src, THBArrayDouble matrix, thbInterpolation mode)
+        {
+            if (matrix.Size < 9) throw new ArgumentException("The perspective matrix needs 9 values.");
+            var m = new double[9];
+            for (int i = 0; i < 9; i++) m[i] = matrix.GetAt(i);
+            var inv = Invert3(m);
+            int w = src.Width, h = src.Height;
+            var p = src.Argb();
+            var o = new int[w * h];
+            int sm = Math.Min(2, THBAdvancedImgProc.Mode(mode));
+            a_.Ie.Rows(h, y =>
+            {
+                for (int x = 0; x < w; x++)
+                {
+                    double u = x + 0.5, v = y + 0.5, d = u * inv[2] + v * inv[5] + inv[8];
+                    double sx = (u * inv[0] + v * inv[3] + inv[6]) / d - 0.5, sy = (u * inv[1] + v * inv[4] + inv[7]) / d - 0.5;
+                    o[y * w + x] = Px.Sample(p, w, h, sx, sy, sm, -1);
+                }
+            });
+            a_.Ie.SetArgb(o, w, h, Math.Max(24, THBImageStandard.Bpp(src.Bmp)));
+        }
+
+        private static double[] Invert3(double[] m)
+        {
+            double a = m[0], b = m[1], c = m[2], d = m[3], e = m[4], f = m[5], g = m[6], h = m[7], i = m[8];
+            double det = a * (e * i - f * h) - b * (d * i - f * g) + c * (d * h - e * g);
+            if (Math.Abs(det) < 1e-12) throw new ArgumentException("The perspective matrix can't be inverted.");
+            return new[] { (e * i - f * h) / det, (c * h - b * i) / det, (b * f - c * e) / det, (f * g - d * i) / det, (a * i - c * g) / det,
+                (c * d - a * f) / det, (d * h - e * g) / det, (b * g - a * h) / det, (a * e - b * d) / det };
+        }
+    }
+
+    public class THBAipColor : THBObject
+    {
+        private readonly THBAdvancedImgProc a_;
+        internal THBAipColor(THBAdvancedImgProc a) { a_ = a; }
+
+        /// <summary>This picture becomes src at 1 bit: brightness from threshold up is white; threshold 0 takes Otsu's threshold of src's histogram.</summary>
+        public void ConvertTo1BitIE(THBImageEdit src, int threshold)
+        {
+            var p = src.Argb();
+            if (threshold <= 0) threshold = Otsu(p);
+            var idx = new byte[p.Length];
+            for (int i = 0; i < p.Length; i++) idx[i] = (byte)(THBImageStandard.Lum(p[i]) >= threshold ? 1 : 0);
+            var b = THBImageStandard.FromIndices(idx, src.Width, src.Height, 1, new[] { System.Drawing.Color.Black, System.Drawing.Color.White });
+            b.SetResolution(src.Bmp.HorizontalResolution, src.Bmp.VerticalResolution);
+            a_.Ie.Bitmap = b;
+        }
+
+        private static int Otsu(int[] p)
+        {
+            var hist = new double[256];
+            foreach (int c in p) hist[THBImageStandard.Lum(c)]++;
+            double total = p.Length, sum = 0, sumB = 0, wB = 0, best = -1; int t = 128;
+            for (int i = 0; i < 256; i++) sum += i * hist[i];
+            for (int i = 0; i < 256; i++)
+            {
+                wB += hist[i]; if (wB == 0) continue;
+                double wF = total - wB; if (wF == 0) break;
+                sumB += i * hist[i];
+                double mB = sumB / wB, mF = (sum - sumB) / wF, between = wB * wF * (mB - mF) * (mB - mF);
+                if (between > best) { best = between; t = i + 1; }
+            }
+            return t;
+        }
+
+        public void Grayscale8BitIE(THBImageEdit src) { a_.Ie.SetArgb(src.Argb(), src.Width, src.Height, 8); }
+
+        public void GrayscaleIE(THBImageEdit src)
+        {
+            var p = src.Argb();
+            for (int i = 0; i < p.Length; i++) p[i] = Px.Grey(p[i]);
+            a_.Ie.SetArgb(p, src.Width, src.Height, 24);
+        }
+    }
+
+    public class THBAipFilter : THBObject
+    {
+        private readonly THBAdvancedImgProc a_;
+        internal THBAipFilter(THBAdvancedImgProc a) { a_ = a; }
+
+        private static double[] Ones(int n) { var k = new double[n]; for (int i = 0; i < n; i++) k[i] = 1; return k; }
+        private static double[] Centre(int n, double v) { var k = Ones(n); for (int i = 0; i < n; i++) k[i] = -1; k[n / 2] = v; return k; }
+
+        /// <summary>This picture becomes src run through the filter.</summary>
+        public void FilterIE(thbFilterFunctions filter, THBImageEdit src)
+        {
+            var ie = a_.Ie;
+            int w = src.Width, h = src.Height;
+            var p = src.Argb();
+            int[] o;
+            switch (filter)
+            {
+                case thbFilterFunctions.thbFltMinimum3x3: o = Px.Rank(ie, p, w, h, 3, 3, 0); break;
+                case thbFilterFunctions.thbFltMinimum5x5: o = Px.Rank(ie, p, w, h, 5, 5, 0); break;
+                case thbFilterFunctions.thbFltMaximum3x3: o = Px.Rank(ie, p, w, h, 3, 3, 2); break;
+                case thbFilterFunctions.thbFltMaximum5x5: o = Px.Rank(ie, p, w, h, 5, 5, 2); break;
+                case thbFilterFunctions.thbFltMedian3x3: o = Px.Rank(ie, p, w, h, 3, 3, 1); break;
+                case thbFilterFunctions.thbFltMedian5x5: o = Px.Rank(ie, p, w, h, 5, 5, 1); break;
+                case thbFilterFunctions.thbFltMedianHoriz3x1: o = Px.Rank(ie, p, w, h, 3, 1, 1); break;
+                case thbFilterFunctions.thbFltMedianHoriz5x1: o = Px.Rank(ie, p, w, h, 5, 1, 1); break;
+                case thbFilterFunctions.thbFltMedianVert1x3: o = Px.Rank(ie, p, w, h, 1, 3, 1); break;
+                case thbFilterFunctions.thbFltMedianVert1x5: o = Px.Rank(ie, p, w, h, 1, 5, 1); break;
+                case thbFilterFunctions.thbFltBlur3x3: case thbFilterFunctions.thbFltLowpass3x3: o = Px.Convolve(ie, p, w, h, Ones(9), 3, 3, 9, 0, false); break;
+                case thbFilterFunctions.thbFltBlur5x5: case thbFilterFunctions.thbFltLowpass5x5: o = Px.Convolve(ie, p, w, h, Ones(25), 5, 5, 25, 0, false); break;
+                case thbFilterFunctions.thbFltSharpen: o = Px.Convolve(ie, p, w, h, Centre(9, 16), 3, 3, 8, 0, false); break;
+                case thbFilterFunctions.thbFltPrewittHorz: o = Px.Convolve(ie, p, w, h, new double[] { 1, 1, 1, 0, 0, 0, -1, -1, -1 }, 3, 3, 1, 0, true); break;
+                case thbFilterFunctions.thbFltPrewittVert: o = Px.Convolve(ie, p, w, h, new double[] { -1, 0, 1, -1, 0, 1, -1, 0, 1 }, 3, 3, 1, 0, true); break;
+                case thbFilterFunctions.thbFltSobelHorz: o = Px.Convolve(ie, p, w, h, new double[] { 1, 2, 1, 0, 0, 0, -1, -2, -1 }, 3, 3, 1, 0, true); break;
+                case thbFilterFunctions.thbFltSobelVert: o = Px.Convolve(ie, p, w, h, new double[] { -1, 0, 1, -2, 0, 2, -1, 0, 1 }, 3, 3, 1, 0, true); break;
+                case thbFilterFunctions.thbFltRobertsHorz: o = Px.Convolve(ie, p, w, h, new double[] { 0, 0, 0, 0, 1, 0, 0, 0, -1 }, 3, 3, 1, 0, true); break;
+                case thbFilterFunctions.thbFltRobertsVert: o = Px.Convolve(ie, p, w, h, new double[] { 0, 0, 0, 0, 0, 1, 0, -1, 0 }, 3, 3, 1, 0, true); break;
+                case thbFilterFunctions.thbFltLaplace3x3: o = Px.Convolve(ie, p, w, h, new double[] { 2, 0, 2, 0, -8, 0, 2, 0, 2 }, 3, 3, 1, 0, true); break;
+                case thbFilterFunctions.thbFltLaplace5x5:
+                    o = Px.Convolve(ie, p, w, h, new double[] { -1, -3, -4, -3, -1, -3, 0, 6, 0, -3, -4, 6, 20, 6, -4, -3, 0, 6, 0, -3, -1, -3, -4, -3, -1 }, 5, 5, 1, 0, true); break;
+                case thbFilterFunctions.thbFltGauss3x3: o = Px.Convolve(ie, p, w, h, new double[] { 1, 2, 1, 2, 4, 2, 1, 2, 1 }, 3, 3, 16, 0, false); break;
+                case thbFilterFunctions.thbFltGauss5x5:
+                    o = Px.Convolve(ie, p, w, h, new double[] { 2, 7, 12, 7, 2, 7, 31, 52, 31, 7, 12, 52, 127, 52, 12, 7, 31, 52, 31, 7, 2, 7, 12, 7, 2 }, 5, 5, 571, 0, false); break;
+                case thbFilterFunctions.thbFltHipass3x3: o = Px.Convolve(ie, p, w, h, Centre(9, 8), 3, 3, 1, 0, false); break;
+                case thbFilterFunctions.thbFltHipass5x5: o = Px.Convolve(ie, p, w, h, Centre(25, 24), 5, 5, 1, 0, false); break;
+                default: throw Paths.Missing("THBAipFilter.FilterIE(" + filter + ")");
+            }
+            ie.SetArgb(o, w, h, Math.Max(24, THBImageStandard.Bpp(src.Bmp)));
+        }
+    }
+
+    public class THBAipThresholding : THBObject
+    {
+        private readonly THBAdvancedImgProc a_;
+        internal THBAipThresholding(THBAdvancedImgProc a) { a_ = a; }
+
+        /// <summary>Channel values below lessThan become lessValue, above greaterThan greaterValue.</summary>
+        public void LessThanValGreaterThanVal(int lessThan, int lessValue, int greaterThan, int greaterValue)
+        {
+            a_.Ie.SetArgb(Px.Map(a_.Ie.Argb(), v => v < lessThan ? lessValue : v > greaterThan ? greaterValue : v), a_.Ie.Width, a_.Ie.Height);
+        }
+    }
+
+    public class THBAipImageProcessing : THBObject
+    {
+        private readonly THBAdvancedImgProc a_;
+        internal THBAipImageProcessing(THBAdvancedImgProc a) { a_ = a; }
+        private THBImageEdit Ie { get { return a_.Ie; } }
+
+        public void Dilate() { Ie.SetArgb(Px.Rank(Ie, Ie.Argb(), Ie.Width, Ie.Height, 3, 3, 2), Ie.Width, Ie.Height); }
+        public void Erode() { Ie.SetArgb(Px.Rank(Ie, Ie.Argb(), Ie.Width, Ie.Height, 3, 3, 0), Ie.Width, Ie.Height); }
+
+        /// <summary>Every pixel gets the colour (Color.ToArgb packing).</summary>
+        public void Fill(int argb)
+        {
+            var p = new int[Ie.Width * Ie.Height];
+            for (int i = 0; i < p.Length; i++) p[i] = argb;
+            Ie.SetArgb(p, Ie.Width, Ie.Height);
+        }
+
+        public void CopyIE(THBImageEdit src) { Ie.SetFrom(src); }
+
+        /// <summary>Copies src's pixels where the mask picture (of the given AdvancedImgProc) is not black, over the common area.</summary>
+        public void CopyWithMaskIE(THBImageEdit src, THBAdvancedImgProc mask)
+        {
+            var m = mask.Ie;
+            int w = Ie.Width, h = Ie.Height, sw = src.Width, mw = m.Width;
+            int[] d = Ie.Argb(), s = src.Argb(), mp = m.Argb();
+            for (int y = 0; y < Math.Min(h, Math.Min(src.Height, m.Height)); y++)
+                for (int x = 0; x < Math.Min(w, Math.Min(sw, mw)); x++)
+                    if (THBImageStandard.Lum(mp[y * mw + x]) != 0) d[y * w + x] = s[y * sw + x];
+            Ie.SetArgb(d, w, h, Math.Max(THBImageStandard.Bpp(Ie.Bmp), THBImageStandard.Bpp(src.Bmp)));
+        }
+
+        /// <summary>This picture becomes the width x height part of src at (x, y).</summary>
+        public void CropIE(THBImageEdit src, int x, int y, int width, int height)
+        {
+            var c = src.Copy();
+            c.ImageProcessing.Crop(x, y, x + width, y + height);
+            Ie.SetFrom(c);
+        }
+
+        /// <summary>Fills the region of pixels connected to (x, y) whose brightness lies within low below to high above the seed with grey level value.</summary>
+        public void FloodFill(int x, int y, int value, int low, int high, bool eightConnected)
+        {
+            int w = Ie.Width, h = Ie.Height;
+            if (x < 0 || y < 0 || x >= w || y >= h) throw new ArgumentException("The seed point lies outside the picture.");
+            var p = Ie.Argb();
+            var l = new int[p.Length];
+            for (int i = 0; i < p.Length; i++) l[i] = THBImageStandard.Lum(p[i]);
+            int seed = l[y * w + x], fill = Px.Rgb(255, value, value, value);
+            var done = new bool[p.Length];
+            var stack = new Stack<int>();
+            stack.Push(y * w + x); done[y * w + x] = true;
+            while (stack.Count > 0)
+            {
+                int i = stack.Pop(), cx = i % w, cy = i / w;
+                p[i] = fill;
+                for (int dy = -1; dy <= 1; dy++)
+                    for (int dx = -1; dx <= 1; dx++)
+                    {
+                        if ((dx == 0 && dy == 0) || (!eightConnected && dx != 0 && dy != 0)) continue;
+                        int nx = cx + dx, ny = cy + dy, n = ny * w + nx;
+                        if (nx < 0 || ny < 0 || nx >= w || ny >= h || done[n] || l[n] < seed - low || l[n] > seed + high) continue;
+                        done[n] = true; stack.Push(n);
+                    }
+            }
+            Ie.SetArgb(p, w, h);
+        }
+
+        /// <summary>This picture becomes src with each channel mapped through its table: levels[i] goes to values[i], in between linearly (thbIntLinear) or to the lower entry.</summary>
+        public void LookUpTableIE(THBImageEdit src, THBArrayLong levelsR, THBArrayLong valuesR, THBArrayLong levelsG, THBArrayLong valuesG,
+            THBArrayLong levelsB, THBArrayLong valuesB, thbInterpolation mode)
+        {
+            int[] r = Table(levelsR, valuesR, mode), g = Table(levelsG, valuesG, mode), b = Table(levelsB, valuesB, mode);
+            var p = src.Argb();
+            for (int i = 0; i < p.Length; i++) { int c = p[i]; p[i] = Px.Rgb(Px.A(c), r[Px.R(c)], g[Px.G(c)], b[Px.B(c)]); }
+            Ie.SetArgb(p, src.Width, src.Height, Math.Max(24, THBImageStandard.Bpp(src.Bmp)));
+        }
+
+        private static int[] Table(THBArrayLong levels, THBArrayLong values, thbInterpolation mode)
+        {
+            int n = Math.Min(levels.Size, values.Size);
+            if (n < 2) throw new ArgumentException("A look-up table needs at least two entries.");
+            var t = new int[256];
+            for (int v = 0; v < 256; v++)
+            {
+                int k = 0;
+                while (k < n - 2 && levels.GetAt(k + 1) <= v) k++;
+                double l0 = levels.GetAt(k), l1 = levels.GetAt(k + 1), f = l1 == l0 ? 0 : (v - l0) / (l1 - l0);
+                if (mode != thbInterpolation.thbIntLinear) f = f >= 1 ? 1 : 0;
+                t[v] = Px.Clamp(values.GetAt(k) + (values.GetAt(k + 1) - values.GetAt(k)) * Math.Max(0, Math.Min(1, f)));
+            }
+            return t;
+        }
+
+        /// <summary>This picture becomes src with right and bottom borders repeating its edge pixels.</summary>
+        public void CopyWithReplicateBorderIE(THBImageEdit src, int addRight, int addBottom) { Border(src, addRight, addBottom, null); }
+
+        /// <summary>This picture becomes src with right and bottom borders of grey level value.</summary>
+        public void CopyWithConstBorderIE(THBImageEdit src, int addRight, int addBottom, int value) { Border(src, addRight, addBottom, Px.Rgb(255, value, value, value)); }
+
+        private void Border(THBImageEdit src, int addRight, int addBottom, int? value)
+        {
+            if (addRight < 0 || addBottom < 0) throw new ArgumentException("Borders can't be negative.");
+            int sw = src.Width, sh = src.Height, w = sw + addRight, h = sh + addBottom;
+            var s = src.Argb();
+            var o = new int[w * h];
+            for (int y = 0; y < h; y++)
+                for (int x = 0; x < w; x++)
+                    o[y * w + x] = x < sw && y < sh ? s[y * sw + x] : value ?? s[Math.Min(y, sh - 1) * sw + Math.Min(x, sw - 1)];
+            Ie.SetArgb(o, w, h, Math.Max(24, THBImageStandard.Bpp(src.Bmp)));
+        }
+    }
+}

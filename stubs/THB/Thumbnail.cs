@@ -1,0 +1,366 @@
+// Stand-in for the THB imaging component: the thumbnail grid of a folder's pictures.
+using System;
+using System.Collections.Generic;
+using System.Drawing;
+using System.Drawing.Drawing2D;
+using System.IO;
+using System.Linq;
+using System.Threading;
+using System.Windows.Forms;
+
+namespace THB
+{
+    public delegate void THBThumbnailSelectionChangedHandler();
+    public delegate void THBThumbnailMouseHandler(thbMouseKeys keys, int x, int y);
+
+    /// <summary>How each thumb is drawn: its picture cell, the selection colour and the caption lines.</summary>
+    public class THBThumbStyle : THBObject
+    {
+        public int Width { get; set; } = 120;
+        public int Height { get; set; } = 90;
+        public int SelectedColor { get; set; } = unchecked((int)0xFFD77800);
+        public bool ShowCaption { get; set; }
+        public bool ShowName { get; set; }
+        public bool ShowSize { get; set; }
+        public bool ShowToolTip { get; set; }
+        public THBControl Panel { get; } = new THBControl(null);
+        public THBControl Caption { get; } = new THBControl(null);
+        public THBControl Name { get; } = new THBControl(null);
+        public THBControl Size { get; } = new THBControl(null);
+    }
+
+    /// <summary>One picture of the grid.</summary>
+    public class THBThumb : THBObject
+    {
+        internal string File;
+        internal volatile Bitmap Picture;
+        internal Size PictureSize;
+        internal string Error;
+        internal Rectangle Bounds;
+
+        /// <summary>The picture's file name (without folder).</summary>
+        public string Name { get { return System.IO.Path.GetFileName(File); } }
+    }
+
+    /// <summary>A scrolling grid of thumbnails of picture files with selection, status bar and tool tips.</summary>
+    public class THBThumbnail : UserControl
+    {
+        private const int Margin_ = 8, Pad = 4, StatusHeight = 20;
+        private readonly ThumbGrid grid_;
+        private readonly ToolTip tip_ = new ToolTip();
+        private readonly List<THBThumb> thumbs_ = new List<THBThumb>();
+        private readonly List<THBThumb> selected_ = new List<THBThumb>();
+        private Thread worker_;
+        private volatile bool cancel_;
+        private THBThumb tipThumb_;
+        private THBImageEdit imageEdit_;
+
+        public event THBThumbnailSelectionChangedHandler EventSelectionChanged;
+        public event THBThumbnailMouseHandler EventLButtonDblClk;
+
+        public THBThumbnail()
+        {
+            grid_ = new ThumbGrid(this) { Dock = DockStyle.Fill, AutoScroll = true };
+            Background = new THBBackground(grid_.Invalidate);
+            Controls.Add(grid_);
+        }
+
+        public bool UseExifThumb { get; set; }
+        public bool MultiSelect { get; set; }
+        public bool ShowScrollbars { get { return grid_.AutoScroll; } set { grid_.AutoScroll = value; } }
+        public bool ShowStatusbar
+        {
+            get { return Padding.Bottom > 0; }
+            set { Padding = new Padding(0, 0, 0, value ? StatusHeight : 0); Invalidate(); }
+        }
+        public THBBackground Background { get; private set; }
+        public THBThumbStyle ThumbStyle { get; } = new THBThumbStyle();
+
+        /// <summary>The image object of the control (its edition options are kept).</summary>
+        public THBImageEdit THBImageEdit { get { return imageEdit_ ?? (imageEdit_ = new THBImageEdit()); } }
+
+        /// <summary>Lays the thumbs out again and repaints them with the current ThumbStyle.</summary>
+        public void ApplyStyle()
+        {
+            LayoutThumbs();
+            grid_.Invalidate();
+        }
+
+        /// <summary>Shows a thumb of each picture file of the folder; with threads the pictures are made in the background.</summary>
+        public void Fill(string folder, bool useThreads)
+        {
+            string dir = Paths.Fix(folder ?? "");
+            if (!Directory.Exists(dir)) throw new DirectoryNotFoundException("The folder '" + folder + "' does not exist.");
+            Start(Directory.GetFiles(dir).Where(BrowseUtil.IsPicture).OrderBy(f => f, StringComparer.OrdinalIgnoreCase), useThreads);
+        }
+
+        /// <summary>Shows a thumb of each file named in the array.</summary>
+        public void FillFromStrings(THBArrayString files, bool useThreads)
+        {
+            Start(files.Items.Select(f => Paths.Fix(f)), useThreads);
+        }
+
+        /// <summary>Waits until the thumbs are made; cancel stops making the rest first.</summary>
+        public void WaitForThreads(bool cancel)
+        {
+            Thread w = worker_;
+            if (w == null) return;
+            cancel_ = cancel;
+            w.Join();
+            worker_ = null;
+            cancel_ = false;
+            grid_.Invalidate();
+        }
+
+        public int SelectedThumbs { get { return selected_.Count; } }
+
+        public THBThumb GetSelectedThumb(int index)
+        {
+            if (index < 0 || index >= selected_.Count) throw new ArgumentOutOfRangeException("index", "There are " + selected_.Count + " selected thumbs.");
+            return selected_[index];
+        }
+
+        protected override void Dispose(bool disposing)
+        {
+            if (disposing)
+            {
+                WaitForThreads(true);
+                Clear();
+                tip_.Dispose();
+            }
+            base.Dispose(disposing);
+        }
+
+        private void Clear()
+        {
+            foreach (THBThumb t in thumbs_) t.Picture?.Dispose();
+            thumbs_.Clear();
+            selected_.Clear();
+        }
+
+        private void Start(IEnumerable<string> files, bool useThreads)
+        {
+            WaitForThreads(true);
+            bool hadSelection = selected_.Count > 0;
+            Clear();
+            thumbs_.AddRange(files.Select(f => new THBThumb { File = f }));
+            THBThumb[] work = thumbs_.ToArray();
+            Size cell = new Size(Math.Max(1, ThumbStyle.Width), Math.Max(1, ThumbStyle.Height));
+            bool exif = UseExifThumb;
+            grid_.AutoScrollPosition = Point.Empty;
+            LayoutThumbs();
+            UpdateStatus();
+            if (hadSelection) EventSelectionChanged?.Invoke();
+            if (useThreads)
+            {
+                worker_ = new Thread(() => MakeAll(work, cell, exif)) { IsBackground = true, Name = "Thumbnails" };
+                worker_.Start();
+            }
+            else MakeAll(work, cell, exif);
+            grid_.Invalidate();
+        }
+
+        private void MakeAll(THBThumb[] work, Size cell, bool exif)
+        {
+            foreach (THBThumb t in work)
+            {
+                if (cancel_) return;
+                MakeThumb(t, cell, exif);
+                if (Thread.CurrentThread == worker_ && grid_.IsHandleCreated)
+                {
+                    try { grid_.BeginInvoke((Action)(() => grid_.Invalidate())); }
+                    catch (InvalidOperationException) { }
+                }
+            }
+        }
+
+        /// <summary>Reads the picture (or its EXIF thumbnail) and scales it into the cell.</summary>
+        private static void MakeThumb(THBThumb t, Size cell, bool exif)
+        {
+            try
+            {
+                Image img = null, small = null;
+                try
+                {
+                    using (var fs = new FileStream(t.File, FileMode.Open, FileAccess.Read))
+                    {
+                        byte[] sig = new byte[4];
+                        fs.Read(sig, 0, 4);
+                        fs.Position = 0;
+                        img = sig[0] == '8' && sig[1] == 'B' && sig[2] == 'P' && sig[3] == 'S' ? PsdReader.ReadMerged(fs) : Image.FromStream(fs, false, true);
+                        t.PictureSize = img.Size;
+                        if (exif && img.PropertyIdList.Contains(0x501B))
+                            small = Image.FromStream(new MemoryStream(img.GetPropertyItem(0x501B).Value));
+                    }
+                    Image src = small ?? img;
+                    double f = Math.Min(1.0, Math.Min((double)cell.Width / src.Width, (double)cell.Height / src.Height));
+                    var bmp = new Bitmap(Math.Max(1, (int)(src.Width * f)), Math.Max(1, (int)(src.Height * f)));
+                    using (Graphics g = Graphics.FromImage(bmp))
+                    {
+                        g.InterpolationMode = InterpolationMode.HighQualityBicubic;
+                        g.DrawImage(src, new Rectangle(Point.Empty, bmp.Size));
+                    }
+                    t.Picture = bmp;
+                }
+                finally
+                {
+                    img?.Dispose();
+                    small?.Dispose();
+                }
+            }
+            catch (Exception ex)
+            {
+                t.Error = ex.Message;
+            }
+        }
+
+        private Font FontOf(THBControl c) { return c.Font != null ? c.Font.ToFont() : (Font)Font.Clone(); }
+
+        private int CaptionHeight()
+        {
+            if (!ThumbStyle.ShowCaption) return 0;
+            int h = 0;
+            if (ThumbStyle.ShowName) using (Font f = FontOf(ThumbStyle.Name)) h += f.Height;
+            if (ThumbStyle.ShowSize) using (Font f = FontOf(ThumbStyle.Size)) h += f.Height;
+            return h;
+        }
+
+        private void LayoutThumbs()
+        {
+            Size cell = new Size(ThumbStyle.Width + 2 * Pad, ThumbStyle.Height + 2 * Pad + CaptionHeight());
+            int cols = Math.Max(1, (grid_.ClientSize.Width - Margin_) / (cell.Width + Margin_));
+            for (int i = 0; i < thumbs_.Count; i++)
+                thumbs_[i].Bounds = new Rectangle(Margin_ + (i % cols) * (cell.Width + Margin_), Margin_ + (i / cols) * (cell.Height + Margin_), cell.Width, cell.Height);
+            int rows = (thumbs_.Count + cols - 1) / cols;
+            grid_.AutoScrollMinSize = new Size(cols * (cell.Width + Margin_) + Margin_, rows * (cell.Height + Margin_) + Margin_);
+        }
+
+        private void UpdateStatus()
+        {
+            if (ShowStatusbar) Invalidate(new Rectangle(0, ClientSize.Height - StatusHeight, ClientSize.Width, StatusHeight));
+        }
+
+        /// <summary>Paints the status bar under the grid.</summary>
+        protected override void OnPaint(PaintEventArgs e)
+        {
+            base.OnPaint(e);
+            var r = new Rectangle(0, ClientSize.Height - StatusHeight, ClientSize.Width, StatusHeight);
+            if (!ShowStatusbar || r.Width <= 0 || r.Y < 0) return;
+            ControlPaint.DrawBorder3D(e.Graphics, r, Border3DStyle.SunkenOuter);
+            TextRenderer.DrawText(e.Graphics, thumbs_.Count + " pictures, " + selected_.Count + " selected", Font, r, ForeColor, TextFormatFlags.VerticalCenter | TextFormatFlags.Left);
+        }
+
+        private THBThumb HitTest(Point p)
+        {
+            p.Offset(-grid_.AutoScrollPosition.X, -grid_.AutoScrollPosition.Y);
+            return thumbs_.FirstOrDefault(t => t.Bounds.Contains(p));
+        }
+
+        private void PaintGrid(Graphics g)
+        {
+            Background.Paint(g, grid_.ClientRectangle, BackColor);
+            g.TranslateTransform(grid_.AutoScrollPosition.X, grid_.AutoScrollPosition.Y);
+            THBThumbStyle st = ThumbStyle;
+            int capH = CaptionHeight();
+            using (Font nameFont = FontOf(st.Name))
+            using (Font sizeFont = FontOf(st.Size))
+            {
+                foreach (THBThumb t in thumbs_)
+                {
+                    Rectangle r = t.Bounds;
+                    st.Panel.Background.Paint(g, r, Color.White);
+                    Rectangle pic = new Rectangle(r.X + Pad, r.Y + Pad, st.Width, st.Height);
+                    Bitmap bmp = t.Picture;
+                    if (bmp != null)
+                        g.DrawImage(bmp, pic.X + (pic.Width - bmp.Width) / 2, pic.Y + (pic.Height - bmp.Height) / 2, bmp.Width, bmp.Height);
+                    else
+                        TextRenderer.DrawText(g, t.Error ?? "...", Font, pic, Color.Gray, TextFormatFlags.WordBreak | TextFormatFlags.HorizontalCenter | TextFormatFlags.VerticalCenter);
+                    if (capH > 0)
+                    {
+                        Rectangle cap = new Rectangle(r.X, pic.Bottom + Pad, r.Width, capH);
+                        if (st.Caption.Background.ColorOn || st.Caption.Background.Gradient)
+                            st.Caption.Background.Paint(g, cap, Color.White);
+                        if (st.ShowName)
+                        {
+                            TextRenderer.DrawText(g, t.Name, nameFont, new Rectangle(cap.X, cap.Y, cap.Width, nameFont.Height), THBImageStandard.FromTHBColor(st.Name.ForeColor), TextFormatFlags.HorizontalCenter | TextFormatFlags.EndEllipsis | TextFormatFlags.NoPrefix);
+                            cap.Y += nameFont.Height;
+                        }
+                        if (st.ShowSize && t.PictureSize != System.Drawing.Size.Empty)
+                            TextRenderer.DrawText(g, t.PictureSize.Width + " x " + t.PictureSize.Height, sizeFont, new Rectangle(cap.X, cap.Y, cap.Width, sizeFont.Height), THBImageStandard.FromTHBColor(st.Size.ForeColor), TextFormatFlags.HorizontalCenter | TextFormatFlags.NoPrefix);
+                    }
+                    if (selected_.Contains(t))
+                        using (var pen = new Pen(THBImageStandard.FromTHBColor(st.SelectedColor), 3)) g.DrawRectangle(pen, r.X + 1, r.Y + 1, r.Width - 3, r.Height - 3);
+                    else
+                        g.DrawRectangle(Pens.Gray, r.X, r.Y, r.Width - 1, r.Height - 1);
+                }
+            }
+        }
+
+        private void OnGridMouseDown(MouseEventArgs e)
+        {
+            grid_.Focus();
+            if (e.Button != MouseButtons.Left) return;
+            THBThumb t = HitTest(e.Location);
+            if (MultiSelect && (grid_.DownKeys & 8) != 0)
+            {
+                if (t == null) return;
+                if (!selected_.Remove(t)) selected_.Add(t);
+            }
+            else
+            {
+                if (t == null ? selected_.Count == 0 : selected_.Count == 1 && selected_[0] == t) return;
+                selected_.Clear();
+                if (t != null) selected_.Add(t);
+            }
+            UpdateStatus();
+            grid_.Invalidate();
+            EventSelectionChanged?.Invoke();
+        }
+
+        private void OnGridDoubleClick(MouseEventArgs e)
+        {
+            if (e.Button != MouseButtons.Left || HitTest(e.Location) == null) return;
+            int keys = 1 | ((ModifierKeys & Keys.Shift) != 0 ? 4 : 0) | ((ModifierKeys & Keys.Control) != 0 ? 8 : 0);
+            EventLButtonDblClk?.Invoke((thbMouseKeys)keys, e.X, e.Y);
+        }
+
+        private void OnGridMouseMove(MouseEventArgs e)
+        {
+            THBThumb t = ThumbStyle.ShowToolTip ? HitTest(e.Location) : null;
+            if (t == tipThumb_) return;
+            tipThumb_ = t;
+            tip_.SetToolTip(grid_, t == null ? null : t.File + (t.PictureSize.IsEmpty ? "" : "\n" + t.PictureSize.Width + " x " + t.PictureSize.Height));
+        }
+
+        /// <summary>The scrolling area the thumbs are painted in.</summary>
+        private sealed class ThumbGrid : Panel
+        {
+            private readonly THBThumbnail owner_;
+
+            internal ThumbGrid(THBThumbnail owner)
+            {
+                owner_ = owner;
+                DoubleBuffered = true;
+                ResizeRedraw = true;
+            }
+
+            /// <summary>The MK_ key flags of the last left button press.</summary>
+            internal int DownKeys;
+
+            protected override void WndProc(ref Message m)
+            {
+                if (m.Msg == 0x201) DownKeys = (int)(long)m.WParam;
+                base.WndProc(ref m);
+            }
+
+            protected override void OnPaint(PaintEventArgs e) { owner_.PaintGrid(e.Graphics); }
+            protected override void OnPaintBackground(PaintEventArgs e) { }
+            protected override void OnScroll(ScrollEventArgs se) { base.OnScroll(se); Invalidate(); }
+            protected override void OnMouseWheel(MouseEventArgs e) { base.OnMouseWheel(e); Invalidate(); }
+            protected override void OnResize(EventArgs e) { owner_.LayoutThumbs(); base.OnResize(e); }
+            protected override void OnMouseDown(MouseEventArgs e) { base.OnMouseDown(e); owner_.OnGridMouseDown(e); }
+            protected override void OnMouseDoubleClick(MouseEventArgs e) { base.OnMouseDoubleClick(e); owner_.OnGridDoubleClick(e); }
+            protected override void OnMouseMove(MouseEventArgs e) { base.OnMouseMove(e); owner_.OnGridMouseMove(e); }
+        }
+    }
+}

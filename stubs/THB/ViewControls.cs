@@ -1,0 +1,404 @@
+// Stand-in for the THB imaging component: the view's styled controls (main panel, scroll bar, progress bar),
+// their backgrounds, the user interface (button strips, progress bar) and the icon lists.
+using System;
+using System.Collections.Generic;
+using System.Drawing;
+using System.Drawing.Drawing2D;
+using System.Drawing.Imaging;
+using System.IO;
+using System.Windows.Forms;
+
+namespace THB
+{
+    /// <summary>The background of a control: a colour, a four-colour gradient and a picture over them.</summary>
+    public class THBBackground : THBObject
+    {
+        private readonly int[] corners_ = new int[4];
+        private readonly Action changed_;
+        private int color_;
+        private bool colorOn_, gradient_, keepAspect_;
+        private THBImageStandard pic_;
+        private thbPosition position_;
+        private thbStretch stretch_;
+
+        /// <summary>changed runs after every change (the owner repaints).</summary>
+        internal THBBackground(Action changed = null) { changed_ = changed ?? (() => { }); }
+
+        public int Color { get { return color_; } set { color_ = value; changed_(); } }
+        public bool ColorOn { get { return colorOn_; } set { colorOn_ = value; changed_(); } }
+        public bool Gradient { get { return gradient_; } set { gradient_ = value; changed_(); } }
+        /// <summary>The picture drawn over the colour or gradient; its DrawMode applies.</summary>
+        public THBImageStandard RefPic { get { return pic_; } set { pic_ = value; changed_(); } }
+        public thbPosition PicPosition { get { return position_; } set { position_ = value; changed_(); } }
+        public thbStretch PicStretch { get { return stretch_; } set { stretch_ = value; changed_(); } }
+        public bool PicKeepAspect { get { return keepAspect_; } set { keepAspect_ = value; changed_(); } }
+
+        /// <summary>Sets the gradient's corner colours (left top, right top, left bottom, right bottom) and turns it on.</summary>
+        public void GradientColorsSet(int leftTop, int rightTop, int leftBottom, int rightBottom)
+        {
+            corners_[0] = leftTop;
+            corners_[1] = rightTop;
+            corners_[2] = leftBottom;
+            corners_[3] = rightBottom;
+            Gradient = true;
+        }
+
+        /// <summary>Paints the background into r: gradient, else colour, else fallback; then the picture.</summary>
+        internal void Paint(Graphics g, Rectangle r, System.Drawing.Color fallback)
+        {
+            if (r.Width <= 0 || r.Height <= 0) return;
+            if (Gradient)
+            {
+                Color[] c = Array.ConvertAll(corners_, THBImageStandard.FromTHBColor);
+                for (int y = 0; y < r.Height; y++)
+                {
+                    float t = r.Height == 1 ? 0 : y / (float)(r.Height - 1);
+                    Color left = Mix(c[0], c[2], t), right = Mix(c[1], c[3], t);
+                    using (var b = new LinearGradientBrush(new Rectangle(r.X - 1, r.Y + y, r.Width + 2, 1), left, right, 0f))
+                        g.FillRectangle(b, r.X, r.Y + y, r.Width, 1);
+                }
+            }
+            else
+            {
+                using (var b = new SolidBrush(ColorOn ? THBImageStandard.FromTHBColor(Color) : fallback)) g.FillRectangle(b, r);
+            }
+            THBImageStandard pic = RefPic;
+            if (pic == null || pic.Bitmap == null) return;
+            GraphicsState state = g.Save();
+            g.SetClip(r, CombineMode.Intersect);
+            pic.Render(g, THBImageStandard.Place(r, pic.Bitmap.Size, PicKeepAspect, PicPosition, PicStretch), new RectangleF(0, 0, pic.Bitmap.Width, pic.Bitmap.Height));
+            g.Restore(state);
+        }
+
+        private static Color Mix(Color a, Color b, float t)
+        {
+            return System.Drawing.Color.FromArgb((int)(a.R + (b.R - a.R) * t), (int)(a.G + (b.G - a.G) * t), (int)(a.B + (b.B - a.B) * t));
+        }
+    }
+
+    /// <summary>A styled part of a control: background, width, visibility, text colour and font.</summary>
+    public class THBControl : THBObject
+    {
+        private readonly Action changed_;
+        private int width_;
+        private bool visible_;
+
+        internal THBControl(Action changed, bool visible = true)
+        {
+            visible_ = visible;
+            changed_ = changed ?? (() => { });
+            Background = new THBBackground(changed_);
+        }
+
+        public THBControl InterfaceITHBControl { get { return this; } }
+        public THBBackground Background { get; private set; }
+        public int Width { get { return width_; } set { width_ = value; changed_(); } }
+        public bool Visible { get { return visible_; } set { visible_ = value; changed_(); } }
+        public int ForeColor { get; set; }
+        public THBFont Font { get; set; }
+    }
+
+    /// <summary>The view's progress bar: shown at the bottom while its control is visible.</summary>
+    public class THBProgressBar : THBObject
+    {
+        private readonly THBView view_;
+        private int position_;
+        internal THBProgressBar(THBView view, THBControl control) { view_ = view; InterfaceITHBControl = control; Max = 100; }
+
+        public THBControl InterfaceITHBControl { get; private set; }
+        public int Min { get; set; }
+        public int Max { get; set; }
+
+        /// <summary>Setting it repaints the bar at once, so that it moves while a long operation runs.</summary>
+        public int Position
+        {
+            get { return position_; }
+            set
+            {
+                position_ = value;
+                view_.Invalidate(view_.UserInterface.ProgressRect);
+                view_.Update();
+            }
+        }
+    }
+
+    /// <summary>The looks of the view's parts.</summary>
+    public class THBViewStyle : THBObject
+    {
+        internal THBViewStyle(THBView view)
+        {
+            MainPanel = new THBControl(view.Invalidate);
+            ScrollBar = new THBControl(view.Changed);
+            ProgressBar = new THBControl(view.Changed, false);
+            MainPanel.Background.ColorOn = true;
+            MainPanel.Background.Color = 0xFFFFFF;
+            ButtonWidth = ButtonHeight = 22;
+        }
+
+        public THBControl MainPanel { get; private set; }
+        public THBControl ScrollBar { get; private set; }
+        public THBControl ProgressBar { get; private set; }
+        public int ButtonWidth { get; set; }
+        public int ButtonHeight { get; set; }
+    }
+
+    /// <summary>The view's buttons (in strips at the bottom, right or top), scroll bars and progress bar.</summary>
+    public class THBViewUserInterface : THBObject
+    {
+        private const int ProgressBarHeight = 18;
+        private readonly THBView view_;
+        private readonly List<KeyValuePair<thbViewButton, thbControlAlign>> buttons_ = new List<KeyValuePair<thbViewButton, thbControlAlign>>();
+        private readonly List<Button> controls_ = new List<Button>();
+        private readonly ToolTip tip_ = new ToolTip();
+        private bool enabled_ = true, overlap_, scrollBars_ = true, previewButton_, progress_, dirty_;
+
+        internal THBViewUserInterface(THBView view)
+        {
+            view_ = view;
+            ProgressBarControl = new THBProgressBar(view, view.Style.ProgressBar);
+            foreach (thbViewButton b in new[] { thbViewButton.THBBTN_ZOOMIN, thbViewButton.THBBTN_ZOOMOUT, thbViewButton.THBBTN_ZOOMFIT, thbViewButton.THBBTN_ZOOMACTUAL })
+                buttons_.Add(new KeyValuePair<thbViewButton, thbControlAlign>(b, thbControlAlign.thbAlignBottom));
+            dirty_ = true;
+        }
+
+        /// <summary>Shows the button strips.</summary>
+        public bool Enabled { get { return enabled_; } set { enabled_ = value; view_.Changed(); } }
+        /// <summary>The strips lie over the main panel instead of taking room from it.</summary>
+        public bool OverlapImage { get { return overlap_; } set { overlap_ = value; view_.Changed(); } }
+        public bool ScrollBars { get { return scrollBars_; } set { scrollBars_ = value; view_.Changed(); } }
+        /// <summary>A button in the corner between the scroll bars shows and hides the preview window.</summary>
+        public bool PreviewScrollButton { get { return previewButton_; } set { previewButton_ = value; view_.Changed(); } }
+        /// <summary>Lets the progress bar show while ProgressBarControl is visible.</summary>
+        public bool ProgressBar { get { return progress_; } set { progress_ = value; view_.Changed(); } }
+        public THBProgressBar ProgressBarControl { get; private set; }
+        /// <summary>Art of the view's frame: its first image is the face of the buttons.</summary>
+        public THBImageList SkinImageList { get; set; }
+
+        public void Clear()
+        {
+            buttons_.Clear();
+            Recreate();
+        }
+
+        /// <summary>Adds a button at the given side: bottom, right, top, or right from the top.</summary>
+        public void AddButton(thbViewButton button, thbControlAlign align)
+        {
+            buttons_.Add(new KeyValuePair<thbViewButton, thbControlAlign>(button, align));
+            Recreate();
+        }
+
+        /// <summary>Builds the buttons again from the list, the icons and the style.</summary>
+        public void Recreate()
+        {
+            dirty_ = true;
+            view_.Changed();
+        }
+
+        public void RecreateIfRequired()
+        {
+            if (dirty_) view_.Changed();
+        }
+
+        /// <summary>Room the strip of one side takes (a right-top strip shares the right side).</summary>
+        internal int Strip(thbControlAlign side)
+        {
+            int size = 0;
+            for (int i = 0; i < controls_.Count; i++)
+            {
+                thbControlAlign a = Side(buttons_[i].Value);
+                if (a == side) size = Math.Max(size, side == thbControlAlign.thbAlignRight ? controls_[i].Width + 4 : controls_[i].Height + 4);
+            }
+            return size;
+        }
+
+        private static thbControlAlign Side(thbControlAlign a) { return a == thbControlAlign.thbRightTop ? thbControlAlign.thbAlignRight : a; }
+
+        internal int ProgressHeight { get { return progress_ && ProgressBarControl.InterfaceITHBControl.Visible ? ProgressBarHeight : 0; } }
+
+        internal Rectangle ProgressRect
+        {
+            get
+            {
+                Rectangle c = view_.ClientRectangle;
+                int w = ProgressBarControl.InterfaceITHBControl.Width;
+                return new Rectangle(0, c.Bottom - ProgressHeight, w > 0 ? Math.Min(w, c.Width) : c.Width, ProgressHeight);
+            }
+        }
+
+        /// <summary>Makes the button controls when the list changed and puts them on their sides.</summary>
+        internal void Arrange()
+        {
+            if (dirty_)
+            {
+                foreach (Button b in controls_) { view_.Controls.Remove(b); b.Dispose(); }
+                controls_.Clear();
+                foreach (var pair in buttons_) controls_.Add(Make(pair.Key));
+                dirty_ = false;
+            }
+            Rectangle c = view_.ClientRectangle;
+            c.Height -= ProgressHeight;
+            int right = Strip(thbControlAlign.thbAlignRight), top = Strip(thbControlAlign.THBALIGN_TOP_CLIENT), bottom = Strip(thbControlAlign.thbAlignBottom);
+            int xb = 2, xt = 2, y = top + 2;
+            for (int i = 0; i < controls_.Count; i++)
+            {
+                Button b = controls_[i];
+                b.Visible = enabled_;
+                switch (Side(buttons_[i].Value))
+                {
+                    case thbControlAlign.thbAlignRight: b.Location = new Point(c.Right - right + 2, y); y += b.Height + 2; break;
+                    case thbControlAlign.THBALIGN_TOP_CLIENT: b.Location = new Point(xt, 2); xt += b.Width + 2; break;
+                    default: b.Location = new Point(xb, c.Bottom - bottom + 2); xb += b.Width + 2; break;
+                }
+            }
+        }
+
+        private Button Make(thbViewButton button)
+        {
+            var b = new Button { Tag = button, TabStop = false, Margin = Padding.Empty, Padding = Padding.Empty };
+            int w = view_.Style.ButtonWidth, h = view_.Style.ButtonHeight;
+            Bitmap icon = view_.ImageList == null ? null : view_.ImageList.Cell((int)button);
+            if (icon != null)
+            {
+                b.Image = icon;
+                b.Size = new Size(w + 6, h + 6);
+            }
+            else
+            {
+                b.Text = Caption(button);
+                Size t = TextRenderer.MeasureText(b.Text, b.Font);
+                b.Size = new Size(Math.Max(w + 6, t.Width + 12), Math.Max(h + 6, t.Height + 8));
+                Bitmap face = SkinImageList == null ? null : SkinImageList.Cell(0);
+                if (face != null) { b.BackgroundImage = face; b.BackgroundImageLayout = ImageLayout.Stretch; }
+            }
+            tip_.SetToolTip(b, Caption(button));
+            b.Click += (s, e) => view_.ButtonPressed(button);
+            view_.Controls.Add(b);
+            b.BringToFront();
+            return b;
+        }
+
+        internal static string Caption(thbViewButton button)
+        {
+            switch (button)
+            {
+                case thbViewButton.THBBTN_ZOOMIN: return "Zoom in";
+                case thbViewButton.THBBTN_ZOOMOUT: return "Zoom out";
+                case thbViewButton.THBBTN_ZOOMFIT: return "Fit";
+                case thbViewButton.THBBTN_ZOOMACTUAL: return "100%";
+                case thbViewButton.THBBTN_FULLSCREEN: return "Full screen";
+                case thbViewButton.thbViewButtonExtentsAll: return "Extents";
+                case thbViewButton.THBBTN_DRAWPOINT: return "Point";
+                case thbViewButton.THBBTN_DRAWRECT: return "Rectangle";
+                case thbViewButton.THBBTN_DRAWELLIPSE: return "Ellipse";
+                case thbViewButton.THBBTN_DRAWLINE: return "Line";
+                case thbViewButton.THBBTN_DRAWPOLY: return "Region";
+                case thbViewButton.THBBTN_DRAWPOLYLINE: return "Polyline";
+                case thbViewButton.THBBTN_DRAWFREEHAND: return "Freehand";
+                case thbViewButton.THB_BTN_EDIT_DELETE: return "Delete";
+                case thbViewButton.THB_BTN_EDIT_COPY: return "Copy";
+                case thbViewButton.THB_BTN_EDIT_VERTEX: return "Vertex";
+                case thbViewButton.THB_BTN_EDIT_INSERT_PICTURE: return "Picture";
+                case thbViewButton.THB_BTN_DISTANCE_TOOL: return "Distance";
+                case thbViewButton.thbCapture: return "Capture";
+                case thbViewButton.thbSaveAs: return "Save as";
+                case thbViewButton.thbViewButtonProjects: return "Projects";
+                case thbViewButton.thbViewButtonNavigation: return "Pan";
+                default: return "Info";
+            }
+        }
+
+        /// <summary>Paints the progress bar: the control's background, the done part and the percentage.</summary>
+        internal void PaintProgress(Graphics g)
+        {
+            Rectangle r = ProgressRect;
+            if (r.Height == 0) return;
+            THBProgressBar p = ProgressBarControl;
+            p.InterfaceITHBControl.Background.Paint(g, r, SystemColors.Control);
+            double part = p.Max > p.Min ? Math.Max(0, Math.Min(1, (p.Position - p.Min) / (double)(p.Max - p.Min))) : 0;
+            using (var b = new SolidBrush(System.Drawing.Color.FromArgb(160, SystemColors.Highlight)))
+                g.FillRectangle(b, r.X + 1, r.Y + 1, (int)((r.Width - 2) * part), r.Height - 2);
+            g.DrawRectangle(Pens.Gray, r.X, r.Y, r.Width - 1, r.Height - 1);
+            TextRenderer.DrawText(g, (int)Math.Round(part * 100) + "%", view_.Font, r, System.Drawing.Color.Black);
+        }
+    }
+
+    /// <summary>A strip of icons: equal cells of Width x Height, or side by side in the sizes a custom size map gives.</summary>
+    public class THBImageList : THBObject
+    {
+        private Bitmap strip_;
+        private List<Size> sizes_;
+
+        public int Width { get; set; }
+        public int Height { get; set; }
+        /// <summary>Leaves TransparentColor out of the icons.</summary>
+        public bool TransparentImages { get; set; }
+        public int TransparentColor { get; set; }
+
+        /// <summary>Reads the strip from a picture file (its format is read from the file).</summary>
+        public void LoadFromFile(string path, thbImgFormat format)
+        {
+            using (var fs = new FileStream(Paths.Fix(path), FileMode.Open, FileAccess.Read))
+            using (Image img = Image.FromStream(fs))
+                strip_ = new Bitmap(img);
+        }
+
+        public void LoadFromImage(THBImageStandard image)
+        {
+            if (image == null || image.Bitmap == null) throw new InvalidOperationException("THBImageList.LoadFromImage: the picture is empty.");
+            strip_ = new Bitmap(image.Bitmap);
+        }
+
+        /// <summary>A size map is plain text: one line "width height" per icon, in the strip's order; '#' starts a comment.</summary>
+        public void LoadCustomSizeMapFromFile(string path)
+        {
+            LoadCustomSizeMapFromMem(File.ReadAllBytes(Paths.Fix(path)));
+        }
+
+        public void LoadCustomSizeMapFromMem(byte[] data)
+        {
+            if (data == null) throw new ArgumentNullException("data");
+            var sizes = new List<Size>();
+            foreach (string raw in System.Text.Encoding.UTF8.GetString(data).Split('\n'))
+            {
+                string line = raw.Split('#')[0].Trim();
+                if (line.Length == 0) continue;
+                string[] f = line.Split(new[] { ' ', '\t', ',', ';' }, StringSplitOptions.RemoveEmptyEntries);
+                int w, h;
+                if (f.Length != 2 || !int.TryParse(f[0], out w) || !int.TryParse(f[1], out h) || w <= 0 || h <= 0)
+                    throw new FormatException("Size map line " + (sizes.Count + 1) + " is not \"width height\": " + raw.Trim());
+                sizes.Add(new Size(w, h));
+            }
+            sizes_ = sizes;
+        }
+
+        /// <summary>The icon at index, or null where the strip holds none.</summary>
+        internal Bitmap Cell(int index)
+        {
+            if (strip_ == null || index < 0) return null;
+            Rectangle r;
+            if (sizes_ != null)
+            {
+                if (index >= sizes_.Count) return null;
+                int x = 0;
+                for (int i = 0; i < index; i++) x += sizes_[i].Width;
+                r = new Rectangle(new Point(x, 0), sizes_[index]);
+            }
+            else
+            {
+                if (Width <= 0 || Height <= 0) return null;
+                int perRow = strip_.Width / Width;
+                if (perRow == 0) return null;
+                r = new Rectangle(index % perRow * Width, index / perRow * Height, Width, Height);
+            }
+            if (r.Right > strip_.Width || r.Bottom > strip_.Height) return null;
+            Bitmap icon = strip_.Clone(r, PixelFormat.Format32bppArgb);
+            if (TransparentImages) icon.MakeTransparent(THBImageStandard.FromTHBColor(TransparentColor));
+            return icon;
+        }
+    }
+
+    public partial class THBImageStandardFactory
+    {
+        public THBImageList CreateTHBImageList(int width, int height) { return new THBImageList { Width = width, Height = height }; }
+    }
+}

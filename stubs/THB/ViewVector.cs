@@ -1,0 +1,286 @@
+// Stand-in for the THB imaging component: the view's part for vectors — selecting and hovering regions,
+// the drawing tools and the styles they show in.
+using System;
+using System.Collections.Generic;
+using System.Drawing;
+using System.Linq;
+using System.Windows.Forms;
+
+namespace THB
+{
+    public class THBViewMultiSelection : THBObject
+    {
+        /// <summary>When enabled, a click with Ctrl adds a region to the selection or takes it out.</summary>
+        public bool Enabled { get; set; }
+    }
+
+    public class THBViewSelected : THBObject
+    {
+        internal readonly List<THBRegion> Regions = new List<THBRegion>();
+        /// <summary>How far from a shape (in screen pixels) a click still hits it.</summary>
+        public int HitToleranceInScreenPixels { get; set; } = 3;
+        public THBViewMultiSelection MultiSelection { get; } = new THBViewMultiSelection();
+    }
+
+    public class THBViewStyles : THBObject
+    {
+        /// <summary>Selected regions are drawn over in this style.</summary>
+        public THBGeometryStyle SelectionStyle { get; set; }
+        /// <summary>The region under the mouse, where the region has no highlight style of its own.</summary>
+        public THBGeometryStyle HighlightStyle { get; set; }
+        /// <summary>The shape a drawing tool is making.</summary>
+        public THBGeometryStyle CommandsStyle { get; set; }
+        /// <summary>The point a drawing tool snaps to.</summary>
+        public THBGeometryStyle SnapStyle { get; set; }
+    }
+
+    public partial class THBView
+    {
+        public delegate void RegionClickHandler(THBRegion region);
+        public delegate void NewGeometryHandler(THBGeometry geometry);
+
+        /// <summary>A region was clicked.</summary>
+        public event RegionClickHandler EventRegionClick;
+        /// <summary>A drawing tool made a geometry (world coordinates); the handler styles and keeps it.</summary>
+        public event NewGeometryHandler EventNewGeometry;
+
+        public THBViewSelected Selected { get; } = new THBViewSelected();
+        public THBViewStyles Styles { get; } = new THBViewStyles();
+
+        private thbViewButton? tool_;
+        private readonly List<double[]> drawing_ = new List<double[]>();
+        private double[] cursor_, snap_;
+        private Point? clickStart_;
+        private THBRegion hover_;
+        private ToolTip tip_;
+        private int nextGeometryId_ = 1;
+
+        private enum ToolKind { Point, Line, Polygon, Rectangle, Ellipse, Freehand }
+
+        private static ToolKind? KindOf(thbViewButton b)
+        {
+            if (b == thbViewButton.THB_BTN_EDIT_POINT || b == thbViewButton.THBBTN_DRAWPOINT) return ToolKind.Point;
+            if (b == thbViewButton.THB_BTN_EDIT_LINE || b == thbViewButton.THBBTN_DRAWLINE || b == thbViewButton.THBBTN_DRAWPOLYLINE) return ToolKind.Line;
+            if (b == thbViewButton.THB_BTN_EDIT_REGION || b == thbViewButton.THBBTN_DRAWPOLY) return ToolKind.Polygon;
+            if (b == thbViewButton.THBBTN_DRAWRECT) return ToolKind.Rectangle;
+            if (b == thbViewButton.THBBTN_DRAWELLIPSE) return ToolKind.Ellipse;
+            if (b == thbViewButton.THBBTN_DRAWFREEHAND) return ToolKind.Freehand;
+            return null;
+        }
+
+        private ToolKind? Tool { get { return tool_.HasValue ? KindOf(tool_.Value) : null; } }
+        private bool Dragging { get { return (Tool == ToolKind.Rectangle || Tool == ToolKind.Ellipse || Tool == ToolKind.Freehand) && drawing_.Count > 0; } }
+
+        /// <summary>A drawing tool's button starts the tool; pressed again, it stops it.</summary>
+        partial void VectorButton(thbViewButton button, ref bool handled)
+        {
+            if (KindOf(button) == null) return;
+            tool_ = tool_ == button ? (thbViewButton?)null : button;
+            drawing_.Clear();
+            snap_ = null;
+            handled = true;
+            Invalidate();
+        }
+
+        private double[] WorldAt(MouseEventArgs e)
+        {
+            double x, y;
+            Transform.ToWorld(e.X, e.Y, out x, out y);
+            return new[] { x, y };
+        }
+
+        partial void VectorMouseDown(MouseEventArgs e, ref bool handled)
+        {
+            if (Tool == null)
+            {
+                if (e.Button == MouseButtons.Left) clickStart_ = e.Location;
+                return;
+            }
+            handled = true;
+            double[] w = snap_ ?? WorldAt(e);
+            if (e.Button == MouseButtons.Right || e.Clicks >= 2) { Finish(); return; }
+            if (e.Button != MouseButtons.Left) return;
+            switch (Tool.Value)
+            {
+                case ToolKind.Point: drawing_.Add(w); Finish(); break;
+                case ToolKind.Line: case ToolKind.Polygon: drawing_.Add(w); break;
+                default: drawing_.Clear(); drawing_.Add(w); break;
+            }
+            Invalidate();
+        }
+
+        partial void VectorMouseMove(MouseEventArgs e, ref bool handled)
+        {
+            cursor_ = WorldAt(e);
+            if (Tool != null)
+            {
+                handled = true;
+                snap_ = SnapPoint(e.Location);
+                if (Tool == ToolKind.Freehand && Dragging) drawing_.Add(cursor_);
+                Invalidate();
+                return;
+            }
+            THBRegion hit = HitRegion(e.Location);
+            if (hit == hover_) return;
+            hover_ = hit;
+            if (tip_ == null) tip_ = new ToolTip();
+            tip_.SetToolTip(this, hit != null ? hit.ToolTip : "");
+            Invalidate();
+        }
+
+        partial void VectorMouseUp(MouseEventArgs e, ref bool handled)
+        {
+            if (Tool != null)
+            {
+                handled = true;
+                if (Dragging && e.Button == MouseButtons.Left)
+                {
+                    drawing_.Add(snap_ ?? WorldAt(e));
+                    Finish();
+                }
+                return;
+            }
+            Point? start = clickStart_;
+            clickStart_ = null;
+            if (start == null || e.Button != MouseButtons.Left || Math.Abs(start.Value.X - e.X) > 3 || Math.Abs(start.Value.Y - e.Y) > 3) return;
+            THBRegion hit = HitRegion(e.Location);
+            bool add = Selected.MultiSelection.Enabled && (ModifierKeys & Keys.Control) != 0;
+            if (!add) Selected.Regions.Clear();
+            if (hit != null && !Selected.Regions.Remove(hit)) Selected.Regions.Add(hit);
+            Invalidate();
+            if (hit != null && EventRegionClick != null) EventRegionClick(hit);
+        }
+
+        partial void VectorDoubleClick(MouseEventArgs e, ref bool handled)
+        {
+            if (Tool == null) return;
+            handled = true;
+            Finish();
+        }
+
+        /// <summary>Ends the shape in progress: a whole shape goes to EventNewGeometry, a partial one is dropped.</summary>
+        private void Finish()
+        {
+            ToolKind kind = Tool.Value;
+            var pts = new List<double[]>(drawing_);
+            drawing_.Clear();
+            Invalidate();
+            THBGeometry geo = Shape(kind, pts);
+            if (geo == null) return;
+            geo.Id = nextGeometryId_++;
+            if (EventNewGeometry != null) EventNewGeometry(geo);
+            Invalidate();
+        }
+
+        /// <summary>The geometry a tool makes from its points, or null while too few.</summary>
+        private static THBGeometry Shape(ToolKind kind, List<double[]> pts)
+        {
+            int need = kind == ToolKind.Point ? 1 : kind == ToolKind.Polygon ? 3 : 2;
+            for (int i = pts.Count - 1; i > 0; i--) if (pts[i][0] == pts[i - 1][0] && pts[i][1] == pts[i - 1][1]) pts.RemoveAt(i);
+            if (pts.Count < need) return null;
+            if (kind == ToolKind.Rectangle || kind == ToolKind.Ellipse)
+            {
+                double[] a = pts[0], b = pts[pts.Count - 1];
+                double cx = (a[0] + b[0]) / 2, cy = (a[1] + b[1]) / 2, rx = Math.Abs(b[0] - a[0]) / 2, ry = Math.Abs(b[1] - a[1]) / 2;
+                pts = kind == ToolKind.Rectangle
+                    ? new List<double[]> { new[] { a[0], a[1] }, new[] { b[0], a[1] }, new[] { b[0], b[1] }, new[] { a[0], b[1] } }
+                    : Enumerable.Range(0, 72).Select(i => new[] { cx + rx * Math.Cos(i * Math.PI / 36), cy + ry * Math.Sin(i * Math.PI / 36) }).ToList();
+            }
+            var type = kind == ToolKind.Point ? thbGeometryType.THB_GEOMETRY_POINT
+                : kind == ToolKind.Polygon || kind == ToolKind.Rectangle || kind == ToolKind.Ellipse ? thbGeometryType.THB_GEOMETRY_POLYGON
+                : thbGeometryType.THB_GEOMETRY_LINE;
+            var geo = new THBGeometry(type);
+            var coords = new THBCoords3D();
+            foreach (var p in pts) coords.Add(p[0], p[1]);
+            geo.Parts.Add(coords);
+            return geo;
+        }
+
+        /// <summary>The vector layers the mouse can reach, topmost first.</summary>
+        private IEnumerable<THBVector> LocateableVectors()
+        {
+            double factor = Transform.Scale * 100;
+            for (int i = Layers.Size - 1; i >= 0; i--)
+            {
+                THBViewLayer layer = Layers.GetByIndex(i);
+                var content = layer.Content as VectorLayerContent;
+                if (content != null && layer.Visible && layer.Locateable && factor >= layer.MinZoomFactor && factor <= layer.MaxZoomFactor)
+                    yield return content.Vector;
+            }
+        }
+
+        /// <summary>True while the region's layer is shown and can be reached.</summary>
+        private bool Shown(THBRegion region)
+        {
+            return LocateableVectors().Any(v => v.Layers.Items.Any(l => l.Visible && l.Locateable && l.Geometries.Contains(region)));
+        }
+
+        /// <summary>The topmost region at a screen point, within the hit tolerance.</summary>
+        private THBRegion HitRegion(Point p)
+        {
+            float tolerance = Selected.HitToleranceInScreenPixels;
+            foreach (THBVector vec in LocateableVectors())
+                foreach (THBLayer layer in Enumerable.Reverse(vec.Layers.Items))
+                {
+                    if (!layer.Visible || !layer.Locateable) continue;
+                    for (int i = layer.Geometries.Count - 1; i >= 0; i--)
+                    {
+                        var region = layer.Geometries[i] as THBRegion;
+                        if (region != null && VectorPaint.Hit(region.Geometry, vec.StyleOf(region.Geometry), Transform, p, tolerance)) return region;
+                    }
+                }
+            return null;
+        }
+
+        /// <summary>The nearest corner of a shape within the hit tolerance, for the drawing tools to snap to.</summary>
+        private double[] SnapPoint(Point p)
+        {
+            double best = Selected.HitToleranceInScreenPixels;
+            double[] found = null;
+            foreach (THBVector vec in LocateableVectors())
+                foreach (THBLayer layer in vec.Layers.Items.Where(l => l.Visible && l.Locateable))
+                    foreach (THBGeometry g in layer.Geometries)
+                        foreach (var part in (g is THBRegion ? ((THBRegion)g).Geometry : g).Parts)
+                            foreach (var c in part.Points)
+                            {
+                                PointF q = Transform.ToScreen(c[0], c[1]);
+                                double d = Math.Sqrt((q.X - p.X) * (q.X - p.X) + (q.Y - p.Y) * (q.Y - p.Y));
+                                if (d <= best) { best = d; found = new[] { c[0], c[1] }; }
+                            }
+            return found;
+        }
+
+        /// <summary>Selection, highlight, the shape being drawn and the snap point, over the layers.</summary>
+        partial void VectorPaintOverlay(Graphics g)
+        {
+            ViewTransform t = Transform;
+            if (Styles.SelectionStyle != null)
+                foreach (THBRegion r in Selected.Regions.Where(Shown)) VectorPaint.Draw(g, t, r.Geometry, Styles.SelectionStyle);
+            THBGeometryStyle high = hover_ != null && Shown(hover_) ? hover_.StyleHighlight ?? Styles.HighlightStyle : null;
+            if (high != null) VectorPaint.Draw(g, t, hover_.Geometry, high);
+            if (Tool != null && drawing_.Count > 0)
+            {
+                var pts = new List<double[]>(drawing_);
+                if (cursor_ != null && Tool != ToolKind.Freehand) pts.Add(snap_ ?? cursor_);
+                ToolKind kind = Tool == ToolKind.Polygon && pts.Count >= 3 ? ToolKind.Polygon : Tool == ToolKind.Polygon ? ToolKind.Line : Tool.Value;
+                THBGeometry shape = Shape(kind, pts);
+                if (shape != null) VectorPaint.Draw(g, t, shape, Styles.CommandsStyle ?? VectorPaint.Plain);
+            }
+            if (Tool != null && snap_ != null)
+            {
+                float r = Math.Max(4, Selected.HitToleranceInScreenPixels / 2f);
+                PointF c = t.ToScreen(snap_[0], snap_[1]);
+                var mark = new THBGeometry(thbGeometryType.THB_GEOMETRY_POLYGON);
+                var ring = new THBCoords3D();
+                for (int i = 0; i < 24; i++)
+                {
+                    double x, y;
+                    t.ToWorld(c.X + r * Math.Cos(i * Math.PI / 12), c.Y + r * Math.Sin(i * Math.PI / 12), out x, out y);
+                    ring.Add(x, y);
+                }
+                mark.Parts.Add(ring);
+                VectorPaint.Draw(g, t, mark, Styles.SnapStyle ?? VectorPaint.Plain);
+            }
+        }
+    }
+}

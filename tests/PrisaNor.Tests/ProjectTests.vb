@@ -1,0 +1,116 @@
+Imports System.Collections.Generic
+Imports System.Diagnostics
+Imports System.IO
+Imports System.Net
+Imports THB
+
+Public Class ProjectTests
+
+    <Fact>
+    Public Sub LauncherEntryOpensViewerWithProjectLayers()
+        Ui.Run(Sub()
+                   Dim entry As String
+                   Using main As New PrisaNor.FormMain()
+                       entry = CStr(main.lbProjectFiles.Items(0))
+                   End Using
+                   Dim f As FormShow = Nothing
+                   Dim messages = Ui.CaptureMessages(Sub() f = New FormShow(Utils.GetPictureDir + entry, Utils.GetApplicationDir + "Log.txt"))
+                   Assert.Empty(messages)
+                   f.Show()
+                   Ui.Pump()
+                   Dim layers = f.ThbView1.Layers
+                   Assert.Equal(2, layers.Size)
+                   Assert.Equal("Vancouver", layers.GetByIndex(0).Name)
+                   Assert.Equal(-123.3, layers.GetByIndex(0).WorldCoordinates.Left, 6)
+                   Assert.Equal("Roads", layers.GetByIndex(1).Name)
+                   Assert.True(TypeOf layers.GetByIndex(1).InterfaceITHBObject Is THBVector)
+                   f.Close()
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub MissingPictureShowsTheLoadError()
+        Ui.Run(Sub()
+                   Dim dir = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
+                   Dim file = Path.Combine(dir, "gone.thbvp")
+                   IO.File.WriteAllText(file, "provider;GDI" & vbLf & "picture;Gone;missing.png;0;10;10;0" & vbLf)
+                   Dim f As FormShow = Nothing
+                   Dim messages = Ui.CaptureMessages(Sub() f = New FormShow(file, ""))
+                   Assert.Single(messages)
+                   Assert.Contains("line 2", messages(0))
+                   Assert.Contains("missing.png", messages(0))
+                   Assert.Equal(0, f.ThbView1.Layers.Size)
+                   f.Close()
+                   Directory.Delete(dir, True)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub GeoTilesLoadsProjectSkinAndWatermarkFromTileServer()
+        Dim server = StartTileServer()
+        Dim proxy = WebRequest.DefaultWebProxy
+        Try
+            WebRequest.DefaultWebProxy = New WebProxy("127.0.0.1", server.Item2)
+            Ui.Run(Sub()
+                       Dim f As FormGeoTiles = Nothing
+                       Dim messages = Ui.CaptureMessages(Sub() f = New FormGeoTiles(New ViewSettings(False, True)))
+                       Assert.Empty(messages)
+                       f.Show()
+                       Ui.Pump()
+                       Dim view = f.ThbView1
+                       Assert.Equal(1, view.Layers.Size)
+                       Assert.Equal("World Relief", view.Layers.GetByIndex(0).Name)
+                       Assert.Equal(-180.0, view.Layers.GetByIndex(0).WorldCoordinates.Left)
+                       Assert.NotNull(view.UserInterface.SkinImageList)
+                       Assert.Equal(120, view.Style.MainPanel.Background.RefPic.Width)
+                       f.Close()
+                   End Sub)
+        Finally
+            WebRequest.DefaultWebProxy = proxy
+            server.Item1.Kill()
+            server.Item1.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub GeoTilesWithoutServerShowsDownloadErrorAndOpens()
+        Dim proxy = WebRequest.DefaultWebProxy
+        Try
+            WebRequest.DefaultWebProxy = New WebProxy("127.0.0.1", FreePort())
+            Ui.Run(Sub()
+                       Dim f As FormGeoTiles = Nothing
+                       Dim messages = Ui.CaptureMessages(Sub() f = New FormGeoTiles(New ViewSettings(False, True)))
+                       Assert.Single(messages)
+                       Assert.Contains("http://webdemo.tileviewer.example/img/kopframeskin.png", messages(0))
+                       f.Show()
+                       Ui.Pump()
+                       Assert.True(f.Visible)
+                       Assert.Equal(0, f.ThbView1.Layers.Size)
+                       f.Close()
+                   End Sub)
+        Finally
+            WebRequest.DefaultWebProxy = proxy
+        End Try
+    End Sub
+
+    ''' <summary>Starts stubs/tileserver on a free port; returns the process and its port.</summary>
+    Private Shared Function StartTileServer() As Tuple(Of Process, Integer)
+        Dim dir = AppDomain.CurrentDomain.BaseDirectory
+        Do Until Directory.Exists(Path.Combine(dir, "stubs", "tileserver"))
+            dir = Path.GetDirectoryName(dir.TrimEnd(Path.DirectorySeparatorChar))
+        Loop
+        Dim info As New ProcessStartInfo("python3", "tileserver.py 0") With {
+            .WorkingDirectory = Path.Combine(dir, "stubs", "tileserver"), .UseShellExecute = False, .RedirectStandardOutput = True}
+        Dim p = Process.Start(info)
+        Return Tuple.Create(p, Integer.Parse(p.StandardOutput.ReadLine()))
+    End Function
+
+    Private Shared Function FreePort() As Integer
+        Dim l As New Sockets.TcpListener(IPAddress.Loopback, 0)
+        l.Start()
+        Dim port = CType(l.LocalEndpoint, IPEndPoint).Port
+        l.Stop()
+        Return port
+    End Function
+
+End Class

@@ -1,0 +1,149 @@
+Imports System.Linq
+Imports PrisaNor
+Imports THB
+
+''' <summary>The vector dialogs: Geometry Viewing, Geometry Drawing and North America.</summary>
+Public Class VectorTests
+
+    Private Const Hidden As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+
+    ''' <summary>The view as it paints now.</summary>
+    Private Shared Function Shot(ByVal v As THBView) As Bitmap
+        Dim b As New Bitmap(v.Width, v.Height)
+        Using g = Graphics.FromImage(b)
+            GetType(Control).GetMethod("OnPaint", Hidden).Invoke(v, {New PaintEventArgs(g, v.ClientRectangle)})
+        End Using
+        Return b
+    End Function
+
+    ''' <summary>Where a world point lies in the view's client area.</summary>
+    Private Shared Function At(ByVal v As THBView, ByVal x As Double, ByVal y As Double) As Point
+        Dim t As ViewTransform = v.GetType().GetProperty("Transform", Hidden).GetValue(v)
+        Dim m As Rectangle = v.GetType().GetProperty("MainRect", Hidden).GetValue(v)
+        Dim p = t.ToScreen(x, y)
+        Return New Point(CInt(p.X) + m.X, CInt(p.Y) + m.Y)
+    End Function
+
+    Private Shared Sub Mouse(ByVal v As THBView, ByVal name As String, ByVal p As Point, Optional ByVal clicks As Integer = 1)
+        GetType(Control).GetMethod(name, Hidden).Invoke(v, {New MouseEventArgs(MouseButtons.Left, clicks, p.X, p.Y, 0)})
+    End Sub
+
+    Private Shared Sub Click(ByVal v As THBView, ByVal p As Point, Optional ByVal clicks As Integer = 1)
+        Mouse(v, "OnMouseDown", p, clicks)
+        Mouse(v, "OnMouseUp", p, clicks)
+        Ui.Pump(20)
+    End Sub
+
+    Private Shared Sub Press(ByVal v As THBView, ByVal button As thbViewButton)
+        v.Controls.OfType(Of Button)().First(Function(b) button.Equals(b.Tag)).PerformClick()
+    End Sub
+
+    Private Shared Function Items(ByVal list As CheckedListBox) As String()
+        Return list.Items.Cast(Of Object)().Select(Function(i) i.ToString()).ToArray()
+    End Function
+
+    Private Shared Function IsWhite(ByVal c As Color) As Boolean
+        Return c.R > 245 AndAlso c.G > 245 AndAlso c.B > 245
+    End Function
+
+    <Fact>
+    Public Sub Viewing_ListsTheLayers_NamesAClickedState_AndHidesAnUntickedLayer()
+        Ui.Run(Sub()
+                   Dim f As New FormVectorViewing(New ViewSettings(False, True))
+                   f.Show()
+                   Ui.Pump()
+                   Assert.Equal({"Layer0 VL", "Vector VL", " States (49)VL", " Labels (48)VL"}, Items(f.lbLayers))
+                   ' Inside Texas, away from its label.
+                   Dim p = At(f.thbView1, 600, -700)
+                   Assert.Equal({"Texas clicked!"}, Ui.CaptureMessages(Sub() Click(f.thbView1, p)).ToArray())
+                   Assert.False(IsWhite(Shot(f.thbView1).GetPixel(p.X, p.Y)))
+                   f.lbLayers.SetItemChecked(2, False)
+                   Ui.Pump()
+                   Assert.True(IsWhite(Shot(f.thbView1).GetPixel(p.X, p.Y)))
+                   Assert.Empty(Ui.CaptureMessages(Sub() Click(f.thbView1, p)))
+                   f.Close()
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Drawing_RegionTool_AddsAFilledRegionWithItsUrlToLayer0()
+        Ui.Run(Sub()
+                   Dim f As New FormVectorDrawing(New ViewSettings(False, True))
+                   f.Show()
+                   Ui.Pump()
+                   f.cbFill.Checked = True
+                   f.tbRegionUrl.Text = "http://example.com/map"
+                   Dim v = f.thbView1
+                   Press(v, thbViewButton.THB_BTN_EDIT_REGION)
+                   Click(v, New Point(40, 40))
+                   Click(v, New Point(200, 40))
+                   Click(v, New Point(120, 200))
+                   Click(v, New Point(120, 200), 2)
+                   Press(v, thbViewButton.THB_BTN_EDIT_REGION)
+                   Dim vec = New THBCast().CastToTHBVector(v.Layers.GetByIndex(0).InterfaceITHBObject)
+                   Assert.Equal(1, vec.Layers.Size)
+                   Assert.Equal("0", vec.Layers.GetAtIndex(0).Name)
+                   Assert.Equal(1, vec.Layers.GetAtIndex(0).Count)
+                   ' The hatch: black lines over the olive fill.
+                   Dim inside = New Point(120, 80)
+                   Dim shot = Shot(v)
+                   Dim colours = Enumerable.Range(0, 20).Select(Function(i) shot.GetPixel(inside.X + i, inside.Y)).ToList()
+                   Assert.Contains(colours, Function(c) c.R < 40 AndAlso c.G < 40 AndAlso c.B < 40)
+                   Assert.Contains(colours, Function(c) c.R > 80 AndAlso c.G > 80 AndAlso c.B < 40)
+                   Dim clicked As THBRegion = Nothing
+                   AddHandler v.EventRegionClick, Sub(r) clicked = r
+                   Dim texts = Ui.CaptureMessages(Sub() Click(v, inside))
+                   Assert.Equal({"Region '" & clicked.Geometry.Id & "' clicked!"}, texts.ToArray())
+                   Assert.Equal("http://example.com/map", clicked.HyperlinkURL)
+                   Assert.Same(f.GetType().GetField("styFilled_", Hidden).GetValue(f), clicked.Geometry.Style)
+                   f.Close()
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Drawing_PointTool_DrawsTheMarkerPictureWhenTicked()
+        Ui.Run(Sub()
+                   Dim f As New FormVectorDrawing(New ViewSettings(False, True))
+                   f.Show()
+                   Ui.Pump()
+                   f.cbUseMarkerImage.Checked = True
+                   Press(f.thbView1, thbViewButton.THB_BTN_EDIT_POINT)
+                   Click(f.thbView1, New Point(100, 100))
+                   ' 18.jpg is plain orange.
+                   Dim c = Shot(f.thbView1).GetPixel(100, 100)
+                   Assert.True(c.R > 200 AndAlso c.G > 120 AndAlso c.G < 200 AndAlso c.B < 60, c.ToString())
+                   f.Close()
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub NorthAmerica_LoadsTheShapefiles_AndShowsRoadsOnlyInsideTheirZoomRange()
+        Ui.Run(Sub()
+                   Dim f As New FormVectorNorthAmerica(New ViewSettings(False, True))
+                   f.Show()
+                   Ui.Pump()
+                   Assert.Equal({"Roads VL", " road_l (4)VL", "Railroad VL", " rail_l (2)VL", "Political V ", " bound_l (2)VL",
+                                 "Populated Places VL", " pop_pnt (12)VL", "Populated Places Label VL", " pop_pnt (12)VL"}, Items(f.lbLayers))
+                   Dim v = f.thbView1
+                   Dim blue As Func(Of Integer) = Function()
+                                                      Dim b = Shot(v)
+                                                      Dim n = 0
+                                                      For x = 0 To b.Width - 1 Step 2
+                                                          For y = 0 To b.Height - 1 Step 2
+                                                              Dim c = b.GetPixel(x, y)
+                                                              If c.B > 200 AndAlso c.R < 80 AndAlso c.G < 80 Then n += 1
+                                                          Next
+                                                      Next
+                                                      Return n
+                                                  End Function
+                   ' Around Winnipeg, where the Trans-Canada Highway runs.
+                   v.Zoom.ToWorldRectangle(New THBUtilsFactory().CreateTHBRectd(-99, 51, -95, 49))
+                   v.Zoom.Factor = 4000
+                   Assert.Equal(0, blue())
+                   v.Zoom.Factor = 6000
+                   Assert.True(blue() > 10)
+                   f.Close()
+               End Sub)
+    End Sub
+
+End Class
