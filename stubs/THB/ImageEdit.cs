@@ -311,10 +311,11 @@ namespace THB
         public THBSize PixelToTwipsImg(THBSize px) { return Scale(px, 1440); }
         public THBSize PixelToHiMetricImg(THBSize px) { return Scale(px, 2540); }
 
+        /// <summary>At the picture's DPI (96 while it is empty, as on the screen).</summary>
         private THBSize Scale(THBSize px, double perInch)
         {
-            var b = ie_.Bmp;
-            return new THBSize { CX = (int)Math.Round(px.CX * perInch / THBImageEdit.Dpi(b.HorizontalResolution)), CY = (int)Math.Round(px.CY * perInch / THBImageEdit.Dpi(b.VerticalResolution)) };
+            var b = ie_.Bitmap;
+            return new THBSize { CX = (int)Math.Round(px.CX * perInch / THBImageEdit.Dpi(b == null ? 0 : b.HorizontalResolution)), CY = (int)Math.Round(px.CY * perInch / THBImageEdit.Dpi(b == null ? 0 : b.VerticalResolution)) };
         }
 
         /// <summary>The pixels of the picture under a rectangle of its layer's natural world (the pixel grid), clipped to the picture.</summary>
@@ -332,11 +333,22 @@ namespace THB
         private readonly THBImageEdit ie_;
         internal THBImageEditClipboard(THBImageEdit ie) { ie_ = ie; }
 
-        public void CopyTo() { System.Windows.Forms.Clipboard.SetImage(THBImageStandard.Copy(ie_.Bmp)); }
+        /// <summary>Puts the picture on the clipboard as a bitmap and as PNG data (which Mono's X11 clipboard hands back).</summary>
+        public void CopyTo()
+        {
+            var d = new System.Windows.Forms.DataObject();
+            var png = new MemoryStream();
+            ie_.Bmp.Save(png, ImageFormat.Png);
+            d.SetData(System.Windows.Forms.DataFormats.Bitmap, true, THBImageStandard.Copy(ie_.Bmp));
+            d.SetData("PNG", false, png);
+            System.Windows.Forms.Clipboard.SetDataObject(d, true);
+        }
 
         public void PasteFrom()
         {
             var img = System.Windows.Forms.Clipboard.GetImage();
+            var png = System.Windows.Forms.Clipboard.GetData("PNG") as Stream;
+            if (img == null && png != null) img = Image.FromStream(png);
             if (img == null) throw new InvalidOperationException("The clipboard holds no picture.");
             var b = new Bitmap(img);
             ie_.SetArgb(THBImageStandard.Argb(b), b.Width, b.Height, Image.IsAlphaPixelFormat(img.PixelFormat) ? 32 : 24);

@@ -29,8 +29,9 @@ namespace THB
         internal Size DetachedSize;
         internal int DetachedBpp;
 
-        public int Width { get { return Bitmap == null && DetachedBpp > 0 ? DetachedSize.Width : Bmp.Width; } }
-        public int Height { get { return Bitmap == null && DetachedBpp > 0 ? DetachedSize.Height : Bmp.Height; } }
+        /// <summary>0 while the picture is empty.</summary>
+        public int Width { get { return Bitmap != null ? Bitmap.Width : DetachedSize.Width; } }
+        public int Height { get { return Bitmap != null ? Bitmap.Height : DetachedSize.Height; } }
 
         /// <summary>The pixels, or an error when nothing is loaded.</summary>
         internal Bitmap Bmp

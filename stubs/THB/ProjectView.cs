@@ -4,7 +4,6 @@ using System.Collections.Generic;
 using System.Drawing;
 using System.Globalization;
 using System.IO;
-using System.Text;
 using System.Windows.Forms;
 
 namespace THB
@@ -34,7 +33,7 @@ namespace THB
             bool web = file.StartsWith("http://", StringComparison.OrdinalIgnoreCase) || file.StartsWith("https://", StringComparison.OrdinalIgnoreCase);
             if (web && wr == null) throw new ArgumentNullException("wr", "LoadProject: a web project needs a THBWebRequest.");
             string local = web ? null : Paths.Fix(file);
-            string text = web ? Encoding.UTF8.GetString(wr.Get(file)) : File.ReadAllText(local);
+            string text = web ? new StreamReader(new MemoryStream(wr.Get(file))).ReadToEnd() : File.ReadAllText(local);
             Func<string, string> at = rel => web ? new Uri(new Uri(file), rel).AbsoluteUri : Path.Combine(Path.GetDirectoryName(local), Paths.Fix(rel));
 
             var layers = new List<THBViewLayer>();

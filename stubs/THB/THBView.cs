@@ -315,6 +315,15 @@ namespace THB
             Changed();
         }
 
+        /// <summary>The view places its own children; the form's scaling must not move them.</summary>
+        protected override bool ScaleChildren { get { return false; } }
+
+        protected override void OnLayout(LayoutEventArgs e)
+        {
+            base.OnLayout(e);
+            Relayout();
+        }
+
         /// <summary>Appends a failure of the view to LogFile; it is also shown in the main panel.</summary>
         internal void Log(string text)
         {

@@ -444,18 +444,13 @@ namespace THB
             var result = new Bitmap(w, h, page.PixelFormat);
             if (page.PixelFormat != PixelFormat.Format24bppRgb) result.Palette = page.Palette;
             result.SetResolution(page.HorizontalResolution, page.VerticalResolution);
-            var row = new byte[bytesPerRow];
+            byte[] bits = TwainScanner.Bits(page, page.PixelFormat, out int stride);
             for (int y = 0; y < h; y += StripRows)
             {
                 var band = new Rectangle(0, y, w, Math.Min(StripRows, h - y));
-                BitmapData s = page.LockBits(band, ImageLockMode.ReadOnly, page.PixelFormat), d = result.LockBits(band, ImageLockMode.WriteOnly, page.PixelFormat);
-                for (int i = 0; i < band.Height; i++)
-                {
-                    Marshal.Copy(s.Scan0 + i * s.Stride, row, 0, bytesPerRow);
-                    Marshal.Copy(row, 0, d.Scan0 + i * d.Stride, bytesPerRow);
-                }
+                BitmapData d = result.LockBits(new Rectangle(0, 0, w, h), ImageLockMode.ReadWrite, page.PixelFormat);
+                for (int i = band.Top; i < band.Bottom; i++) Marshal.Copy(bits, i * stride, d.Scan0 + i * d.Stride, bytesPerRow);
                 result.UnlockBits(d);
-                page.UnlockBits(s);
                 strip_ = new[] { (int)thbDTWAIN_Compression.thbCT_NONE, bytesPerRow, w, band.Height, 0, y, bytesPerRow * band.Height };
                 Raise(TransferStripReady);
                 Raise(TransferStripDone);

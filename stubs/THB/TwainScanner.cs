@@ -116,24 +116,23 @@ namespace THB
                 if (cut.Width <= 0 || cut.Height <= 0) return null;
                 double xres = this[thbDTWAIN_Capabilities.ICAP_XRESOLUTION], yres = this[thbDTWAIN_Capabilities.ICAP_YRESOLUTION];
                 int w = Math.Max(1, (int)Math.Round(cut.Width * xres)), h = Math.Max(1, (int)Math.Round(cut.Height * yres));
-                var rgb = new Bitmap(w, h, PixelFormat.Format24bppRgb);
+                int rotation = (int)this[thbDTWAIN_Capabilities.ICAP_ROTATION];
+                bool turned = rotation == 90 || rotation == 270;
+                var rgb = new Bitmap(turned ? h : w, turned ? w : h, PixelFormat.Format24bppRgb);
                 using (var g = Graphics.FromImage(rgb))
                 {
                     g.InterpolationMode = System.Drawing.Drawing2D.InterpolationMode.HighQualityBicubic;
                     g.PixelOffsetMode = System.Drawing.Drawing2D.PixelOffsetMode.Half;
+                    g.TranslateTransform(rgb.Width / 2f, rgb.Height / 2f);
+                    g.RotateTransform(rotation);
+                    g.TranslateTransform(-w / 2f, -h / 2f);
                     var src = new RectangleF((float)(cut.X * dpiX), (float)(cut.Y * dpiY), (float)(cut.Width * dpiX), (float)(cut.Height * dpiY));
                     g.DrawImage(page, new Rectangle(0, 0, w, h), src.X, src.Y, src.Width, src.Height, GraphicsUnit.Pixel);
-                }
-                switch ((int)this[thbDTWAIN_Capabilities.ICAP_ROTATION])
-                {
-                    case 90: rgb.RotateFlip(RotateFlipType.Rotate90FlipNone); break;
-                    case 180: rgb.RotateFlip(RotateFlipType.Rotate180FlipNone); break;
-                    case 270: rgb.RotateFlip(RotateFlipType.Rotate270FlipNone); break;
                 }
                 using (rgb)
                 {
                     Bitmap result = Convert(rgb, pixelType == thbDTWAIN_PixelType.thbPT_DEFAULT ? (thbDTWAIN_PixelType)(int)this[thbDTWAIN_Capabilities.ICAP_PIXELTYPE] : pixelType);
-                    result.SetResolution((float)xres, (float)yres);
+                    result.SetResolution((float)(turned ? yres : xres), (float)(turned ? xres : yres));
                     return result;
                 }
             }

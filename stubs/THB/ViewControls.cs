@@ -322,7 +322,10 @@ namespace THB
         }
     }
 
-    /// <summary>A strip of icons: equal cells of Width x Height, or side by side in the sizes a custom size map gives.</summary>
+    /// <summary>
+    /// A strip of icons: equal cells of Width x Height, or side by side in the sizes a custom size map gives.
+    /// An icon left with no visible pixel by TransparentColor counts as missing (its button shows its name).
+    /// </summary>
     public class THBImageList : THBObject
     {
         private Bitmap strip_;
@@ -392,8 +395,13 @@ namespace THB
             }
             if (r.Right > strip_.Width || r.Bottom > strip_.Height) return null;
             Bitmap icon = strip_.Clone(r, PixelFormat.Format32bppArgb);
-            if (TransparentImages) icon.MakeTransparent(THBImageStandard.FromTHBColor(TransparentColor));
-            return icon;
+            if (!TransparentImages) return icon;
+            icon.MakeTransparent(THBImageStandard.FromTHBColor(TransparentColor));
+            for (int y = 0; y < icon.Height; y++)
+                for (int x = 0; x < icon.Width; x++)
+                    if (icon.GetPixel(x, y).A != 0) return icon;
+            icon.Dispose();
+            return null;
         }
     }
 

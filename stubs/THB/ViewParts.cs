@@ -69,11 +69,22 @@ namespace THB
             ToRect((rect.Left + rect.Right) / 2, (rect.Top + rect.Bottom) / 2, Math.Abs(rect.Right - rect.Left), Math.Abs(rect.Bottom - rect.Top));
         }
 
+        private static bool Scroll(THBView v, double s, Size f)
+        {
+            return v.Scroll.Enabled && v.UserInterface.ScrollBars && (v.WorldWidth * s > f.Width + 1 || v.WorldHeight * s > f.Height + 1);
+        }
+
         private void ToRect(double cx, double cy, double w, double h)
         {
             if (!(w > 0) && !(h > 0)) return;
-            Rectangle f = view_.Frame;
+            Size f = view_.Frame.Size;
             double s = Math.Min(w > 0 ? f.Width / w : double.MaxValue, h > 0 ? f.Height / h : double.MaxValue);
+            if (Scroll(view_, s, f))
+            {
+                // The world will not fit: the rectangle is fitted into the panel left beside the scroll bars.
+                f = new Size(f.Width - SystemInformation.VerticalScrollBarWidth, f.Height - SystemInformation.HorizontalScrollBarHeight);
+                s = Math.Min(w > 0 ? f.Width / w : double.MaxValue, h > 0 ? f.Height / h : double.MaxValue);
+            }
             view_.CenterX = cx;
             view_.CenterY = cy;
             Factor = s * 100;

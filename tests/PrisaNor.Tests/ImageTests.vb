@@ -44,13 +44,23 @@ Public Class ImageTests
         Return b
     End Function
 
+    ''' <summary>Makes and shows a dialog; the messages of its set-up (the view's skin files, missing in the test folder) are closed.</summary>
+    Private Shared Function Open(Of T As Form)(ByVal make As Func(Of T)) As T
+        Dim f As T = Nothing
+        Dim texts = Ui.CaptureMessages(Sub()
+                                           f = make()
+                                           f.Show()
+                                           Ui.Pump()
+                                       End Sub)
+        Console.WriteLine(String.Join("|", texts))
+        Return f
+    End Function
+
     <Fact>
     Public Sub EffectsEditTheLoadedPicture()
         Ui.Run(Sub()
                    Dim dir = MakePicture()
-                   Dim f As New FormEffects(New ViewSettings(False, True))
-                   f.Show()
-                   Ui.Pump()
+                   Dim f = Open(Function() New FormEffects(New ViewSettings(False, True)))
                    f.thbFileListBox1.Path = dir
                    Assert.Empty(Ui.CaptureMessages(Sub() f.thbFileListBox1.SelectedIndex = 0))
                    Dim ie = ViewImage(f.thbView1)

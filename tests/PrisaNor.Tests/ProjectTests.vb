@@ -9,21 +9,29 @@ Public Class ProjectTests
     <Fact>
     Public Sub LauncherEntryOpensViewerWithProjectLayers()
         Ui.Run(Sub()
-                   Dim entry As String
-                   Using main As New PrisaNor.FormMain()
-                       entry = CStr(main.lbProjectFiles.Items(0))
-                   End Using
-                   Dim f As FormShow = Nothing
-                   Dim messages = Ui.CaptureMessages(Sub() f = New FormShow(Utils.GetPictureDir + entry, Utils.GetApplicationDir + "Log.txt"))
-                   Assert.Empty(messages)
-                   f.Show()
-                   Ui.Pump()
+                   Dim f = OpenEntry(0)
                    Dim layers = f.ThbView1.Layers
                    Assert.Equal(2, layers.Size)
-                   Assert.Equal("Vancouver", layers.GetByIndex(0).Name)
-                   Assert.Equal(-123.3, layers.GetByIndex(0).WorldCoordinates.Left, 6)
-                   Assert.Equal("Roads", layers.GetByIndex(1).Name)
-                   Assert.True(TypeOf layers.GetByIndex(1).InterfaceITHBObject Is THBVector)
+                   Assert.Equal("Vancouver West", layers.GetByIndex(0).Name)
+                   Assert.Equal("Vancouver East", layers.GetByIndex(1).Name)
+                   Dim world = layers.GetByIndex(1).WorldCoordinates
+                   Assert.Equal({-123.1, 49.35, -122.9, 49.15}, {world.Left, world.Top, world.Right, world.Bottom})
+                   Assert.Equal(200, CType(layers.GetByIndex(1).InterfaceITHBObject, THBImageEdit).Width)
+                   f.Close()
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ShapefileLayersOfAProjectLoadWithTheirStyle()
+        Ui.Run(Sub()
+                   Dim f = OpenEntry(5)
+                   Dim layers = f.ThbView1.Layers
+                   Assert.Equal(3, layers.Size)
+                   Assert.Equal("World", layers.GetByIndex(0).Name)
+                   Assert.Equal("Populated Places", layers.GetByIndex(2).Name)
+                   Dim places = CType(layers.GetByIndex(2).InterfaceITHBObject, THBVector)
+                   Assert.True(places.Layers.GetAtIndex(0).Count > 0)
+                   Assert.Equal(Utils.RGB(255, 120, 100), places.DefaultStyles.PointStyle.BackgroundColor)
                    f.Close()
                End Sub)
     End Sub
@@ -92,6 +100,20 @@ Public Class ProjectTests
             WebRequest.DefaultWebProxy = proxy
         End Try
     End Sub
+
+    ''' <summary>Opens the launcher's project entry as the launcher does; returns the viewer.</summary>
+    Private Shared Function OpenEntry(ByVal index As Integer) As FormShow
+        Dim entry As String
+        Using main As New PrisaNor.FormMain()
+            entry = CStr(main.lbProjectFiles.Items(index))
+        End Using
+        Dim f As FormShow = Nothing
+        Dim messages = Ui.CaptureMessages(Sub() f = New FormShow(Utils.GetPictureDir + entry, Utils.GetApplicationDir + "Log.txt"))
+        Assert.Empty(messages)
+        f.Show()
+        Ui.Pump()
+        Return f
+    End Function
 
     ''' <summary>Starts stubs/tileserver on a free port; returns the process and its port.</summary>
     Private Shared Function StartTileServer() As Tuple(Of Process, Integer)

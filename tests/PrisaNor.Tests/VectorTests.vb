@@ -86,8 +86,8 @@ Public Class VectorTests
                    Assert.Equal(1, vec.Layers.GetAtIndex(0).Count)
                    ' The hatch: black lines over the olive fill.
                    Dim inside = New Point(120, 80)
-                   Dim shot = Shot(v)
-                   Dim colours = Enumerable.Range(0, 20).Select(Function(i) shot.GetPixel(inside.X + i, inside.Y)).ToList()
+                   Dim pic = Shot(v)
+                   Dim colours = Enumerable.Range(0, 20).Select(Function(i) pic.GetPixel(inside.X + i, inside.Y)).ToList()
                    Assert.Contains(colours, Function(c) c.R < 40 AndAlso c.G < 40 AndAlso c.B < 40)
                    Assert.Contains(colours, Function(c) c.R > 80 AndAlso c.G > 80 AndAlso c.B < 40)
                    Dim clicked As THBRegion = Nothing
@@ -112,6 +112,23 @@ Public Class VectorTests
                    ' 18.jpg is plain orange.
                    Dim c = Shot(f.thbView1).GetPixel(100, 100)
                    Assert.True(c.R > 200 AndAlso c.G > 120 AndAlso c.G < 200 AndAlso c.B < 60, c.ToString())
+                   f.Close()
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Browser_RectangleTool_HandsTheShapeToTheForm()
+        Ui.Run(Sub()
+                   Dim f As New FormBrowser(New ViewSettings(False, True))
+                   f.Show()
+                   Ui.Pump()
+                   Press(f.thbView1, thbViewButton.THBBTN_DRAWRECT)
+                   Dim texts = Ui.CaptureMessages(Sub()
+                                                      Mouse(f.thbView1, "OnMouseDown", New Point(50, 80))
+                                                      Mouse(f.thbView1, "OnMouseUp", New Point(120, 140))
+                                                      Ui.Pump(20)
+                                                  End Sub)
+                   Assert.Equal({"For annotation please run the 'Geometry Drawing' form!"}, texts.ToArray())
                    f.Close()
                End Sub)
     End Sub
