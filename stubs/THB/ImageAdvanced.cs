@@ -28,7 +28,6 @@ namespace THB
         public string ProcessorDetected { get { return (Environment.Is64BitProcess ? "64-bit" : "32-bit") + " processor, " + Environment.ProcessorCount + " cores"; } }
         public string ProcessorCodeUsed { get { return "portable managed code (no processor specific paths)"; } }
 
-        /// <summary>Combines each channel of this picture with the one of other over their common area.</summary>
         internal void Combine(THBImageEdit a, THBImageEdit b, Func<int, int, int> f)
         {
             int w = Math.Min(a.Width, b.Width), h = Math.Min(a.Height, b.Height), aw = a.Width, bw = b.Width;
@@ -42,7 +41,7 @@ namespace THB
             Ie.SetArgb(o, w, h, Math.Max(24, THBImageStandard.Bpp(a.Bmp)));
         }
 
-        /// <summary>The sampling of Px.Transform for an interpolation: nearest, bilinear (normal, linear), bicubic, supersampling.</summary>
+        // The sampling of Px.Transform for an interpolation: nearest, bilinear (normal, linear), bicubic, supersampling.
         internal static int Mode(thbInterpolation i)
         {
             switch (i)
@@ -65,7 +64,7 @@ namespace THB
         public void OrIE(THBImageEdit other) { a_.Combine(a_.Ie, other, (x, y) => x | y); }
         public void XorIE(THBImageEdit other) { a_.Combine(a_.Ie, other, (x, y) => x ^ y); }
 
-        /// <summary>Multiplies the red, green and blue channels by the factors; wrap lets results run over 255 modulo 256 instead of clipping.</summary>
+        // Multiplies the red, green and blue channels by the factors; wrap lets results run over 255 modulo 256 instead of clipping.
         public void Scale(double red, double green, double blue, bool wrap)
         {
             var p = a_.Ie.Argb();
@@ -83,9 +82,9 @@ namespace THB
         public void AddIE(THBImageEdit other) { a_.Combine(a_.Ie, other, (x, y) => Math.Min(255, x + y)); }
         public void SubtractIE(THBImageEdit other) { a_.Combine(a_.Ie, other, (x, y) => Math.Max(0, x - y)); }
         public void MultiplyIE(THBImageEdit other) { a_.Combine(a_.Ie, other, (x, y) => (x * y + 127) / 255); }
-        /// <summary>x * 255 / y, clipped; a zero divisor gives 255 (0 for 0 / 0).</summary>
+        // x * 255 / y, clipped; a zero divisor gives 255 (0 for 0 / 0).
         public void DivideIE(THBImageEdit other) { a_.Combine(a_.Ie, other, (x, y) => y == 0 ? (x == 0 ? 0 : 255) : Math.Min(255, x * 255 / y)); }
-        /// <summary>This picture becomes |a - b|.</summary>
+        // This picture becomes |a - b|.
         public void DifferenceIE(THBImageEdit a, THBImageEdit b) { a_.Combine(a, b, (x, y) => Math.Abs(x - y)); }
     }
 
@@ -107,13 +106,13 @@ namespace THB
         public void MirrorHorizontal() { a_.Ie.ImageProcessing.MirrorHorizontal(); }
         public void MirrorVertical() { a_.Ie.ImageProcessing.MirrorVertical(); }
 
-        /// <summary>This picture becomes src turned by angle degrees (clockwise) on a canvas that holds all of it.</summary>
+        // This picture becomes src turned by angle degrees (clockwise) on a canvas that holds all of it.
         public void RotateIE(THBImageEdit src, double angle, thbInterpolation mode)
         {
             Set(src, THBImageEditImageProcessing.Rotated(src.Bmp, angle, THBAdvancedImgProc.Mode(mode)));
         }
 
-        /// <summary>This picture becomes src sheared: x' = x + shearX * y, y' = y + shearY * x.</summary>
+        // This picture becomes src sheared: x' = x + shearX * y, y' = y + shearY * x.
         public void ShearIE(THBImageEdit src, double shearX, double shearY, thbInterpolation mode)
         {
             int w = src.Width, h = src.Height;
@@ -126,7 +125,7 @@ namespace THB
             Set(src, Px.Transform(src.Bmp, (int)Math.Ceiling(maxX - minX), (int)Math.Ceiling(maxY - minY), m, THBAdvancedImgProc.Mode(mode), System.Drawing.Color.White));
         }
 
-        /// <summary>This picture becomes src mapped through the 3x3 perspective matrix (row by row: (x, y, 1) * M); pixels outside src are white.</summary>
+        // This picture becomes src mapped through the 3x3 perspective matrix (row by row: (x, y, 1) * M); pixels outside src are white.
         public void WarpPerspectiveIE(THBImageEdit src, THBArrayDouble matrix, thbInterpolation mode)
         {
             if (matrix.Size < 9) throw new ArgumentException("The perspective matrix needs 9 values.");
@@ -164,7 +163,7 @@ namespace THB
         private readonly THBAdvancedImgProc a_;
         internal THBAipColor(THBAdvancedImgProc a) { a_ = a; }
 
-        /// <summary>This picture becomes src at 1 bit: brightness from threshold up is white; threshold 0 takes Otsu's threshold of src's histogram.</summary>
+        // This picture becomes src at 1 bit: brightness from threshold up is white; threshold 0 takes Otsu's threshold of src's histogram.
         public void ConvertTo1BitIE(THBImageEdit src, int threshold)
         {
             var p = src.Argb();
@@ -208,47 +207,44 @@ namespace THB
         private readonly THBAdvancedImgProc a_;
         internal THBAipFilter(THBAdvancedImgProc a) { a_ = a; }
 
-        private static double[] Ones(int n) { var k = new double[n]; for (int i = 0; i < n; i++) k[i] = 1; return k; }
-        private static double[] Centre(int n, double v) { var k = Ones(n); for (int i = 0; i < n; i++) k[i] = -1; k[n / 2] = v; return k; }
+        private static readonly Dictionary<string, double[]> Kernels = new Dictionary<string, double[]>
+        {
+            { "PrewittHorz", new double[] { 1, 1, 1, 0, 0, 0, -1, -1, -1 } }, { "PrewittVert", new double[] { -1, 0, 1, -1, 0, 1, -1, 0, 1 } },
+            { "SobelHorz", new double[] { 1, 2, 1, 0, 0, 0, -1, -2, -1 } }, { "SobelVert", new double[] { -1, 0, 1, -2, 0, 2, -1, 0, 1 } },
+            { "RobertsHorz", new double[] { 0, 0, 0, 0, 1, 0, 0, 0, -1 } }, { "RobertsVert", new double[] { 0, 0, 0, 0, 0, 1, 0, -1, 0 } },
+            { "Laplace3x3", new double[] { 2, 0, 2, 0, -8, 0, 2, 0, 2 } },
+            { "Laplace5x5", new double[] { -1, -3, -4, -3, -1, -3, 0, 6, 0, -3, -4, 6, 20, 6, -4, -3, 0, 6, 0, -3, -1, -3, -4, -3, -1 } },
+            { "Gauss3x3", new double[] { 1, 2, 1, 2, 4, 2, 1, 2, 1 } },
+            { "Gauss5x5", new double[] { 2, 7, 12, 7, 2, 7, 31, 52, 31, 7, 12, 52, 127, 52, 12, 7, 31, 52, 31, 7, 2, 7, 12, 7, 2 } },
+        };
 
-        /// <summary>This picture becomes src run through the filter.</summary>
+        // This picture becomes src run through the filter: the name gives the operation and the window (e.g. Median5x5, MedianHoriz3x1).
         public void FilterIE(thbFilterFunctions filter, THBImageEdit src)
         {
             var ie = a_.Ie;
             int w = src.Width, h = src.Height;
             var p = src.Argb();
+            string name = filter.ToString().Substring(6);
+            var size = System.Text.RegularExpressions.Regex.Match(name, @"(\d)x(\d)");
+            int kw = size.Success ? size.Groups[1].Value[0] - '0' : 3, kh = size.Success ? size.Groups[2].Value[0] - '0' : 3, n = kw * kh;
+            var k = new double[n];
+            for (int i = 0; i < n; i++) k[i] = name.StartsWith("Sharpen") || name.StartsWith("Hipass") ? (i == n / 2 ? n - 1 : -1) : 1;
+            double[] kk;
             int[] o;
-            switch (filter)
+            if (name.StartsWith("Minimum")) o = Px.Rank(ie, p, w, h, kw, kh, 0);
+            else if (name.StartsWith("Maximum")) o = Px.Rank(ie, p, w, h, kw, kh, 2);
+            else if (name.StartsWith("Median")) o = Px.Rank(ie, p, w, h, kw, kh, 1);
+            else if (name.StartsWith("Blur") || name.StartsWith("Lowpass")) o = Px.Convolve(ie, p, w, h, k, kw, kh, n, false);
+            else if (name == "Sharpen") { k[4] = 16; o = Px.Convolve(ie, p, w, h, k, 3, 3, 8, false); }
+            else if (name.StartsWith("Hipass")) o = Px.Convolve(ie, p, w, h, k, kw, kh, 1, false);
+            else if (Kernels.TryGetValue(name, out kk))
             {
-                case thbFilterFunctions.thbFltMinimum3x3: o = Px.Rank(ie, p, w, h, 3, 3, 0); break;
-                case thbFilterFunctions.thbFltMinimum5x5: o = Px.Rank(ie, p, w, h, 5, 5, 0); break;
-                case thbFilterFunctions.thbFltMaximum3x3: o = Px.Rank(ie, p, w, h, 3, 3, 2); break;
-                case thbFilterFunctions.thbFltMaximum5x5: o = Px.Rank(ie, p, w, h, 5, 5, 2); break;
-                case thbFilterFunctions.thbFltMedian3x3: o = Px.Rank(ie, p, w, h, 3, 3, 1); break;
-                case thbFilterFunctions.thbFltMedian5x5: o = Px.Rank(ie, p, w, h, 5, 5, 1); break;
-                case thbFilterFunctions.thbFltMedianHoriz3x1: o = Px.Rank(ie, p, w, h, 3, 1, 1); break;
-                case thbFilterFunctions.thbFltMedianHoriz5x1: o = Px.Rank(ie, p, w, h, 5, 1, 1); break;
-                case thbFilterFunctions.thbFltMedianVert1x3: o = Px.Rank(ie, p, w, h, 1, 3, 1); break;
-                case thbFilterFunctions.thbFltMedianVert1x5: o = Px.Rank(ie, p, w, h, 1, 5, 1); break;
-                case thbFilterFunctions.thbFltBlur3x3: case thbFilterFunctions.thbFltLowpass3x3: o = Px.Convolve(ie, p, w, h, Ones(9), 3, 3, 9, 0, false); break;
-                case thbFilterFunctions.thbFltBlur5x5: case thbFilterFunctions.thbFltLowpass5x5: o = Px.Convolve(ie, p, w, h, Ones(25), 5, 5, 25, 0, false); break;
-                case thbFilterFunctions.thbFltSharpen: o = Px.Convolve(ie, p, w, h, Centre(9, 16), 3, 3, 8, 0, false); break;
-                case thbFilterFunctions.thbFltPrewittHorz: o = Px.Convolve(ie, p, w, h, new double[] { 1, 1, 1, 0, 0, 0, -1, -1, -1 }, 3, 3, 1, 0, true); break;
-                case thbFilterFunctions.thbFltPrewittVert: o = Px.Convolve(ie, p, w, h, new double[] { -1, 0, 1, -1, 0, 1, -1, 0, 1 }, 3, 3, 1, 0, true); break;
-                case thbFilterFunctions.thbFltSobelHorz: o = Px.Convolve(ie, p, w, h, new double[] { 1, 2, 1, 0, 0, 0, -1, -2, -1 }, 3, 3, 1, 0, true); break;
-                case thbFilterFunctions.thbFltSobelVert: o = Px.Convolve(ie, p, w, h, new double[] { -1, 0, 1, -2, 0, 2, -1, 0, 1 }, 3, 3, 1, 0, true); break;
-                case thbFilterFunctions.thbFltRobertsHorz: o = Px.Convolve(ie, p, w, h, new double[] { 0, 0, 0, 0, 1, 0, 0, 0, -1 }, 3, 3, 1, 0, true); break;
-                case thbFilterFunctions.thbFltRobertsVert: o = Px.Convolve(ie, p, w, h, new double[] { 0, 0, 0, 0, 0, 1, 0, -1, 0 }, 3, 3, 1, 0, true); break;
-                case thbFilterFunctions.thbFltLaplace3x3: o = Px.Convolve(ie, p, w, h, new double[] { 2, 0, 2, 0, -8, 0, 2, 0, 2 }, 3, 3, 1, 0, true); break;
-                case thbFilterFunctions.thbFltLaplace5x5:
-                    o = Px.Convolve(ie, p, w, h, new double[] { -1, -3, -4, -3, -1, -3, 0, 6, 0, -3, -4, 6, 20, 6, -4, -3, 0, 6, 0, -3, -1, -3, -4, -3, -1 }, 5, 5, 1, 0, true); break;
-                case thbFilterFunctions.thbFltGauss3x3: o = Px.Convolve(ie, p, w, h, new double[] { 1, 2, 1, 2, 4, 2, 1, 2, 1 }, 3, 3, 16, 0, false); break;
-                case thbFilterFunctions.thbFltGauss5x5:
-                    o = Px.Convolve(ie, p, w, h, new double[] { 2, 7, 12, 7, 2, 7, 31, 52, 31, 7, 12, 52, 127, 52, 12, 7, 31, 52, 31, 7, 2, 7, 12, 7, 2 }, 5, 5, 571, 0, false); break;
-                case thbFilterFunctions.thbFltHipass3x3: o = Px.Convolve(ie, p, w, h, Centre(9, 8), 3, 3, 1, 0, false); break;
-                case thbFilterFunctions.thbFltHipass5x5: o = Px.Convolve(ie, p, w, h, Centre(25, 24), 5, 5, 1, 0, false); break;
-                default: throw Paths.Missing("THBAipFilter.FilterIE(" + filter + ")");
+                kw = kh = kk.Length == 25 ? 5 : 3;
+                double sum = 0;
+                foreach (double v in kk) sum += v;
+                o = Px.Convolve(ie, p, w, h, kk, kw, kh, sum > 0 ? sum : 1, sum <= 0);
             }
+            else throw Paths.Missing("THBAipFilter.FilterIE(" + filter + ")");
             ie.SetArgb(o, w, h, Math.Max(24, THBImageStandard.Bpp(src.Bmp)));
         }
     }
@@ -258,7 +254,7 @@ namespace THB
         private readonly THBAdvancedImgProc a_;
         internal THBAipThresholding(THBAdvancedImgProc a) { a_ = a; }
 
-        /// <summary>Channel values below lessThan become lessValue, above greaterThan greaterValue.</summary>
+        // Channel values below lessThan become lessValue, above greaterThan greaterValue.
         public void LessThanValGreaterThanVal(int lessThan, int lessValue, int greaterThan, int greaterValue)
         {
             a_.Ie.SetArgb(Px.Map(a_.Ie.Argb(), v => v < lessThan ? lessValue : v > greaterThan ? greaterValue : v), a_.Ie.Width, a_.Ie.Height);
@@ -274,7 +270,6 @@ namespace THB
         public void Dilate() { Ie.SetArgb(Px.Rank(Ie, Ie.Argb(), Ie.Width, Ie.Height, 3, 3, 2), Ie.Width, Ie.Height); }
         public void Erode() { Ie.SetArgb(Px.Rank(Ie, Ie.Argb(), Ie.Width, Ie.Height, 3, 3, 0), Ie.Width, Ie.Height); }
 
-        /// <summary>Every pixel gets the colour (Color.ToArgb packing).</summary>
         public void Fill(int argb)
         {
             var p = new int[Ie.Width * Ie.Height];
@@ -284,7 +279,7 @@ namespace THB
 
         public void CopyIE(THBImageEdit src) { Ie.SetFrom(src); }
 
-        /// <summary>Copies src's pixels where the mask picture (of the given AdvancedImgProc) is not black, over the common area.</summary>
+        // Copies src's pixels where the mask picture (of the given AdvancedImgProc) is not black, over the common area.
         public void CopyWithMaskIE(THBImageEdit src, THBAdvancedImgProc mask)
         {
             var m = mask.Ie;
@@ -296,7 +291,6 @@ namespace THB
             Ie.SetArgb(d, w, h, Math.Max(THBImageStandard.Bpp(Ie.Bmp), THBImageStandard.Bpp(src.Bmp)));
         }
 
-        /// <summary>This picture becomes the width x height part of src at (x, y).</summary>
         public void CropIE(THBImageEdit src, int x, int y, int width, int height)
         {
             var c = src.Copy();
@@ -304,7 +298,7 @@ namespace THB
             Ie.SetFrom(c);
         }
 
-        /// <summary>Fills the region of pixels connected to (x, y) whose brightness lies within low below to high above the seed with grey level value.</summary>
+        // Fills the region of pixels connected to (x, y) whose brightness lies within low below to high above the seed with grey level value.
         public void FloodFill(int x, int y, int value, int low, int high, bool eightConnected)
         {
             int w = Ie.Width, h = Ie.Height;
@@ -332,7 +326,7 @@ namespace THB
             Ie.SetArgb(p, w, h);
         }
 
-        /// <summary>This picture becomes src with each channel mapped through its table: levels[i] goes to values[i], in between linearly (thbIntLinear) or to the lower entry.</summary>
+        // This picture becomes src with each channel mapped through its table: levels[i] goes to values[i], in between linearly (thbIntLinear) or to the lower entry.
         public void LookUpTableIE(THBImageEdit src, THBArrayLong levelsR, THBArrayLong valuesR, THBArrayLong levelsG, THBArrayLong valuesG,
             THBArrayLong levelsB, THBArrayLong valuesB, thbInterpolation mode)
         {
@@ -358,10 +352,10 @@ namespace THB
             return t;
         }
 
-        /// <summary>This picture becomes src with right and bottom borders repeating its edge pixels.</summary>
+        // This picture becomes src with right and bottom borders repeating its edge pixels.
         public void CopyWithReplicateBorderIE(THBImageEdit src, int addRight, int addBottom) { Border(src, addRight, addBottom, null); }
 
-        /// <summary>This picture becomes src with right and bottom borders of grey level value.</summary>
+        // This picture becomes src with right and bottom borders of grey level value.
         public void CopyWithConstBorderIE(THBImageEdit src, int addRight, int addBottom, int value) { Border(src, addRight, addBottom, Px.Rgb(255, value, value, value)); }
 
         private void Border(THBImageEdit src, int addRight, int addBottom, int? value)

@@ -57,18 +57,15 @@ namespace THB
 
         private static void SaveJpeg(Bitmap b, Stream s, THBFileFormatSettings set) { var d = JpegBytes(b, set); s.Write(d, 0, d.Length); }
 
-        // ---- PCX (ZSoft, version 5, run-length encoded) ----
+        // ---- PCX (ZSoft, version 5, run-length encoded; palette pictures as 8 bits, others as 24 bits in 3 planes) ----
 
         private static void WritePcx(Bitmap b, Stream s)
         {
-            int bpp = THBImageStandard.Bpp(b), w = b.Width, h = b.Height, planes = bpp == 8 || bpp == 1 ? 1 : 3;
-            int bits = bpp == 1 ? 1 : 8, bpl = ((w * bits + 7) / 8 + 1) & ~1;
+            int bpp = THBImageStandard.Bpp(b), w = b.Width, h = b.Height, planes = bpp <= 8 ? 1 : 3, bpl = (w + 1) & ~1;
             var hd = new byte[128];
-            hd[0] = 10; hd[1] = 5; hd[2] = 1; hd[3] = (byte)bits;
-            Put16(hd, 8, w - 1); Put16(hd, 10, h - 1);
+            hd[0] = 10; hd[1] = 5; hd[2] = 1; hd[3] = 8; hd[65] = (byte)planes; hd[68] = 1;
+            Put16(hd, 8, w - 1); Put16(hd, 10, h - 1); Put16(hd, 66, bpl);
             Put16(hd, 12, (int)THBImageEdit.Dpi(b.HorizontalResolution)); Put16(hd, 14, (int)THBImageEdit.Dpi(b.VerticalResolution));
-            if (bpp == 1) { for (int i = 0; i < 3; i++) { hd[16 + i] = b.Palette.Entries[0].R; } hd[19] = b.Palette.Entries[1].R; hd[20] = b.Palette.Entries[1].G; hd[21] = b.Palette.Entries[1].B; }
-            hd[65] = (byte)planes; Put16(hd, 66, bpl); hd[68] = 1;
             s.Write(hd, 0, 128);
             var idx = bpp <= 8 ? Indices(b) : null;
             var p = bpp > 8 ? THBImageStandard.Argb(b) : null;
@@ -76,31 +73,24 @@ namespace THB
             for (int y = 0; y < h; y++)
                 for (int pl = 0; pl < planes; pl++)
                 {
-                    Array.Clear(line, 0, bpl);
-                    for (int x = 0; x < w; x++)
-                        if (bpp == 1) { if (idx[y * w + x] != 0) line[x >> 3] |= (byte)(0x80 >> (x & 7)); }
-                        else line[x] = bpp == 8 ? idx[y * w + x] : (byte)(p[y * w + x] >> (16 - pl * 8));
-                    for (int i = 0; i < bpl;)
+                    for (int x = 0; x < w; x++) line[x] = idx != null ? idx[y * w + x] : (byte)(p[y * w + x] >> (16 - pl * 8));
+                    for (int i = 0, n; i < bpl; i += n)
                     {
-                        int n = 1;
-                        while (i + n < bpl && n < 63 && line[i + n] == line[i]) n++;
+                        for (n = 1; i + n < bpl && n < 63 && line[i + n] == line[i]; n++) { }
                         if (n > 1 || line[i] >= 0xC0) s.WriteByte((byte)(0xC0 | n));
                         s.WriteByte(line[i]);
-                        i += n;
                     }
                 }
-            if (bpp == 8)
-            {
-                s.WriteByte(12);
-                var e = b.Palette.Entries;
-                for (int i = 0; i < 256; i++) { var c = i < e.Length ? e[i] : Color.Black; s.WriteByte(c.R); s.WriteByte(c.G); s.WriteByte(c.B); }
-            }
+            if (idx == null) return;
+            s.WriteByte(12);
+            var e = b.Palette.Entries;
+            for (int i = 0; i < 256; i++) { var c = i < e.Length ? e[i] : Color.Black; s.WriteByte(c.R); s.WriteByte(c.G); s.WriteByte(c.B); }
         }
 
         internal static Bitmap ReadPcx(byte[] d)
         {
-            int bits = d[3], w = Get16(d, 8) - Get16(d, 4) + 1, h = Get16(d, 10) - Get16(d, 6) + 1, planes = d[65], bpl = Get16(d, 66);
-            if (!((bits == 1 && planes == 1) || (bits == 8 && (planes == 1 || planes == 3)))) throw new InvalidDataException("PCX files of " + bits + " bits in " + planes + " planes are not read by the stand-in.");
+            int w = Get16(d, 8) - Get16(d, 4) + 1, h = Get16(d, 10) - Get16(d, 6) + 1, planes = d[65], bpl = Get16(d, 66);
+            if (d[3] != 8 || (planes != 1 && planes != 3)) throw new InvalidDataException("PCX files of " + d[3] + " bits in " + planes + " planes are not read by the stand-in.");
             var data = new byte[bpl * planes * h];
             for (int i = 128, o = 0; o < data.Length && i < d.Length;)
             {
@@ -108,30 +98,18 @@ namespace THB
                 if (v >= 0xC0) { n = v & 0x3F; v = d[i++]; }
                 while (n-- > 0 && o < data.Length) data[o++] = (byte)v;
             }
-            var idx = new byte[w * h];
-            if (planes == 3)
+            if (planes == 1)
             {
-                var px = new int[w * h];
-                for (int y = 0; y < h; y++)
-                    for (int x = 0; x < w; x++)
-                    {
-                        int r0 = y * bpl * 3 + x;
-                        px[y * w + x] = unchecked((int)0xFF000000) | (data[r0] << 16) | (data[r0 + bpl] << 8) | data[r0 + 2 * bpl];
-                    }
-                return THBImageStandard.FromArgb(px, w, h, 24, null, null);
+                var idx = new byte[w * h];
+                for (int y = 0; y < h; y++) Array.Copy(data, y * bpl, idx, y * w, w);
+                var pal = new Color[256];
+                for (int i = 0, at = d.Length - 768; i < 256; i++) pal[i] = Color.FromArgb(d[at + i * 3], d[at + i * 3 + 1], d[at + i * 3 + 2]);
+                return THBImageStandard.FromIndices(idx, w, h, 8, pal);
             }
+            var px = new int[w * h];
             for (int y = 0; y < h; y++)
-                for (int x = 0; x < w; x++)
-                    idx[y * w + x] = bits == 8 ? data[y * bpl + x] : (byte)((data[y * bpl + (x >> 3)] >> (7 - (x & 7))) & 1);
-            Color[] pal;
-            if (bits == 1) pal = new[] { Color.FromArgb(d[16], d[17], d[18]), Color.FromArgb(d[19], d[20], d[21]) };
-            else
-            {
-                pal = new Color[256];
-                int at = d.Length - 768;
-                for (int i = 0; i < 256; i++) pal[i] = Color.FromArgb(d[at + i * 3], d[at + i * 3 + 1], d[at + i * 3 + 2]);
-            }
-            return THBImageStandard.FromIndices(idx, w, h, bits, pal);
+                for (int x = 0, r = y * bpl * 3 + x; x < w; x++, r++) px[y * w + x] = unchecked((int)0xFF000000) | (data[r] << 16) | (data[r + bpl] << 8) | data[r + 2 * bpl];
+            return THBImageStandard.FromArgb(px, w, h, 24, null, null);
         }
 
         // ---- TGA (Truevision, uncompressed, top-left origin) ----
@@ -164,7 +142,7 @@ namespace THB
         {
             int idLen = d[0], type = d[2], mapLen = Get16(d, 5), mapBits = d[7], w = Get16(d, 12), h = Get16(d, 14), bits = d[16];
             bool top = (d[17] & 0x20) != 0;
-            if (!(type == 1 && bits == 8 && mapBits == 24) && !(type == 2 && (bits == 24 || bits == 32)) && !(type == 3 && bits == 8))
+            if (!(type == 1 && bits == 8 && mapBits == 24) && !(type == 2 && (bits == 24 || bits == 32)))
                 throw new InvalidDataException("TGA files of type " + type + " with " + bits + " bits are not read by the stand-in.");
             int at = 18 + idLen, mapAt = at;
             if (type == 1) at += mapLen * 3;
@@ -172,8 +150,8 @@ namespace THB
             {
                 var idx = new byte[w * h];
                 for (int y = 0; y < h; y++) Array.Copy(d, at + y * w, idx, (top ? y : h - 1 - y) * w, w);
-                var pal = type == 3 ? THBImageStandard.GreyPalette() : new Color[mapLen];
-                for (int i = 0; type == 1 && i < mapLen; i++) pal[i] = Color.FromArgb(d[mapAt + i * 3 + 2], d[mapAt + i * 3 + 1], d[mapAt + i * 3]);
+                var pal = new Color[mapLen];
+                for (int i = 0; i < mapLen; i++) pal[i] = Color.FromArgb(d[mapAt + i * 3 + 2], d[mapAt + i * 3 + 1], d[mapAt + i * 3]);
                 return THBImageStandard.FromIndices(idx, w, h, 8, pal);
             }
             var px = new int[w * h];
@@ -297,7 +275,6 @@ namespace THB
             return t.ToString();
         }
 
-        /// <summary>zlib data (RFC 1950) of raw.</summary>
         private static byte[] Flate(byte[] raw)
         {
             using (var ms = new MemoryStream())
@@ -312,7 +289,6 @@ namespace THB
             }
         }
 
-        /// <summary>The palette index of each pixel of an indexed bitmap.</summary>
         internal static byte[] Indices(Bitmap b)
         {
             int w = b.Width, h = b.Height, bpp = THBImageStandard.Bpp(b);
@@ -325,11 +301,10 @@ namespace THB
             return idx;
         }
 
-        /// <summary>The rows of an indexed bitmap packed to whole bytes without padding.</summary>
         private static byte[] Rows(Bitmap b, int bpp)
         {
             int w = b.Width, h = b.Height, stride = (w * bpp + 7) / 8;
-            var pf = bpp == 1 ? PixelFormat.Format1bppIndexed : PixelFormat.Format8bppIndexed;
+            var pf = THBImageStandard.Pf(bpp);
             var o = new byte[stride * h];
             var d = b.LockBits(new Rectangle(0, 0, w, h), ImageLockMode.ReadOnly, pf);
             for (int y = 0; y < h; y++) System.Runtime.InteropServices.Marshal.Copy(d.Scan0 + y * d.Stride, o, y * stride, stride);

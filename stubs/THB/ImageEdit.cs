@@ -15,25 +15,22 @@ namespace THB
 
     public partial class THBImageEdit : THBImageStandard
     {
-        private THBImageEditFilter filter_;
-        private THBImageEditColor color_;
-        private THBImageEditImageProcessing proc_;
-        private THBAdvancedImgProc advanced_;
-        private THBImageEditPalette palette_;
-        private THBImageEditMask mask_;
-        private THBImageEditShadow shadow_;
-        private THBImageEditClipboard clipboard_;
-        private THBImageEditCnv cnv_;
+        public THBImageEdit()
+        {
+            Filter = new THBImageEditFilter(this); Color = new THBImageEditColor(this); ImageProcessing = new THBImageEditImageProcessing(this);
+            AdvancedImgProc = new THBAdvancedImgProc(this); Palette = new THBImageEditPalette(this); Mask = new THBImageEditMask(this);
+            Shadow = new THBImageEditShadow(this); Clipboard = new THBImageEditClipboard(this); Cnv = new THBImageEditCnv(this);
+        }
 
-        public THBImageEditFilter Filter { get { return filter_ ?? (filter_ = new THBImageEditFilter(this)); } }
-        public THBImageEditColor Color { get { return color_ ?? (color_ = new THBImageEditColor(this)); } }
-        public THBImageEditImageProcessing ImageProcessing { get { return proc_ ?? (proc_ = new THBImageEditImageProcessing(this)); } }
-        public THBAdvancedImgProc AdvancedImgProc { get { return advanced_ ?? (advanced_ = new THBAdvancedImgProc(this)); } }
-        public THBImageEditPalette Palette { get { return palette_ ?? (palette_ = new THBImageEditPalette(this)); } }
-        public THBImageEditMask Mask { get { return mask_ ?? (mask_ = new THBImageEditMask(this)); } }
-        public THBImageEditShadow Shadow { get { return shadow_ ?? (shadow_ = new THBImageEditShadow(this)); } }
-        public THBImageEditClipboard Clipboard { get { return clipboard_ ?? (clipboard_ = new THBImageEditClipboard(this)); } }
-        public THBImageEditCnv Cnv { get { return cnv_ ?? (cnv_ = new THBImageEditCnv(this)); } }
+        public THBImageEditFilter Filter { get; }
+        public THBImageEditColor Color { get; }
+        public THBImageEditImageProcessing ImageProcessing { get; }
+        public THBAdvancedImgProc AdvancedImgProc { get; }
+        public THBImageEditPalette Palette { get; }
+        public THBImageEditMask Mask { get; }
+        public THBImageEditShadow Shadow { get; }
+        public THBImageEditClipboard Clipboard { get; }
+        public THBImageEditCnv Cnv { get; }
         public THBFileFormatSettings FileFormatSettings { get; } = new THBFileFormatSettings();
         public THBImageProperties ImageProperties { get { return new THBImageProperties(this); } }
 
@@ -56,10 +53,10 @@ namespace THB
         public event THBProgressHandler Progress;
         public event THBProgressOpenHandler ProgressOpen;
         public event THBProgressCloseHandler ProgressClose;
-        /// <summary>Set to stop the running operation; the operation resets it.</summary>
+        // Set to stop the running operation; the operation resets it.
         public bool ProgressCancel { get; set; }
 
-        /// <summary>Runs a row loop of an operation, raising the progress events and honouring ProgressCancel.</summary>
+        // Runs a row loop of an operation, raising the progress events and honouring ProgressCancel.
         internal void Rows(int h, Action<int> row)
         {
             ProgressCancel = false;
@@ -95,23 +92,21 @@ namespace THB
             return c;
         }
 
-        internal void SetFrom(THBImageEdit src) { Bitmap = Copy(src.Bmp); BitmapChanged(); }
+        internal void SetFrom(THBImageEdit src) { Bitmap = Copy(src.Bmp); }
 
         private static int Stride(int w, int bpp) { return ((w * bpp + 31) / 32) * 4; }
 
-        /// <summary>Bytes of the pixel block ImageMemoryDetach hands out: rows top-down, each padded to 4 bytes.</summary>
+        // Bytes of the pixel block ImageMemoryDetach hands out: rows top-down, each padded to 4 bytes.
         public int ImageSizeInBytes { get { int bpp = Bpp(Bmp); return Stride(Width, bpp) * Height; } }
 
-        /// <summary>Hands the pixels out as an unmanaged block (see ImageSizeInBytes) and leaves the picture empty.</summary>
+        // Hands the pixels out as an unmanaged block (see ImageSizeInBytes) and leaves the picture empty.
         public IntPtr ImageMemoryDetach()
         {
             var b = Bmp;
             int bpp = Bpp(b), stride = Stride(b.Width, bpp);
-            var pf = bpp == 1 ? PixelFormat.Format1bppIndexed : bpp == 8 ? PixelFormat.Format8bppIndexed : bpp == 24 ? PixelFormat.Format24bppRgb : PixelFormat.Format32bppArgb;
             IntPtr mem = Marshal.AllocHGlobal(stride * b.Height);
-            var d = b.LockBits(new Rectangle(0, 0, b.Width, b.Height), ImageLockMode.ReadOnly, pf);
-            var row = new byte[stride];
-            for (int y = 0; y < b.Height; y++) { Marshal.Copy(d.Scan0 + y * d.Stride, row, 0, stride); Marshal.Copy(row, 0, mem + y * stride, stride); }
+            var d = b.LockBits(new Rectangle(0, 0, b.Width, b.Height), ImageLockMode.ReadOnly, Pf(bpp));
+            CopyRows(d.Scan0, d.Stride, mem, stride, b.Height, stride);
             b.UnlockBits(d);
             Bitmap = null;
             DetachedSize = new Size(b.Width, b.Height);
@@ -119,69 +114,55 @@ namespace THB
             return mem;
         }
 
-        /// <summary>Takes over a block made by ImageMemoryDetach and frees it.</summary>
+        internal static void CopyRows(IntPtr from, int fromStride, IntPtr to, int toStride, int rows, int bytes)
+        {
+            var row = new byte[bytes];
+            for (int y = 0; y < rows; y++) { Marshal.Copy(from + y * fromStride, row, 0, bytes); Marshal.Copy(row, 0, to + y * toStride, bytes); }
+        }
+
         public void CreateFromMemory(IntPtr mem, int size, int width, int height, thbBitsPerPixel bitsPerPixel)
         {
             int bpp = (int)bitsPerPixel, stride = Stride(width, bpp);
             if (mem == IntPtr.Zero || size < stride * height) throw new ArgumentException("The memory block is smaller than " + width + "x" + height + " pixels at " + bpp + " bits per pixel.");
-            var pf = bpp == 1 ? PixelFormat.Format1bppIndexed : bpp == 8 ? PixelFormat.Format8bppIndexed : bpp == 24 ? PixelFormat.Format24bppRgb : PixelFormat.Format32bppArgb;
-            var b = new Bitmap(width, height, pf);
-            if (bpp <= 8)
-            {
-                var p = b.Palette;
-                var pal = bpp == 1 ? new[] { System.Drawing.Color.Black, System.Drawing.Color.White } : GreyPalette();
-                for (int i = 0; i < p.Entries.Length && i < pal.Length; i++) p.Entries[i] = pal[i];
-                b.Palette = p;
-            }
-            var d = b.LockBits(new Rectangle(0, 0, width, height), ImageLockMode.WriteOnly, pf);
-            var row = new byte[stride];
-            for (int y = 0; y < height; y++) { Marshal.Copy(mem + y * stride, row, 0, stride); Marshal.Copy(row, 0, d.Scan0 + y * d.Stride, stride); }
+            var b = bpp <= 8 ? FromIndices(new byte[width * height], width, height, bpp, bpp == 1 ? new[] { System.Drawing.Color.Black, System.Drawing.Color.White } : GreyPalette())
+                : new Bitmap(width, height, Pf(bpp));
+            var d = b.LockBits(new Rectangle(0, 0, width, height), ImageLockMode.WriteOnly, Pf(bpp));
+            CopyRows(mem, stride, d.Scan0, d.Stride, height, stride);
             b.UnlockBits(d);
             Marshal.FreeHGlobal(mem);
             Bitmap = b;
-            BitmapChanged();
         }
 
         // ---- overlays ----
 
-        /// <summary>Draws src over this picture at (x, y) with opacity percent; with BackColorOn, src pixels of the back colour stay out.</summary>
+        // Draws src over this picture at (x, y) with opacity percent; with BackColorOn, src pixels of the back colour stay out.
         public void Overlay(THBImageEdit src, int x, int y, int opacity, bool percent)
         {
             double a = Math.Max(0, Math.Min(1, percent ? opacity / 100.0 : opacity / 255.0));
-            int w = Width, h = Height, sw = src.Width, sh = src.Height, key = BackColor.ToArgb() & 0xFFFFFF;
-            int[] d = Argb(), s = src.Argb();
-            for (int yy = Math.Max(0, y); yy < Math.Min(h, y + sh); yy++)
-                for (int xx = Math.Max(0, x); xx < Math.Min(w, x + sw); xx++)
-                {
-                    int c = s[(yy - y) * sw + xx - x];
-                    if (BackColorOn && (c & 0xFFFFFF) == key) continue;
-                    d[yy * w + xx] = Mix(d[yy * w + xx], c, a * ((c >> 24) & 255) / 255.0);
-                }
-            SetArgb(d, w, h);
+            int key = BackColor.ToArgb() & 0xFFFFFF;
+            Blend(src, x, y, (c, i) => BackColorOn && (c & 0xFFFFFF) == key ? 0 : a * Px.A(c) / 255.0);
         }
 
-        /// <summary>Draws overlay over this picture at (x, y), each pixel weighted by the grey value of the 8-bit mask.</summary>
+        // Draws overlay over this picture at (x, y), each pixel weighted by the grey value of the 8-bit mask.
         public void OverlayWith8BitMask(THBImageEdit overlay, THBImageEdit mask, int x, int y)
         {
             if (Bpp(mask.Bmp) != 8) throw new ArgumentException("The mask must be an 8-bit picture.");
             if (mask.Width != overlay.Width || mask.Height != overlay.Height) throw new ArgumentException("The mask and the overlay must have the same size.");
-            int w = Width, h = Height, sw = overlay.Width, sh = overlay.Height;
-            int[] d = Argb(), s = overlay.Argb(), m = mask.Argb();
+            var m = mask.Argb();
+            Blend(overlay, x, y, (c, i) => (m[i] & 255) / 255.0);
+        }
+
+        private void Blend(THBImageEdit src, int x, int y, Func<int, int, double> weight)
+        {
+            int w = Width, h = Height, sw = src.Width, sh = src.Height;
+            int[] d = Argb(), s = src.Argb();
             for (int yy = Math.Max(0, y); yy < Math.Min(h, y + sh); yy++)
                 for (int xx = Math.Max(0, x); xx < Math.Min(w, x + sw); xx++)
                 {
                     int i = (yy - y) * sw + xx - x;
-                    d[yy * w + xx] = Mix(d[yy * w + xx], s[i], (m[i] & 255) / 255.0);
+                    d[yy * w + xx] = Px.Mix(d[yy * w + xx], s[i], weight(s[i], i));
                 }
             SetArgb(d, w, h);
-        }
-
-        internal static int Mix(int a, int b, double t)
-        {
-            int r = (int)Math.Round(((a >> 16) & 255) * (1 - t) + ((b >> 16) & 255) * t);
-            int g = (int)Math.Round(((a >> 8) & 255) * (1 - t) + ((b >> 8) & 255) * t);
-            int bl = (int)Math.Round((a & 255) * (1 - t) + (b & 255) * t);
-            return (int)(a & 0xFF000000) | (r << 16) | (g << 8) | bl;
         }
 
         // ---- saving ----
@@ -189,12 +170,10 @@ namespace THB
         public void SavePictureToFile(string file, thbImgFormat format)
         {
             file = Paths.Fix(file);
-            if (format == thbImgFormat.Auto) format = FormatFromExtension(file);
-            using (var s = new FileStream(file, FileMode.Create, FileAccess.Write))
-                ImageCodecs.Save(new[] { this }, s, format, FileFormatSettings);
+            Write(file, new[] { this }, format);
         }
 
-        /// <summary>Writes the pictures of images (THBImageEdit objects) as the pages of one TIFF or PDF file.</summary>
+        // Writes the pictures of images (THBImageEdit objects) as the pages of one TIFF or PDF file.
         public void SavePictureMultiToFile(THBArrayObject images, string file, thbImgFormat format, bool append)
         {
             file = Paths.Fix(file);
@@ -214,37 +193,27 @@ namespace THB
             }
             if (pages.Count == 0) throw new ArgumentException("There are no pictures to save.");
             if (format != thbImgFormat.TIF && format != thbImgFormat.PDF) throw new NotSupportedException("Only TIFF and PDF files hold several pages.");
-            using (var s = new FileStream(file, FileMode.Create, FileAccess.Write))
-                ImageCodecs.Save(pages.ToArray(), s, format, FileFormatSettings);
+            Write(file, pages.ToArray(), format);
         }
 
-        internal static thbImgFormat FormatFromExtension(string file)
+        // Encodes in memory first, so that a failure leaves an existing file as it was.
+        private void Write(string file, THBImageEdit[] pages, thbImgFormat format)
         {
-            switch (Path.GetExtension(file).ToLowerInvariant())
-            {
-                case ".bmp": return thbImgFormat.BMP;
-                case ".gif": return thbImgFormat.GIF;
-                case ".pcx": return thbImgFormat.PCX;
-                case ".jpg": case ".jpeg": return thbImgFormat.JPG;
-                case ".tif": case ".tiff": return thbImgFormat.TIF;
-                case ".png": return thbImgFormat.PNG;
-                case ".tga": return thbImgFormat.TGA;
-                case ".psd": return thbImgFormat.PSD;
-                case ".pdf": return thbImgFormat.PDF;
-                default: throw new NotSupportedException("The format of '" + file + "' can't be told from its extension.");
-            }
+            var ms = new MemoryStream();
+            ImageCodecs.Save(pages, ms, format, FileFormatSettings);
+            File.WriteAllBytes(file, ms.ToArray());
         }
 
         // ---- printing ----
 
-        /// <summary>Prints the whole picture into rect (in the units of unit) placed as asked.</summary>
+        // Prints the whole picture into rect (in the units of unit) placed as asked.
         public void PrintPicAligned(Graphics g, Rectangle rect, THBGraphicsUnitType unit, bool keepAspect, thbPosition position, thbStretch stretch)
         {
             var b = Bmp;
             DrawAligned(g, rect, keepAspect, position, stretch, unit.PerInch / Dpi(b.HorizontalResolution), unit.PerInch / Dpi(b.VerticalResolution));
         }
 
-        /// <summary>Prints the part (in pixels) of the picture into rect, as large as fits with its aspect kept.</summary>
+        // Prints the part (in pixels) of the picture into rect, as large as fits with its aspect kept.
         public void PrintPart(Graphics g, Rectangle rect, THBGraphicsUnitType unit, Rectangle part)
         {
             var b = Bmp;
@@ -267,17 +236,17 @@ namespace THB
         public bool BMPUseRLE { get; set; }
         internal string[] PdfInfo = new string[7];
 
-        /// <summary>The document information of PDF files: title, creation date, author, creator, subject, producer, keywords.</summary>
+        // The document information of PDF files: title, creation date, author, creator, subject, producer, keywords.
         public void PDFSettings(string title, string creationDate, string author, string creator, string subject, string producer, string keywords)
         {
             PdfInfo = new[] { title, creationDate, author, creator, subject, producer, keywords };
         }
 
-        /// <summary>Settings of the JPEG2000 filter DLL; they take effect only through that DLL.</summary>
+        // Settings of the JPEG2000 filter DLL; they take effect only through that DLL.
         public void JPEG2000Settings(thbJpeg2000FileFormat fileFormat, int layers, thbJpeg2000WaveletFilter wavelet, thbJpeg2000Progression progression,
             thbJpeg2000QualityStyle qualityStyle, int a, int b, int c, int d, int rate, int e, int f) { }
 
-        /// <summary>Settings of the JBIG2 filter DLL; they take effect only through that DLL.</summary>
+        // Settings of the JBIG2 filter DLL; they take effect only through that DLL.
         public void JBIG2Settings(bool lossy, thbJbig2ExportFormat exportFormat, thbJbig2BitmapCoder coder, thbJbig2GenericTemplate genericTemplate,
             thbJbig2SymbolTemplate symbolTemplate, bool refine, thbJbig2SymbolMatch match, int threshold) { }
     }
@@ -287,7 +256,7 @@ namespace THB
         private readonly THBImageEdit ie_;
         internal THBImageProperties(THBImageEdit ie) { ie_ = ie; }
 
-        /// <summary>Whether the picture has the property: TRANSPARENTCOLOR (a transparent palette entry or pixel).</summary>
+        // Whether the picture has the property: TRANSPARENTCOLOR (a transparent palette entry or pixel).
         public bool GetHas(string name)
         {
             if (!string.Equals(name, "TRANSPARENTCOLOR", StringComparison.OrdinalIgnoreCase)) throw Paths.Missing("THBImageProperties.GetHas(\"" + name + "\")");
@@ -311,14 +280,14 @@ namespace THB
         public THBSize PixelToTwipsImg(THBSize px) { return Scale(px, 1440); }
         public THBSize PixelToHiMetricImg(THBSize px) { return Scale(px, 2540); }
 
-        /// <summary>At the picture's DPI (96 while it is empty, as on the screen).</summary>
+        // At the picture's DPI (96 while it is empty, as on the screen).
         private THBSize Scale(THBSize px, double perInch)
         {
             var b = ie_.Bitmap;
             return new THBSize { CX = (int)Math.Round(px.CX * perInch / THBImageEdit.Dpi(b == null ? 0 : b.HorizontalResolution)), CY = (int)Math.Round(px.CY * perInch / THBImageEdit.Dpi(b == null ? 0 : b.VerticalResolution)) };
         }
 
-        /// <summary>The pixels of the picture under a rectangle of its layer's natural world (the pixel grid), clipped to the picture.</summary>
+        // The pixels of the picture under a rectangle of its layer's natural world (the pixel grid), clipped to the picture.
         public THBRect WorldToPixelRc(THBRectd world)
         {
             var b = ie_.Bmp;
@@ -333,7 +302,7 @@ namespace THB
         private readonly THBImageEdit ie_;
         internal THBImageEditClipboard(THBImageEdit ie) { ie_ = ie; }
 
-        /// <summary>Puts the picture on the clipboard as a bitmap and as PNG data (which Mono's X11 clipboard hands back).</summary>
+        // Puts the picture on the clipboard as a bitmap and as PNG data (which Mono's X11 clipboard hands back).
         public void CopyTo()
         {
             var d = new System.Windows.Forms.DataObject();

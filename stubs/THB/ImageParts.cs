@@ -4,10 +4,10 @@ using System;
 using System.Drawing;
 using System.Drawing.Drawing2D;
 using System.Drawing.Imaging;
+using System.Linq;
 
 namespace THB
 {
-    /// <summary>Pixel helpers shared by the edit parts.</summary>
     internal static class Px
     {
         internal static int R(int c) { return (c >> 16) & 255; }
@@ -17,7 +17,7 @@ namespace THB
         internal static int Rgb(int a, double r, double g, double b) { return (a << 24) | (Clamp(r) << 16) | (Clamp(g) << 8) | Clamp(b); }
         internal static int A(int c) { return (c >> 24) & 255; }
 
-        /// <summary>Applies f to each channel of each pixel (alpha kept).</summary>
+        // Applies f to each channel of each pixel (alpha kept).
         internal static int[] Map(int[] px, Func<int, int> f)
         {
             var lut = new int[256];
@@ -27,8 +27,8 @@ namespace THB
             return o;
         }
 
-        /// <summary>Convolves each channel with the kw x kh kernel k (edge pixels repeated): (sum / div) + bias, made absolute when asked.</summary>
-        internal static int[] Convolve(THBImageEdit ie, int[] px, int w, int h, double[] k, int kw, int kh, double div, double bias, bool abs)
+        // Convolves each channel with the kw x kh kernel k (edge pixels repeated), divided by div, made absolute when asked.
+        internal static int[] Convolve(THBImageEdit ie, int[] px, int w, int h, double[] k, int kw, int kh, double div, bool abs)
         {
             var o = new int[px.Length];
             ie.Rows(h, y =>
@@ -44,7 +44,7 @@ namespace THB
                             int c = px[Math.Min(h - 1, Math.Max(0, y + j - kh / 2)) * w + Math.Min(w - 1, Math.Max(0, x + i - kw / 2))];
                             r += f * R(c); g += f * G(c); b += f * B(c);
                         }
-                    r = r / div + bias; g = g / div + bias; b = b / div + bias;
+                    r /= div; g /= div; b /= div;
                     if (abs) { r = Math.Abs(r); g = Math.Abs(g); b = Math.Abs(b); }
                     o[y * w + x] = Rgb(A(px[y * w + x]), r, g, b);
                 }
@@ -52,7 +52,7 @@ namespace THB
             return o;
         }
 
-        /// <summary>Per channel rank filter over a kw x kh window: 0 = minimum, 1 = median, 2 = maximum.</summary>
+        // Per channel rank filter over a kw x kh window: 0 = minimum, 1 = median, 2 = maximum.
         internal static int[] Rank(THBImageEdit ie, int[] px, int w, int h, int kw, int kh, int kind)
         {
             var o = new int[px.Length];
@@ -76,21 +76,14 @@ namespace THB
             return o;
         }
 
-        /// <summary>Mixes a filtered result into the original: power 100 gives the result, 0 the original.</summary>
-        internal static int[] Blend(int[] orig, int[] res, double power)
-        {
-            double t = power / 100.0;
-            var o = new int[orig.Length];
-            for (int i = 0; i < o.Length; i++)
-            {
-                int a = orig[i], b = res[i];
-                o[i] = Rgb(A(a), R(a) + (R(b) - R(a)) * t, G(a) + (G(b) - G(a)) * t, B(a) + (B(b) - B(a)) * t);
-            }
-            return o;
-        }
+        // a moved towards b by t (0 gives a, 1 gives b, more goes beyond, clipped); a's alpha stays.
+        internal static int Mix(int a, int b, double t) { return Rgb(A(a), R(a) + (R(b) - R(a)) * t, G(a) + (G(b) - G(a)) * t, B(a) + (B(b) - B(a)) * t); }
 
-        /// <summary>The bitmap transformed by m onto a w x h canvas of the back colour: each pixel sampled from src
-        /// by mode (0 nearest, 1 bilinear, 2 bicubic, 3 supersampling over the pixel's footprint).</summary>
+        // Mixes a filtered result into the original: power 100 gives the result, 0 the original.
+        internal static int[] Blend(int[] orig, int[] res, double power) { return orig.Select((c, i) => Mix(c, res[i], power / 100.0)).ToArray(); }
+
+        // The bitmap transformed by m onto a w x h canvas of the back colour: each pixel sampled from src
+        // by mode (0 nearest, 1 bilinear, 2 bicubic, 3 supersampling over the pixel's footprint).
         internal static Bitmap Transform(Bitmap src, int w, int h, Matrix m, int mode, Color back)
         {
             int sw = src.Width, sh = src.Height, bk = back.ToArgb();
@@ -116,7 +109,7 @@ namespace THB
             return THBImageStandard.FromArgb(o, w, h, 32, null, src);
         }
 
-        /// <summary>The colour at (x, y) of a w x h picture (pixel centres at whole numbers); outside it the back colour.</summary>
+        // The colour at (x, y) of a w x h picture (pixel centres at whole numbers); outside it the back colour.
         internal static int Sample(int[] p, int w, int h, double x, double y, int mode, int back)
         {
             if (x < -0.5 || y < -0.5 || x > w - 0.5 || y > h - 0.5) return back;
@@ -124,7 +117,7 @@ namespace THB
             if (mode == 0) return at((int)Math.Round(x), (int)Math.Round(y));
             int x0 = (int)Math.Floor(x), y0 = (int)Math.Floor(y);
             double fx = x - x0, fy = y - y0;
-            if (mode == 1) return THBImageEdit.Mix(THBImageEdit.Mix(at(x0, y0), at(x0 + 1, y0), fx), THBImageEdit.Mix(at(x0, y0 + 1), at(x0 + 1, y0 + 1), fx), fy);
+            if (mode == 1) return Px.Mix(Px.Mix(at(x0, y0), at(x0 + 1, y0), fx), Px.Mix(at(x0, y0 + 1), at(x0 + 1, y0 + 1), fx), fy);
             var s = new double[4];
             for (int j = -1; j <= 2; j++)
             {
@@ -145,6 +138,8 @@ namespace THB
             return t <= 1 ? 1.5 * t * t * t - 2.5 * t * t + 1 : t < 2 ? -0.5 * t * t * t + 2.5 * t * t - 4 * t + 2 : 0;
         }
 
+        internal static readonly double[] Box = { 1, 1, 1, 1, 1, 1, 1, 1, 1 };
+
         internal static int Grey(int c) { int l = THBImageStandard.Lum(c); return (c & unchecked((int)0xFF000000)) | (l << 16) | (l << 8) | l; }
     }
 
@@ -153,32 +148,30 @@ namespace THB
         private readonly THBImageEdit ie_;
         internal THBImageEditFilter(THBImageEdit ie) { ie_ = ie; }
 
-        private static readonly double[] Box = { 1, 1, 1, 1, 1, 1, 1, 1, 1 };
-
         private void Apply(Func<int[], int, int, int[]> f)
         {
             int w = ie_.Width, h = ie_.Height;
             ie_.SetArgb(f(ie_.Argb(), w, h), w, h);
         }
 
-        /// <summary>Unsharp masking: power percent of the difference to the 3x3 mean is added.</summary>
+        // Unsharp masking: power percent of the difference to the 3x3 mean is added.
         public void Sharpen(double power)
         {
-            Apply((p, w, h) => Px.Blend(p, Px.Convolve(ie_, p, w, h, new double[] { -1, -1, -1, -1, 17, -1, -1, -1, -1 }, 3, 3, 9, 0, false), power));
+            Apply((p, w, h) => Px.Blend(p, Px.Convolve(ie_, p, w, h, new double[] { -1, -1, -1, -1, 17, -1, -1, -1, -1 }, 3, 3, 9, false), power));
         }
 
-        /// <summary>3x3 mean; power percent of the way from the picture to the mean.</summary>
-        public void Blur(double power) { Apply((p, w, h) => Px.Blend(p, Px.Convolve(ie_, p, w, h, Box, 3, 3, 9, 0, false), power)); }
+        // 3x3 mean; power percent of the way from the picture to the mean.
+        public void Blur(double power) { Apply((p, w, h) => Px.Blend(p, Px.Convolve(ie_, p, w, h, Px.Box, 3, 3, 9, false), power)); }
 
         public void BlurMedian() { Apply((p, w, h) => Px.Rank(ie_, p, w, h, 3, 3, 1)); }
 
-        /// <summary>Sobel gradient magnitude of each channel, scaled by power percent.</summary>
+        // Sobel gradient magnitude of each channel, scaled by power percent.
         public void EdgeDetection(double power)
         {
             Apply((p, w, h) =>
             {
-                var gx = Px.Convolve(ie_, p, w, h, new double[] { -1, 0, 1, -2, 0, 2, -1, 0, 1 }, 3, 3, 1, 0, true);
-                var gy = Px.Convolve(ie_, p, w, h, new double[] { -1, -2, -1, 0, 0, 0, 1, 2, 1 }, 3, 3, 1, 0, true);
+                var gx = Px.Convolve(ie_, p, w, h, new double[] { -1, 0, 1, -2, 0, 2, -1, 0, 1 }, 3, 3, 1, true);
+                var gy = Px.Convolve(ie_, p, w, h, new double[] { -1, -2, -1, 0, 0, 0, 1, 2, 1 }, 3, 3, 1, true);
                 var o = new int[p.Length];
                 double s = power / 100.0;
                 for (int i = 0; i < o.Length; i++)
@@ -187,33 +180,29 @@ namespace THB
             });
         }
 
-        /// <summary>Smooths only the pixels on a contrast edge (brightness step over 32 to a neighbour).</summary>
+        // Smooths only the pixels on a contrast edge (brightness step over 32 to a neighbour).
         public void Antialias()
         {
             Apply((p, w, h) =>
             {
-                var s = Px.Convolve(ie_, p, w, h, new double[] { 1, 2, 1, 2, 4, 2, 1, 2, 1 }, 3, 3, 16, 0, false);
+                var s = Px.Convolve(ie_, p, w, h, new double[] { 1, 2, 1, 2, 4, 2, 1, 2, 1 }, 3, 3, 16, false);
                 var o = (int[])p.Clone();
+                Func<int, int, int, bool> step = (i, x, y) => x >= 0 && y >= 0 && x < w && y < h && Math.Abs(THBImageStandard.Lum(p[y * w + x]) - THBImageStandard.Lum(p[i])) > 32;
                 for (int y = 0; y < h; y++)
                     for (int x = 0; x < w; x++)
-                    {
-                        int l = THBImageStandard.Lum(p[y * w + x]);
-                        bool edge = (x + 1 < w && Math.Abs(THBImageStandard.Lum(p[y * w + x + 1]) - l) > 32) || (y + 1 < h && Math.Abs(THBImageStandard.Lum(p[(y + 1) * w + x]) - l) > 32)
-                            || (x > 0 && Math.Abs(THBImageStandard.Lum(p[y * w + x - 1]) - l) > 32) || (y > 0 && Math.Abs(THBImageStandard.Lum(p[(y - 1) * w + x]) - l) > 32);
-                        if (edge) o[y * w + x] = s[y * w + x];
-                    }
+                        if (step(y * w + x, x + 1, y) || step(y * w + x, x - 1, y) || step(y * w + x, x, y + 1) || step(y * w + x, x, y - 1)) o[y * w + x] = s[y * w + x];
                 return o;
             });
         }
 
-        /// <summary>Convolution with the user's width x height mask divided by divisor, mixed in at power percent; clip keeps 0..255, absolute takes |value|.</summary>
+        // Convolution with the user's width x height mask divided by divisor, mixed in at power percent; clip keeps 0..255, absolute takes |value|.
         public void UserDefined(THBArrayLong mask, int divisor, int width, int height, double power, bool clip, bool absolute)
         {
             if (mask.Size < width * height) throw new ArgumentException("The mask needs " + width * height + " values.");
             if (divisor == 0) throw new ArgumentException("The divisor can't be 0.");
             var k = new double[width * height];
             for (int i = 0; i < k.Length; i++) k[i] = mask.GetAt(i);
-            Apply((p, w, h) => Px.Blend(p, Px.Convolve(ie_, p, w, h, k, width, height, divisor, 0, absolute), power));
+            Apply((p, w, h) => Px.Blend(p, Px.Convolve(ie_, p, w, h, k, width, height, divisor, absolute), power));
         }
     }
 
@@ -222,7 +211,7 @@ namespace THB
         private readonly THBImageEdit ie_;
         internal THBImageEditColor(THBImageEdit ie) { ie_ = ie; }
 
-        /// <summary>Turns the hue by hue degrees and changes saturation and brightness by sat and bright percent.</summary>
+        // Turns the hue by hue degrees and changes saturation and brightness by sat and bright percent.
         public void HSVAdjustment(int hue, int sat, int bright)
         {
             int w = ie_.Width, h = ie_.Height;
@@ -231,50 +220,31 @@ namespace THB
             {
                 var c = System.Drawing.Color.FromArgb(p[i]);
                 double hh = c.GetHue() + hue, max = Math.Max(c.R, Math.Max(c.G, c.B)) / 255.0, min = Math.Min(c.R, Math.Min(c.G, c.B)) / 255.0;
-                double v = max, s = max == 0 ? 0 : (max - min) / max;
-                s = Math.Max(0, Math.Min(1, s * (1 + sat / 100.0)));
-                v = Math.Max(0, Math.Min(1, v * (1 + bright / 100.0)));
-                hh = ((hh % 360) + 360) % 360;
-                int hi = (int)(hh / 60) % 6;
-                double f = hh / 60 - Math.Floor(hh / 60), pp = v * (1 - s), q = v * (1 - f * s), t = v * (1 - (1 - f) * s);
-                double r = 0, g = 0, b = 0;
-                switch (hi) { case 0: r = v; g = t; b = pp; break; case 1: r = q; g = v; b = pp; break; case 2: r = pp; g = v; b = t; break; case 3: r = pp; g = q; b = v; break; case 4: r = t; g = pp; b = v; break; default: r = v; g = pp; b = q; break; }
-                p[i] = Px.Rgb(c.A, r * 255, g * 255, b * 255);
+                double v = Math.Max(0, Math.Min(1, max * (1 + bright / 100.0))), s = Math.Max(0, Math.Min(1, (max == 0 ? 0 : (max - min) / max) * (1 + sat / 100.0)));
+                Func<int, double> f = n => { double k = (n + ((hh % 360) + 360) % 360 / 60) % 6; return 255 * (v - v * s * Math.Max(0, Math.Min(k, Math.Min(4 - k, 1)))); };
+                p[i] = Px.Rgb(c.A, f(5), f(3), f(1));
             }
             ie_.SetArgb(p, w, h);
         }
 
-        /// <summary>Halves the picture, each 2x2 block averaged into one 8-bit grey pixel.</summary>
+        // Half the size in 8-bit grey, each pixel the mean of its 2x2 block.
         public void ScaleToGray()
         {
             int w = ie_.Width, h = ie_.Height, nw = Math.Max(1, w / 2), nh = Math.Max(1, h / 2);
-            var p = ie_.Argb();
-            var o = new int[nw * nh];
-            for (int y = 0; y < nh; y++)
-                for (int x = 0; x < nw; x++)
-                {
-                    int sum = 0, n = 0;
-                    for (int j = 0; j < 2; j++) for (int i = 0; i < 2; i++)
-                        {
-                            int xx = Math.Min(w - 1, x * 2 + i), yy = Math.Min(h - 1, y * 2 + j);
-                            sum += THBImageStandard.Lum(p[yy * w + xx]); n++;
-                        }
-                    int l = sum / n;
-                    o[y * nw + x] = unchecked((int)0xFF000000) | (l << 16) | (l << 8) | l;
-                }
-            ie_.SetArgb(o, nw, nh, 8);
+            var m = new Matrix();
+            m.Scale((float)nw / w, (float)nh / h);
+            var o = Px.Transform(ie_.Bmp, nw, nh, m, 3, System.Drawing.Color.White);
+            ie_.SetArgb(THBImageStandard.Argb(o), nw, nh, 8);
         }
 
-        /// <summary>1 bit per pixel: brightness from 128 up is white.</summary>
+        // 1 bit per pixel: brightness from 128 up is white.
         public void ConvertToBlackWhite() { ConvertToBPP(thbBitsPerPixel.BPP_1, thbDither.NO_DITHER, false); }
 
-        /// <summary>Grey pixels at the picture's own depth.</summary>
         public void Grayscale() { var p = ie_.Argb(); for (int i = 0; i < p.Length; i++) p[i] = Px.Grey(p[i]); ie_.SetArgb(p, ie_.Width, ie_.Height); }
 
-        /// <summary>8 bits per pixel with a grey palette.</summary>
         public void Grayscale8Bit() { ie_.SetArgb(ie_.Argb(), ie_.Width, ie_.Height, 8); }
 
-        /// <summary>Converts to 1, 8, 24 or 32 bits per pixel; 1 and 8 bits with the dither asked, 8 bits with an optimised palette or a fixed 6x7x6 one.</summary>
+        // Converts to 1, 8, 24 or 32 bits per pixel; 1 and 8 bits with the dither asked, 8 bits with an optimised palette or a fixed 6x7x6 one.
         public void ConvertToBPP(thbBitsPerPixel bpp, thbDither dither, bool optimizePalette)
         {
             int n = (int)bpp, w = ie_.Width, h = ie_.Height;
@@ -337,24 +307,17 @@ namespace THB
             return pal;
         }
 
-        /// <summary>The 256 most frequent colours at 5 bits per channel.</summary>
+        // The 256 most frequent colours at 5 bits per channel.
         private static System.Drawing.Color[] Popular(int[] p)
         {
             var count = new int[32768];
             foreach (int c in p) count[((Px.R(c) >> 3) << 10) | ((Px.G(c) >> 3) << 5) | (Px.B(c) >> 3)]++;
-            var keys = new int[32768];
-            for (int i = 0; i < keys.Length; i++) keys[i] = i;
-            Array.Sort((int[])count.Clone(), keys);
-            var pal = new System.Drawing.Color[256];
-            for (int i = 0; i < 256; i++)
-            {
-                int k = keys[32767 - i];
-                pal[i] = count[k] == 0 && i > 0 ? pal[i - 1] : System.Drawing.Color.FromArgb((k >> 10) * 255 / 31, ((k >> 5) & 31) * 255 / 31, (k & 31) * 255 / 31);
-            }
+            var pal = Enumerable.Range(0, 32768).OrderByDescending(k => count[k]).Take(256)
+                .Select(k => System.Drawing.Color.FromArgb((k >> 10) * 255 / 31, ((k >> 5) & 31) * 255 / 31, (k & 31) * 255 / 31)).ToArray();
             return pal;
         }
 
-        /// <summary>Pixels whose channels all lie within tolerance of oldColor (THB colours) become newColor.</summary>
+        // Pixels whose channels all lie within tolerance of oldColor (THB colours) become newColor.
         public void ReplaceColor(int oldColor, int newColor, int tolerance, bool useAlpha, int reserved)
         {
             var o = THBImageStandard.FromTHBColor(oldColor);
@@ -377,7 +340,7 @@ namespace THB
 
         public void Invert() { ie_.SetArgb(Px.Map(ie_.Argb(), v => 255 - v), ie_.Width, ie_.Height); }
 
-        /// <summary>Scales to width x height; quality picks bicubic over nearest neighbour.</summary>
+        // Scales to width x height; quality picks bicubic over nearest neighbour.
         public void Resize(int width, int height, bool quality)
         {
             if (width <= 0 || height <= 0) throw new ArgumentException("The new size must be at least 1x1 pixel.");
@@ -387,17 +350,16 @@ namespace THB
             Replace(Px.Transform(src, width, height, m, quality ? 2 : 0, System.Drawing.Color.White));
         }
 
-        /// <summary>Replaces the pixels with b's, keeping the depth.</summary>
         internal void Replace(Bitmap b) { ie_.SetArgb(THBImageStandard.Argb(b), b.Width, b.Height); b.Dispose(); }
 
-        /// <summary>brightness and contrast in percent (-100..100).</summary>
+        // brightness and contrast in percent (-100..100).
         public void BrightnessAndContrast(double brightness, double contrast)
         {
             double f = 1 + contrast / 100.0, add = brightness * 2.55;
             ie_.SetArgb(Px.Map(ie_.Argb(), v => Px.Clamp((v - 128) * f + 128 + add)), ie_.Width, ie_.Height);
         }
 
-        /// <summary>Keeps the pixels from (left, top) up to, not including, (right, bottom).</summary>
+        // Keeps the pixels from (left, top) up to, not including, (right, bottom).
         public void Crop(int left, int top, int right, int bottom)
         {
             var b = ie_.Bmp;
@@ -419,7 +381,7 @@ namespace THB
             ie_.Bitmap = b;
         }
 
-        /// <summary>Turns the picture clockwise by degrees; the canvas grows to hold it, corners filled white.</summary>
+        // Turns the picture clockwise by degrees; the canvas grows to hold it, corners filled white.
         public void Rotate(double degrees)
         {
             double d = ((degrees % 360) + 360) % 360;
@@ -442,7 +404,7 @@ namespace THB
             return Px.Transform(src, w, h, m, mode, System.Drawing.Color.White);
         }
 
-        /// <summary>Stretches the brightness range to 0..255 for all channels alike, leaving out the darkest low and brightest high per mille.</summary>
+        // Stretches the brightness range to 0..255 for all channels alike, leaving out the darkest low and brightest high per mille.
         public void AutoContrast(int low, int high)
         {
             var p = ie_.Argb();
@@ -452,7 +414,7 @@ namespace THB
             ie_.SetArgb(Px.Map(p, v => Stretch(v, lo, hi)), ie_.Width, ie_.Height);
         }
 
-        /// <summary>Stretches each channel on its own to 0..255, leaving out the darkest low and brightest high per mille.</summary>
+        // Stretches each channel on its own to 0..255, leaving out the darkest low and brightest high per mille.
         public void AutoLevels(int low, int high)
         {
             var p = ie_.Argb();
@@ -498,14 +460,14 @@ namespace THB
 
         public void Invert() { Change((i, c) => System.Drawing.Color.FromArgb(c.A, 255 - c.R, 255 - c.G, 255 - c.B)); }
 
-        /// <summary>Entry i becomes grey level i (or, at 1 bit, black then white).</summary>
+        // Entry i becomes grey level i (or, at 1 bit, black then white).
         public void ToGrayscale()
         {
             int n = ie_.Bmp.Palette.Entries.Length;
             Change((i, c) => { int v = n <= 1 ? 0 : i * 255 / (n - 1); return System.Drawing.Color.FromArgb(v, v, v); });
         }
 
-        /// <summary>Entry 0 black, entry 1 white (the rest of an 8-bit palette unchanged).</summary>
+        // Entry 0 black, entry 1 white (the rest of an 8-bit palette unchanged).
         public void ToBlackWhite() { Change((i, c) => i == 0 ? System.Drawing.Color.Black : i == 1 ? System.Drawing.Color.White : c); }
 
         public bool IsLightColFirstAndDarkColSecond
@@ -524,11 +486,11 @@ namespace THB
         private readonly THBImageEdit ie_;
         internal THBImageEditMask(THBImageEdit ie) { ie_ = ie; }
 
-        /// <summary>The 8-bit mask: 255 where the picture shows, 0 where it is transparent.</summary>
+        // The 8-bit mask: 255 where the picture shows, 0 where it is transparent.
         public THBImageEdit Mask1 { get; private set; }
         public bool HasMask1 { get { return Mask1 != null; } }
 
-        /// <summary>Makes Mask1 from the pixels of the given THB colour (transparent) and all others (opaque).</summary>
+        // Makes Mask1 from the pixels of the given THB colour (transparent) and all others (opaque).
         public void CreateMaskFromTransparentColor(int color)
         {
             int key = THBImageStandard.FromTHBColor(color).ToArgb() & 0xFFFFFF;
@@ -545,16 +507,16 @@ namespace THB
         private readonly THBImageEdit ie_;
         internal THBImageEditShadow(THBImageEdit ie) { ie_ = ie; }
 
-        /// <summary>Direction the shadow falls in, degrees counter-clockwise from the right.</summary>
+        // Direction the shadow falls in, degrees counter-clockwise from the right.
         public int Angle { get; set; } = 45;
-        /// <summary>How far the shadow falls, in percent of a tenth of the picture's smaller side.</summary>
+        // How far the shadow falls, in percent of a tenth of the picture's smaller side.
         public int Distance { get; set; } = 100;
-        /// <summary>Softness of the shadow's edge, in pixels of blur.</summary>
+        // Softness of the shadow's edge, in pixels of blur.
         public int Size { get; set; } = 5;
-        /// <summary>The 8-bit mask of the object casting the shadow (255 = object).</summary>
+        // The 8-bit mask of the object casting the shadow (255 = object).
         public THBImageEdit Mask { get; set; }
 
-        /// <summary>The picture on a white canvas grown by the offset, with a soft grey shadow of the mask behind it.</summary>
+        // The picture on a white canvas grown by the offset, with a soft grey shadow of the mask behind it.
         public THBImageEdit Result
         {
             get
@@ -565,40 +527,21 @@ namespace THB
                 double dist = Distance / 100.0 * Math.Min(w, h) / 10.0, a = Angle * Math.PI / 180;
                 int dx = (int)Math.Round(dist * Math.Cos(a)), dy = (int)Math.Round(-dist * Math.Sin(a));
                 int nw = w + Math.Abs(dx), nh = h + Math.Abs(dy), ox = dx < 0 ? -dx : 0, oy = dy < 0 ? -dy : 0;
-                var m = Mask.Argb();
-                var sh = new double[nw * nh];
-                for (int y = 0; y < h; y++) for (int x = 0; x < w; x++) sh[(y + oy + dy) * nw + x + ox + dx] = (m[y * w + x] & 255) / 255.0;
-                for (int r = 0; r < Math.Max(0, Size); r++) sh = BoxBlur(sh, nw, nh);
-                var p = ie_.Argb();
-                var o = new int[nw * nh];
-                for (int i = 0; i < o.Length; i++) { int v = Px.Clamp(255 - sh[i] * 160); o[i] = Px.Rgb(255, v, v, v); }
+                int[] m = Mask.Argb(), p = ie_.Argb(), o = new int[nw * nh];
+                for (int i = 0; i < o.Length; i++) o[i] = -1;
+                for (int y = 0; y < h; y++) for (int x = 0; x < w; x++) o[(y + oy + dy) * nw + x + ox + dx] = Px.Rgb(255, 255 - (m[y * w + x] & 255) * 0.6, 0, 0);
+                for (int r = 0; r < Math.Max(0, Size); r++) o = Px.Convolve(ie_, o, nw, nh, Px.Box, 3, 3, 9, false);
+                for (int i = 0; i < o.Length; i++) o[i] = Px.Rgb(255, Px.R(o[i]), Px.R(o[i]), Px.R(o[i]));
                 for (int y = 0; y < h; y++)
                     for (int x = 0; x < w; x++)
                     {
                         int i = (y + oy) * nw + x + ox;
-                        o[i] = THBImageEdit.Mix(o[i], p[y * w + x], (m[y * w + x] & 255) / 255.0) | unchecked((int)0xFF000000);
+                        o[i] = Px.Mix(o[i], p[y * w + x], (m[y * w + x] & 255) / 255.0) | unchecked((int)0xFF000000);
                     }
                 var res = new THBImageEdit();
                 res.Bitmap = THBImageStandard.FromArgb(o, nw, nh, 24, null, ie_.Bmp);
                 return res;
             }
-        }
-
-        private static double[] BoxBlur(double[] v, int w, int h)
-        {
-            var o = new double[v.Length];
-            for (int y = 0; y < h; y++)
-                for (int x = 0; x < w; x++)
-                {
-                    double s = 0; int n = 0;
-                    for (int j = -1; j <= 1; j++) for (int i = -1; i <= 1; i++)
-                        {
-                            int xx = x + i, yy = y + j;
-                            if (xx >= 0 && yy >= 0 && xx < w && yy < h) { s += v[yy * w + xx]; n++; }
-                        }
-                    o[y * w + x] = s / n;
-                }
-            return o;
         }
     }
 }

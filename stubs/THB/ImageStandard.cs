@@ -14,26 +14,23 @@ namespace THB
     {
         private int frameIndex_;
 
-        /// <summary>The pixels; null while the picture is empty.</summary>
         internal Bitmap Bitmap { get; set; }
         public thbDrawMode DrawMode { get; set; }
         public thbPosition PositionPic { get; set; }
         public thbStretch StretchPic { get; set; }
         public bool KeepAspect { get; set; }
-        /// <summary>When on, drawing fills the target rectangle with BackColor first and overlays leave BackColor out.</summary>
+        // When on, drawing fills the target rectangle with BackColor first and overlays leave BackColor out.
         public bool BackColorOn { get; set; } = true;
         internal Color BackColor = Color.White;
         internal int TimeToLoad;
 
-        /// <summary>Size and depth of the pixels last handed out by ImageMemoryDetach.</summary>
+        // Size and depth of the pixels last handed out by ImageMemoryDetach.
         internal Size DetachedSize;
         internal int DetachedBpp;
 
-        /// <summary>0 while the picture is empty.</summary>
         public int Width { get { return Bitmap != null ? Bitmap.Width : DetachedSize.Width; } }
         public int Height { get { return Bitmap != null ? Bitmap.Height : DetachedSize.Height; } }
 
-        /// <summary>The pixels, or an error when nothing is loaded.</summary>
         internal Bitmap Bmp
         {
             get
@@ -44,6 +41,11 @@ namespace THB
         }
 
         public THBViewLayer InterfaceITHBViewLayer { get { return new THBViewLayer(new ImageLayerContent(this), "Image"); } }
+
+        internal static PixelFormat Pf(int bpp)
+        {
+            return bpp == 1 ? PixelFormat.Format1bppIndexed : bpp == 8 ? PixelFormat.Format8bppIndexed : bpp == 24 ? PixelFormat.Format24bppRgb : PixelFormat.Format32bppArgb;
+        }
 
         internal static int Bpp(Bitmap b)
         {
@@ -61,30 +63,26 @@ namespace THB
 
         public void LoadPictureFromFile(string file, thbImgFormat format = thbImgFormat.Auto, int flags = 0)
         {
-            var sw = Stopwatch.StartNew();
-            byte[] data = File.ReadAllBytes(Paths.Fix(file));
-            Bitmap = Decode(data, Path.GetExtension(Paths.Fix(file)), format, frameIndex_);
-            BitmapChanged();
-            TimeToLoad = (int)sw.ElapsedMilliseconds;
+            LoadFromBytes(File.ReadAllBytes(Paths.Fix(file)), Path.GetExtension(Paths.Fix(file)));
         }
 
-        /// <summary>Sets the picture from an encoded file in memory, guessing its format from the bytes.</summary>
+        // Sets the picture from an encoded file in memory (ext helps to tell TGA and PCX).
         internal void LoadFromBytes(byte[] data, string ext)
         {
             var sw = Stopwatch.StartNew();
-            Bitmap = Decode(data, ext, thbImgFormat.Auto, frameIndex_);
-            BitmapChanged();
+            try { Bitmap = Decode(data, ext, frameIndex_); }
+            finally { frameIndex_ = 0; }
             TimeToLoad = (int)sw.ElapsedMilliseconds;
         }
 
-        internal static Bitmap Decode(byte[] data, string ext, thbImgFormat format, int frame)
+        internal static Bitmap Decode(byte[] data, string ext, int frame)
         {
             ext = (ext ?? "").ToLowerInvariant();
             if (data.Length >= 4 && data[0] == '8' && data[1] == 'B' && data[2] == 'P' && data[3] == 'S')
                 return PsdReader.ReadMerged(new MemoryStream(data));
-            if (data.Length > 128 && data[0] == 10 && data[2] == 1 && (ext == ".pcx" || format == thbImgFormat.PCX))
+            if (data.Length > 128 && data[0] == 10 && data[2] == 1 && ext == ".pcx")
                 return ImageCodecs.ReadPcx(data);
-            if (ext == ".tga" || format == thbImgFormat.TGA)
+            if (ext == ".tga")
                 return ImageCodecs.ReadTga(data);
             Image img;
             try { img = Image.FromStream(new MemoryStream(data)); }
@@ -103,12 +101,11 @@ namespace THB
             }
         }
 
-        /// <summary>A copy of the bitmap in its own pixel format, detached from any stream.</summary>
+        // A copy of the bitmap in its own pixel format, detached from any stream.
         internal static Bitmap Copy(Bitmap b)
         {
             int bpp = Bpp(b);
-            var c = FromArgb(Argb(b), b.Width, b.Height, bpp, bpp <= 8 ? b.Palette : null, b);
-            return c;
+            return FromArgb(Argb(b), b.Width, b.Height, bpp, bpp <= 8 ? b.Palette : null, b);
         }
 
         public int GetFrameCount(string file)
@@ -118,51 +115,34 @@ namespace THB
                 return img.GetFrameCount(new FrameDimension(img.FrameDimensionsList[0]));
         }
 
-        /// <summary>The frame (page of a TIFF, picture of an animated GIF) the next load reads.</summary>
+        // The frame (page of a TIFF, picture of an animated GIF) the next load reads; later loads read the first again.
         public void SetFrameIndex(int index)
         {
             if (index < 0) throw new ArgumentOutOfRangeException("index", "The frame index can't be negative.");
             frameIndex_ = index;
         }
 
-        /// <summary>Called after the pixels were replaced.</summary>
-        internal virtual void BitmapChanged() { }
-
         // ---- pixels ----
 
-        /// <summary>The pixels as 32-bit ARGB values, row by row.</summary>
         internal static int[] Argb(Bitmap b)
         {
             int w = b.Width, h = b.Height;
             var px = new int[w * h];
-            Bitmap src = b;
-            if (b.PixelFormat != PixelFormat.Format32bppArgb)
-            {
-                src = new Bitmap(w, h, PixelFormat.Format32bppArgb);
-                using (var g = Graphics.FromImage(src))
-                {
-                    g.CompositingMode = CompositingMode.SourceCopy;
-                    g.InterpolationMode = InterpolationMode.NearestNeighbor;
-                    g.PixelOffsetMode = PixelOffsetMode.Half;
-                    g.DrawImage(b, new Rectangle(0, 0, w, h), 0, 0, w, h, GraphicsUnit.Pixel);
-                }
-            }
-            var d = src.LockBits(new Rectangle(0, 0, w, h), ImageLockMode.ReadOnly, PixelFormat.Format32bppArgb);
+            var d = b.LockBits(new Rectangle(0, 0, w, h), ImageLockMode.ReadOnly, PixelFormat.Format32bppArgb);
             for (int y = 0; y < h; y++) Marshal.Copy(d.Scan0 + y * d.Stride, px, y * w, w);
-            src.UnlockBits(d);
-            if (src != b) src.Dispose();
+            b.UnlockBits(d);
             return px;
         }
 
         internal int[] Argb() { return Argb(Bmp); }
 
-        /// <summary>Makes a bitmap of the given depth from ARGB pixels: 8 bits map onto palette (grey when null), 1 bit onto black/white.</summary>
+        // Makes a bitmap of the given depth from ARGB pixels: 8 bits map onto palette (grey when null), 1 bit onto black/white.
         internal static Bitmap FromArgb(int[] px, int w, int h, int bpp, ColorPalette palette, Bitmap dpiFrom)
         {
             Bitmap b;
             if (bpp >= 24)
             {
-                var pf = bpp == 24 ? PixelFormat.Format24bppRgb : PixelFormat.Format32bppArgb;
+                var pf = Pf(bpp);
                 b = new Bitmap(w, h, pf);
                 var d = b.LockBits(new Rectangle(0, 0, w, h), ImageLockMode.WriteOnly, pf);
                 if (bpp == 24)
@@ -209,10 +189,9 @@ namespace THB
             return b;
         }
 
-        /// <summary>An indexed bitmap from one palette index per pixel.</summary>
         internal static Bitmap FromIndices(byte[] idx, int w, int h, int bpp, Color[] pal)
         {
-            var pf = bpp == 1 ? PixelFormat.Format1bppIndexed : PixelFormat.Format8bppIndexed;
+            var pf = Pf(bpp);
             var b = new Bitmap(w, h, pf);
             var p = b.Palette;
             for (int i = 0; i < p.Entries.Length; i++) p.Entries[i] = i < pal.Length ? pal[i] : Color.Black;
@@ -231,14 +210,13 @@ namespace THB
             return b;
         }
 
-        /// <summary>Replaces the pixels, keeping the depth (and palette) the picture had.</summary>
+        // Replaces the pixels, keeping the depth (and palette) the picture had.
         internal void SetArgb(int[] px, int w, int h) { SetArgb(px, w, h, Bpp(Bmp)); }
 
         internal void SetArgb(int[] px, int w, int h, int bpp)
         {
             var old = Bitmap;
             Bitmap = FromArgb(px, w, h, bpp, old != null && bpp <= 8 && Bpp(old) == bpp ? old.Palette : null, old);
-            BitmapChanged();
         }
 
         internal static int Lum(int c) { return (((c >> 16) & 255) * 299 + ((c >> 8) & 255) * 587 + (c & 255) * 114 + 500) / 1000; }
@@ -268,12 +246,11 @@ namespace THB
             return (byte)best;
         }
 
-        /// <summary>Converts a THB colour (red in the low byte) to a System.Drawing colour.</summary>
         internal static Color FromTHBColor(int c) { return Color.FromArgb(255, c & 255, (c >> 8) & 255, (c >> 16) & 255); }
 
         // ---- drawing ----
 
-        /// <summary>Where the picture lands in target for the given keep-aspect, position and stretch; size is the picture's size in target units.</summary>
+        // Where the picture lands in target for the given keep-aspect, position and stretch; size is the picture's size in target units.
         internal static RectangleF Place(RectangleF target, SizeF size, bool keep, thbPosition pos, thbStretch stretch)
         {
             float w = size.Width, h = size.Height, tw = target.Width, th = target.Height;
@@ -292,7 +269,7 @@ namespace THB
             return new RectangleF(x, y, w, h);
         }
 
-        /// <summary>Draws the part src of the picture into dest honouring DrawMode.</summary>
+        // Draws the part src of the picture into dest honouring DrawMode.
         internal void Render(Graphics g, RectangleF dest, RectangleF src)
         {
             var b = Bmp;
@@ -308,7 +285,7 @@ namespace THB
             }
         }
 
-        /// <summary>Draws into target on g: the back colour first (BackColorOn), then the picture placed as asked.</summary>
+        // Draws into target on g: the back colour first (BackColorOn), then the picture placed as asked.
         internal void DrawAligned(Graphics g, RectangleF target, bool keep, thbPosition pos, thbStretch stretch, double unitsPerPixelX, double unitsPerPixelY)
         {
             var b = Bmp;
@@ -320,7 +297,7 @@ namespace THB
             g.Restore(state);
         }
 
-        /// <summary>A Graphics on the device context the caller hands over (the value of Graphics.GetHdc).</summary>
+        // A Graphics on the device context the caller hands over (the value of Graphics.GetHdc).
         internal static Graphics FromHdc(long hdc)
         {
             if (hdc == 0) throw new ArgumentException("No device context given.");
@@ -342,7 +319,7 @@ namespace THB
         public override void Dispose() { }
     }
 
-    /// <summary>The view layer of a picture: its world is the pixel rectangle.</summary>
+    // The view layer of a picture: its world is the pixel rectangle.
     internal sealed class ImageLayerContent : ViewLayerContent
     {
         private readonly THBImageStandard image_;

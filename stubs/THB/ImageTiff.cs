@@ -70,7 +70,7 @@ namespace THB
             o.Flush();
         }
 
-        /// <summary>Writes one IFD, points the previous link at it and returns the position of its own next link.</summary>
+        // Writes one IFD, points the previous link at it and returns the position of its own next link.
         private static long WriteIfd(BinaryWriter o, Stream s, long start, long link, SortedDictionary<int, object> tags)
         {
             var extra = new MemoryStream();
@@ -111,7 +111,7 @@ namespace THB
             return next;
         }
 
-        /// <summary>The rows packed without padding: palette indices, or RGB(A).</summary>
+        // The rows packed without padding: palette indices, or RGB(A).
         private static byte[] Raw(Bitmap b, int bpp)
         {
             if (bpp <= 8)
@@ -134,7 +134,7 @@ namespace THB
             return d;
         }
 
-        /// <summary>The sampling factors of the luminance in a JPEG stream (SOF marker).</summary>
+        // The sampling factors of the luminance in a JPEG stream (SOF marker).
         private static ushort[] Subsampling(byte[] j)
         {
             for (int i = 2; i + 4 < j.Length;)

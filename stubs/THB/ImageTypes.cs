@@ -59,7 +59,7 @@ namespace THB
         thbFltHipass3x3, thbFltHipass5x5,
     }
 
-    /// <summary>The unit of the rectangles handed to the print members, in units per inch.</summary>
+    // The unit of the rectangles handed to the print members, in units per inch.
     public class THBGraphicsUnitType : THBObject
     {
         internal double PerInch = 100;
