@@ -114,7 +114,7 @@ Public Class FormPSD
 
 	End Sub
 
-	Private Sub FormPSD_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles MyBase.Paint
+	Private Sub FormPSD_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles MyBase.Paint, panPSD.Paint
 		DrawOriginalPSD()
 	End Sub
 End Class

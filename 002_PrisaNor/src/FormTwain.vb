@@ -197,7 +197,7 @@ Public Class FormTwain
             If Twain.IsCapSupported(THB.thbDTWAIN_Capabilities.ICAP_XRESOLUTION) = True Then
                 Twain.SetResolution(300)
             End If
-            If Twain.GetUIControllable() = False Then
+            If Twain.GetUIControllable() = True Then
                 Twain.AcquireNative(THB.thbDTWAIN_PixelType.thbPT_RGB, -1, False, True)
             Else
                 Twain.AcquireNative(THB.thbDTWAIN_PixelType.thbPT_RGB, -1, True, True)

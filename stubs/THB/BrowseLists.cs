@@ -34,15 +34,19 @@ namespace THB
         public THBDriveCombo()
         {
             DropDownStyle = ComboBoxStyle.DropDownList;
-            var roots = DriveInfo.GetDrives().Where(d => d.DriveType != DriveType.NoRootDirectory)
-                .Select(d => d.Name).OrderBy(n => n == "/" ? 0 : 1).ThenBy(n => n, StringComparer.OrdinalIgnoreCase).ToList();
-            if (!roots.Contains(System.IO.Path.GetPathRoot(Environment.CurrentDirectory)))
-                roots.Insert(0, System.IO.Path.GetPathRoot(Environment.CurrentDirectory));
-            foreach (string r in roots) Items.Add(r);
-            if (Items.Count > 0) SelectedIndex = 0;
+            foreach (string r in DriveInfo.GetDrives().Where(d => d.DriveType != DriveType.NoRootDirectory).Select(d => d.Name)
+                .OrderBy(n => n == "/" ? 0 : 1).ThenBy(n => n, StringComparer.OrdinalIgnoreCase))
+                Items.Add(r);
         }
 
-        /// <summary>The selected drive's root folder.</summary>
+        /// <summary>The first drive is selected once the control is shown, so the form's handler hears of it.</summary>
+        protected override void OnHandleCreated(EventArgs e)
+        {
+            base.OnHandleCreated(e);
+            if (SelectedIndex < 0 && Items.Count > 0) SelectedIndex = 0;
+        }
+
+        /// <summary>The selected drive's root folder ("" before one is selected).</summary>
         public string Drive
         {
             get { return SelectedItem as string ?? ""; }

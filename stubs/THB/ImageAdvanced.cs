@@ -116,13 +116,8 @@ namespace THB
         public void ShearIE(THBImageEdit src, double shearX, double shearY, thbInterpolation mode)
         {
             int w = src.Width, h = src.Height;
-            var m = new Matrix(1, (float)shearY, (float)shearX, 1, 0, 0);
-            var pts = new[] { new PointF(0, 0), new PointF(w, 0), new PointF(0, h), new PointF(w, h) };
-            m.TransformPoints(pts);
-            float minX = float.MaxValue, minY = float.MaxValue, maxX = float.MinValue, maxY = float.MinValue;
-            foreach (var p in pts) { minX = Math.Min(minX, p.X); minY = Math.Min(minY, p.Y); maxX = Math.Max(maxX, p.X); maxY = Math.Max(maxY, p.Y); }
-            m.Translate(-minX, -minY, MatrixOrder.Append);
-            Set(src, Px.Transform(src.Bmp, (int)Math.Ceiling(maxX - minX), (int)Math.Ceiling(maxY - minY), m, THBAdvancedImgProc.Mode(mode), System.Drawing.Color.White));
+            var m = new Matrix(1, (float)shearY, (float)shearX, 1, (float)Math.Max(0, -shearX * h), (float)Math.Max(0, -shearY * w));
+            Set(src, Px.Transform(src.Bmp, (int)Math.Ceiling(w + Math.Abs(shearX) * h), (int)Math.Ceiling(h + Math.Abs(shearY) * w), m, THBAdvancedImgProc.Mode(mode), System.Drawing.Color.White));
         }
 
         // This picture becomes src mapped through the 3x3 perspective matrix (row by row: (x, y, 1) * M); pixels outside src are white.

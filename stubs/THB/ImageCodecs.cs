@@ -17,11 +17,11 @@ namespace THB
             var b = pages[0].Bmp;
             switch (format)
             {
-                case thbImgFormat.BMP: b.Save(s, ImageFormat.Bmp); break;
+                case thbImgFormat.BMP: if (set.BMPUseRLE && THBImageStandard.Bpp(b) == 8) WriteBmpRle8(b, s); else b.Save(s, ImageFormat.Bmp); break;
                 case thbImgFormat.PNG: b.Save(s, ImageFormat.Png); break;
                 case thbImgFormat.GIF: b.Save(s, ImageFormat.Gif); break;
                 case thbImgFormat.JPG: SaveJpeg(b, s, set); break;
-                case thbImgFormat.TIF: TiffWriter.Write(pages, s, set); break;
+                case thbImgFormat.TIF: TiffWriter.Write(pages, s); break;
                 case thbImgFormat.PCX: WritePcx(b, s); break;
                 case thbImgFormat.TGA: WriteTga(b, s); break;
                 case thbImgFormat.PSD: WritePsd(b, s); break;
@@ -56,6 +56,31 @@ namespace THB
         }
 
         private static void SaveJpeg(Bitmap b, Stream s, THBFileFormatSettings set) { var d = JpegBytes(b, set); s.Write(d, 0, d.Length); }
+
+        // An 8-bit BMP file with run-length encoded rows (BI_RLE8); RLE does not apply to other depths.
+        private static void WriteBmpRle8(Bitmap b, Stream s)
+        {
+            int w = b.Width, h = b.Height, off = 14 + 40 + 1024;
+            var idx = Indices(b);
+            var d = new MemoryStream();
+            for (int y = h - 1; y >= 0; y--)
+            {
+                for (int x = 0, n; x < w; x += n)
+                {
+                    for (n = 1; x + n < w && n < 255 && idx[y * w + x + n] == idx[y * w + x]; n++) { }
+                    d.WriteByte((byte)n); d.WriteByte(idx[y * w + x]);
+                }
+                d.WriteByte(0); d.WriteByte(y == 0 ? (byte)1 : (byte)0);
+            }
+            var o = new BinaryWriter(s);
+            o.Write((ushort)0x4D42); o.Write(off + (int)d.Length); o.Write(0); o.Write(off);
+            o.Write(40); o.Write(w); o.Write(h); o.Write((short)1); o.Write((short)8); o.Write(1); o.Write((int)d.Length);
+            o.Write((int)(THBImageEdit.Dpi(b.HorizontalResolution) / 0.0254)); o.Write((int)(THBImageEdit.Dpi(b.VerticalResolution) / 0.0254)); o.Write(256); o.Write(0);
+            foreach (var c in b.Palette.Entries) { o.Write(c.B); o.Write(c.G); o.Write(c.R); o.Write((byte)0); }
+            for (int i = b.Palette.Entries.Length; i < 256; i++) o.Write(0);
+            o.Write(d.ToArray());
+            o.Flush();
+        }
 
         // ---- PCX (ZSoft, version 5, run-length encoded; palette pictures as 8 bits, others as 24 bits in 3 planes) ----
 

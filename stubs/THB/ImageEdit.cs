@@ -5,6 +5,7 @@ using System.Collections.Generic;
 using System.Drawing;
 using System.Drawing.Imaging;
 using System.IO;
+using System.Linq;
 using System.Runtime.InteropServices;
 
 namespace THB
@@ -181,9 +182,7 @@ namespace THB
             if (append && File.Exists(file))
             {
                 if (format != thbImgFormat.TIF) throw new NotSupportedException("Pages can only be appended to a TIFF file.");
-                var probe = new THBImageEdit();
-                int n = probe.GetFrameCount(file);
-                for (int i = 0; i < n; i++) { var p = new THBImageEdit(); p.SetFrameIndex(i); p.LoadPictureFromFile(file); pages.Add(p); }
+                for (int i = 0, n = GetFrameCount(file); i < n; i++) { var p = new THBImageEdit(); p.SetFrameIndex(i); p.LoadPictureFromFile(file); pages.Add(p); }
             }
             for (int i = 0; i < images.Size; i++)
             {
@@ -261,14 +260,7 @@ namespace THB
         {
             if (!string.Equals(name, "TRANSPARENTCOLOR", StringComparison.OrdinalIgnoreCase)) throw Paths.Missing("THBImageProperties.GetHas(\"" + name + "\")");
             var b = ie_.Bmp;
-            if ((b.PixelFormat & PixelFormat.Indexed) != 0)
-            {
-                foreach (var c in b.Palette.Entries) if (c.A < 255) return true;
-                return false;
-            }
-            if (!Image.IsAlphaPixelFormat(b.PixelFormat)) return false;
-            foreach (int c in ie_.Argb()) if ((c >> 24 & 255) < 255) return true;
-            return false;
+            return (b.PixelFormat & PixelFormat.Indexed) != 0 ? b.Palette.Entries.Any(c => c.A < 255) : Image.IsAlphaPixelFormat(b.PixelFormat) && ie_.Argb().Any(c => Px.A(c) < 255);
         }
     }
 
@@ -283,8 +275,8 @@ namespace THB
         // At the picture's DPI (96 while it is empty, as on the screen).
         private THBSize Scale(THBSize px, double perInch)
         {
-            var b = ie_.Bitmap;
-            return new THBSize { CX = (int)Math.Round(px.CX * perInch / THBImageEdit.Dpi(b == null ? 0 : b.HorizontalResolution)), CY = (int)Math.Round(px.CY * perInch / THBImageEdit.Dpi(b == null ? 0 : b.VerticalResolution)) };
+            var b = ie_.Bitmap ?? new Bitmap(1, 1);
+            return new THBSize { CX = (int)Math.Round(px.CX * perInch / THBImageEdit.Dpi(b.HorizontalResolution)), CY = (int)Math.Round(px.CY * perInch / THBImageEdit.Dpi(b.VerticalResolution)) };
         }
 
         // The pixels of the picture under a rectangle of its layer's natural world (the pixel grid), clipped to the picture.
@@ -319,8 +311,7 @@ namespace THB
             var png = System.Windows.Forms.Clipboard.GetData("PNG") as Stream;
             if (img == null && png != null) img = Image.FromStream(png);
             if (img == null) throw new InvalidOperationException("The clipboard holds no picture.");
-            var b = new Bitmap(img);
-            ie_.SetArgb(THBImageStandard.Argb(b), b.Width, b.Height, Image.IsAlphaPixelFormat(img.PixelFormat) ? 32 : 24);
+            ie_.SetArgb(THBImageStandard.Argb(new Bitmap(img)), img.Width, img.Height, Image.IsAlphaPixelFormat(img.PixelFormat) ? 32 : 24);
         }
     }
 }

@@ -195,7 +195,7 @@ namespace THB
             });
         }
 
-        // Convolution with the user's width x height mask divided by divisor, mixed in at power percent; clip keeps 0..255, absolute takes |value|.
+        // Convolution with the user's width x height mask divided by divisor, mixed in at power percent; results clipped to 0..255 (absolute: |value| first).
         public void UserDefined(THBArrayLong mask, int divisor, int width, int height, double power, bool clip, bool absolute)
         {
             if (mask.Size < width * height) throw new ArgumentException("The mask needs " + width * height + " values.");

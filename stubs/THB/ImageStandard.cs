@@ -93,12 +93,7 @@ namespace THB
             if (frame > 0) img.SelectActiveFrame(dim, frame);
             var b = img as Bitmap ?? new Bitmap(img);
             if (frame > 0 || count > 1) b = Copy(b);
-            switch (b.PixelFormat)
-            {
-                case PixelFormat.Format1bppIndexed: case PixelFormat.Format8bppIndexed: case PixelFormat.Format24bppRgb:
-                case PixelFormat.Format32bppArgb: case PixelFormat.Format32bppRgb: return b;
-                default: return FromArgb(Argb(b), b.Width, b.Height, Image.IsAlphaPixelFormat(b.PixelFormat) ? 32 : 24, null, b);
-            }
+            return Bpp(b) == Image.GetPixelFormatSize(b.PixelFormat) ? b : FromArgb(Argb(b), b.Width, b.Height, Image.IsAlphaPixelFormat(b.PixelFormat) ? 32 : 24, null, b);
         }
 
         // A copy of the bitmap in its own pixel format, detached from any stream.
@@ -311,12 +306,9 @@ namespace THB
 
         public void DrawPicAligned(long hdc, thbGraphicsUnit unit, int left, int top, int right, int bottom, bool keepAspect, thbPosition position, thbStretch stretch)
         {
-            var b = Bmp;
             using (var g = FromHdc(hdc))
                 DrawAligned(g, RectangleF.FromLTRB(left, top, right, bottom), keepAspect, position, stretch, 1, 1);
         }
-
-        public override void Dispose() { }
     }
 
     // The view layer of a picture: its world is the pixel rectangle.

@@ -1,6 +1,6 @@
 // Stand-in for the THB imaging component: a TIFF writer of its own (libgdiplus writes neither
 // palette pictures, several pages nor the compressions asked): 1, 8, 24 and 32 bits per pixel,
-// uncompressed, PackBits, LZW or JPEG, one strip per page.
+// uncompressed, PackBits, LZW or JPEG as each page's settings ask, one strip per page.
 using System;
 using System.Collections.Generic;
 using System.Drawing;
@@ -10,7 +10,7 @@ namespace THB
 {
     internal static class TiffWriter
     {
-        internal static void Write(THBImageEdit[] pages, Stream s, THBFileFormatSettings set)
+        internal static void Write(THBImageEdit[] pages, Stream s)
         {
             var o = new BinaryWriter(s);
             long start = s.Position;
@@ -20,6 +20,7 @@ namespace THB
             foreach (var page in pages)
             {
                 var b = page.Bmp;
+                var set = page.FileFormatSettings;
                 int bpp = THBImageStandard.Bpp(b), w = b.Width, h = b.Height, comp;
                 byte[] data;
                 var tags = new SortedDictionary<int, object>();

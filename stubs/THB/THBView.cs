@@ -4,6 +4,7 @@ using System.Collections.Generic;
 using System.Drawing;
 using System.Drawing.Drawing2D;
 using System.IO;
+using System.Threading;
 using System.Windows.Forms;
 
 namespace THB
@@ -83,6 +84,7 @@ namespace THB
         private Control oldParent_;
         private Rectangle oldBounds_;
         private DockStyle oldDock_;
+        private readonly Thread creator_ = Thread.CurrentThread;
 
         public THBView()
         {
@@ -313,6 +315,16 @@ namespace THB
         {
             base.OnResize(e);
             Changed();
+        }
+
+        /// <summary>
+        /// Forms dispose the view from their finalizers too; Windows Forms under Mono fails when a control is disposed
+        /// off the thread that made it, so such a call is left to the view's own thread.
+        /// </summary>
+        protected override void Dispose(bool disposing)
+        {
+            if (Thread.CurrentThread != creator_) return;
+            base.Dispose(disposing);
         }
 
         /// <summary>The view places its own children; the form's scaling must not move them.</summary>

@@ -5,6 +5,7 @@ using System.Drawing;
 using System.Drawing.Drawing2D;
 using System.IO;
 using System.Linq;
+using System.Text;
 using System.Threading;
 using System.Windows.Forms;
 
@@ -45,8 +46,9 @@ namespace THB
     /// <summary>A scrolling grid of thumbnails of picture files with selection, status bar and tool tips.</summary>
     public class THBThumbnail : UserControl
     {
-        private const int Margin_ = 8, Pad = 4, StatusHeight = 20;
+        private const int Margin_ = 8, Pad = 4;
         private readonly ThumbGrid grid_;
+        private readonly Label status_;
         private readonly ToolTip tip_ = new ToolTip();
         private readonly List<THBThumb> thumbs_ = new List<THBThumb>();
         private readonly List<THBThumb> selected_ = new List<THBThumb>();
@@ -62,17 +64,16 @@ namespace THB
         {
             grid_ = new ThumbGrid(this) { Dock = DockStyle.Fill, AutoScroll = true };
             Background = new THBBackground(grid_.Invalidate);
+            status_ = new Label { Dock = DockStyle.Bottom, Height = 20, TextAlign = ContentAlignment.MiddleLeft, BorderStyle = BorderStyle.Fixed3D, Visible = false };
             Controls.Add(grid_);
+            Controls.Add(status_);
+            UpdateStatus();
         }
 
         public bool UseExifThumb { get; set; }
         public bool MultiSelect { get; set; }
         public bool ShowScrollbars { get { return grid_.AutoScroll; } set { grid_.AutoScroll = value; } }
-        public bool ShowStatusbar
-        {
-            get { return Padding.Bottom > 0; }
-            set { Padding = new Padding(0, 0, 0, value ? StatusHeight : 0); Invalidate(); }
-        }
+        public bool ShowStatusbar { get { return status_.Visible; } set { status_.Visible = value; } }
         public THBBackground Background { get; private set; }
         public THBThumbStyle ThumbStyle { get; } = new THBThumbStyle();
 
@@ -177,44 +178,81 @@ namespace THB
         /// <summary>Reads the picture (or its EXIF thumbnail) and scales it into the cell.</summary>
         private static void MakeThumb(THBThumb t, Size cell, bool exif)
         {
+            Image src = null;
             try
             {
-                Image img = null, small = null;
-                try
+                byte[] data = File.ReadAllBytes(t.File);
+                byte[] small = null;
+                if (exif) try { small = ExifThumbnail(data, out t.PictureSize); } catch (IndexOutOfRangeException) { }
+                if (small != null) src = Image.FromStream(new MemoryStream(small));
+                else
                 {
-                    using (var fs = new FileStream(t.File, FileMode.Open, FileAccess.Read))
-                    {
-                        byte[] sig = new byte[4];
-                        fs.Read(sig, 0, 4);
-                        fs.Position = 0;
-                        img = sig[0] == '8' && sig[1] == 'B' && sig[2] == 'P' && sig[3] == 'S' ? PsdReader.ReadMerged(fs) : Image.FromStream(fs, false, true);
-                        t.PictureSize = img.Size;
-                        if (exif && img.PropertyIdList.Contains(0x501B))
-                            small = Image.FromStream(new MemoryStream(img.GetPropertyItem(0x501B).Value));
-                    }
-                    Image src = small ?? img;
-                    double f = Math.Min(1.0, Math.Min((double)cell.Width / src.Width, (double)cell.Height / src.Height));
-                    var bmp = new Bitmap(Math.Max(1, (int)(src.Width * f)), Math.Max(1, (int)(src.Height * f)));
-                    using (Graphics g = Graphics.FromImage(bmp))
-                    {
-                        g.InterpolationMode = InterpolationMode.HighQualityBicubic;
-                        g.DrawImage(src, new Rectangle(Point.Empty, bmp.Size));
-                    }
-                    t.Picture = bmp;
+                    var ms = new MemoryStream(data);
+                    src = data.Length > 4 && data[0] == '8' && data[1] == 'B' && data[2] == 'P' && data[3] == 'S' ? PsdReader.ReadMerged(ms) : Image.FromStream(ms);
+                    t.PictureSize = src.Size;
                 }
-                finally
+                double f = Math.Min(1.0, Math.Min((double)cell.Width / src.Width, (double)cell.Height / src.Height));
+                var bmp = new Bitmap(Math.Max(1, (int)(src.Width * f)), Math.Max(1, (int)(src.Height * f)));
+                using (Graphics g = Graphics.FromImage(bmp))
                 {
-                    img?.Dispose();
-                    small?.Dispose();
+                    g.InterpolationMode = InterpolationMode.HighQualityBicubic;
+                    g.DrawImage(src, new Rectangle(Point.Empty, bmp.Size));
                 }
+                t.Picture = bmp;
             }
             catch (Exception ex)
             {
                 t.Error = ex.Message;
             }
+            finally
+            {
+                src?.Dispose();
+            }
         }
 
-        private Font FontOf(THBControl c) { return c.Font != null ? c.Font.ToFont() : (Font)Font.Clone(); }
+        /// <summary>The thumbnail JPEG of a JPEG file's EXIF block (IFD1), with the picture's size from its frame header; null when there is none.</summary>
+        private static byte[] ExifThumbnail(byte[] d, out Size size)
+        {
+            size = Size.Empty;
+            byte[] thumb = null;
+            if (d.Length < 4 || d[0] != 0xFF || d[1] != 0xD8) return null;
+            for (int p = 2; p + 4 <= d.Length && d[p] == 0xFF;)
+            {
+                int marker = d[p + 1], len = d[p + 2] << 8 | d[p + 3];
+                if (marker == 0xDA || marker == 0xD9) break;
+                if (marker >= 0xC0 && marker <= 0xC2 && p + 9 <= d.Length)
+                    size = new Size(d[p + 7] << 8 | d[p + 8], d[p + 5] << 8 | d[p + 6]);
+                if (marker == 0xE1 && len > 14 && p + 2 + len <= d.Length && Encoding.ASCII.GetString(d, p + 4, 6) == "Exif\0\0")
+                {
+                    int b = p + 10;
+                    bool le = d[b] == 'I';
+                    Func<int, int, int> rd = (o, n) =>
+                    {
+                        int v = 0;
+                        for (int k = 0; k < n; k++) v |= d[b + o + (le ? k : n - 1 - k)] << (8 * k);
+                        return v;
+                    };
+                    int ifd0 = rd(4, 4), ifd1 = rd(ifd0 + 2 + 12 * rd(ifd0, 2), 4), start = 0, count = 0;
+                    if (ifd1 > 0)
+                        for (int e = 0, n = rd(ifd1, 2); e < n; e++)
+                        {
+                            int tag = rd(ifd1 + 2 + 12 * e, 2), val = rd(ifd1 + 2 + 12 * e + 8, 4);
+                            if (tag == 0x201) start = val;
+                            if (tag == 0x202) count = val;
+                        }
+                    if (count > 0 && b + start + count <= p + 2 + len)
+                    {
+                        thumb = new byte[count];
+                        Array.Copy(d, b + start, thumb, 0, count);
+                    }
+                }
+                p += 2 + len;
+            }
+            return thumb != null && !size.IsEmpty ? thumb : null;
+        }
+
+        /// <summary>A caption line's font: its own, else the caption's, else the control's.</summary>
+        private Font FontOf(THBControl c) { return (c.Font ?? ThumbStyle.Caption.Font)?.ToFont() ?? (Font)Font.Clone(); }
 
         private int CaptionHeight()
         {
@@ -237,17 +275,7 @@ namespace THB
 
         private void UpdateStatus()
         {
-            if (ShowStatusbar) Invalidate(new Rectangle(0, ClientSize.Height - StatusHeight, ClientSize.Width, StatusHeight));
-        }
-
-        /// <summary>Paints the status bar under the grid.</summary>
-        protected override void OnPaint(PaintEventArgs e)
-        {
-            base.OnPaint(e);
-            var r = new Rectangle(0, ClientSize.Height - StatusHeight, ClientSize.Width, StatusHeight);
-            if (!ShowStatusbar || r.Width <= 0 || r.Y < 0) return;
-            ControlPaint.DrawBorder3D(e.Graphics, r, Border3DStyle.SunkenOuter);
-            TextRenderer.DrawText(e.Graphics, thumbs_.Count + " pictures, " + selected_.Count + " selected", Font, r, ForeColor, TextFormatFlags.VerticalCenter | TextFormatFlags.Left);
+            status_.Text = thumbs_.Count + " pictures, " + selected_.Count + " selected";
         }
 
         private THBThumb HitTest(Point p)
@@ -320,8 +348,7 @@ namespace THB
         private void OnGridDoubleClick(MouseEventArgs e)
         {
             if (e.Button != MouseButtons.Left || HitTest(e.Location) == null) return;
-            int keys = 1 | ((ModifierKeys & Keys.Shift) != 0 ? 4 : 0) | ((ModifierKeys & Keys.Control) != 0 ? 8 : 0);
-            EventLButtonDblClk?.Invoke((thbMouseKeys)keys, e.X, e.Y);
+            EventLButtonDblClk?.Invoke((thbMouseKeys)grid_.DownKeys, e.X, e.Y);
         }
 
         private void OnGridMouseMove(MouseEventArgs e)
@@ -344,12 +371,12 @@ namespace THB
                 ResizeRedraw = true;
             }
 
-            /// <summary>The MK_ key flags of the last left button press.</summary>
+            /// <summary>The MK_ key flags (the thbMouseKeys values) of the last left button press or double-click.</summary>
             internal int DownKeys;
 
             protected override void WndProc(ref Message m)
             {
-                if (m.Msg == 0x201) DownKeys = (int)(long)m.WParam;
+                if (m.Msg == 0x201 || m.Msg == 0x203) DownKeys = (int)(long)m.WParam;
                 base.WndProc(ref m);
             }
 

@@ -9,7 +9,6 @@ using System.Linq;
 using System.Reflection;
 using System.Runtime.ExceptionServices;
 using System.Runtime.InteropServices;
-using System.Threading;
 using System.Windows.Forms;
 
 namespace THB
@@ -78,17 +77,14 @@ namespace THB
         private readonly TwainScanner scanner_ = new TwainScanner();
         private readonly List<List<Bitmap>> acquisitions_ = new List<List<Bitmap>>();
         private bool init_, open_, busy_, stopped_;
-        private string product_;
         private Bitmap current_, transfer_;
+        private Form shown_;   // the source's dialog of a modeless acquire while it is open
         private int[] strip_;
 
         public void Init() { init_ = true; }
 
-        public void AppInfoSet(string version, string manufacturer, string productFamily, string productName, thbDTWAIN_Language language, thbDTWAIN_Country country)
-        {
-            Ready();
-            product_ = productName;
-        }
+        /// <summary>The application's identity; the stand-in's source makes no use of it.</summary>
+        public void AppInfoSet(string version, string manufacturer, string productFamily, string productName, thbDTWAIN_Language language, thbDTWAIN_Country country) { Ready(); }
 
         /// <summary>The stand-in's one source needs no source manager to be loaded.</summary>
         public void StartSession(IntPtr window, string dllPath) { Ready(); }
@@ -254,7 +250,12 @@ namespace THB
             SetCap((thbDTWAIN_Capabilities)cap, values.GetDoubleAt(0));
         }
 
-        internal void Stop() { stopped_ = true; }
+        /// <summary>Ends a modeless acquire of a disposed owner: its dialog closes, its pages stop coming.</summary>
+        internal void Stop()
+        {
+            stopped_ = true;
+            shown_?.Close();
+        }
 
         internal Bitmap Acquired(int acquisition, int page)
         {
@@ -310,7 +311,7 @@ namespace THB
         /// <summary>The source's own dialog; done gets true for its OK/Scan button. Modal or shown, as TwainModeModal says.</summary>
         private void SourceDialog(string okText, Action<bool> done)
         {
-            Form dlg = TwainScanner.Dialog(product_, okText);
+            Form dlg = TwainScanner.Dialog(okText);
             Raise(UIOpened);
             if (TwainModeModal)
             {
@@ -320,7 +321,8 @@ namespace THB
             }
             else
             {
-                dlg.FormClosed += (s, e) => done(dlg.DialogResult == DialogResult.OK);
+                dlg.FormClosed += (s, e) => { shown_ = null; done(dlg.DialogResult == DialogResult.OK); };
+                shown_ = dlg;
                 dlg.Show();
             }
         }
@@ -387,17 +389,26 @@ namespace THB
                 finally { busy_ = false; }
                 return;
             }
-            SynchronizationContext loop = SynchronizationContext.Current ?? throw new InvalidOperationException("A modeless acquisition needs a running message loop.");
+            var loop = new Control();   // its handle lives on this thread: each step is a message of its loop
+            loop.CreateControl();
             int next = 0;
-            SendOrPostCallback run = null;
-            run = _ =>
+            Action run = null;
+            run = () =>
             {
-                if (stopped_) { busy_ = false; return; }
-                try { steps[next++](); }
-                catch { busy_ = false; throw; }
-                if (next < steps.Count) loop.Post(run, null);
+                bool more = false;
+                try
+                {
+                    if (stopped_) return;
+                    steps[next++]();
+                    more = next < steps.Count;
+                }
+                finally
+                {
+                    if (more) loop.BeginInvoke(run);
+                    else { busy_ = false; loop.Dispose(); }
+                }
             };
-            loop.Post(run, null);
+            loop.BeginInvoke(run);
         }
 
         /// <summary>Scans and transfers one page, raising its events in transfer order.</summary>

@@ -229,9 +229,9 @@ namespace THB
         }
 
         /// <summary>The source's own dialog: the page folder and a Scan (or OK) and a Cancel button.</summary>
-        internal static Form Dialog(string product, string okText)
+        internal static Form Dialog(string okText)
         {
-            var f = new Form { Text = SourceName + (string.IsNullOrEmpty(product) ? "" : " - " + product), FormBorderStyle = FormBorderStyle.FixedDialog, MinimizeBox = false, MaximizeBox = false, ClientSize = new Size(360, 110), StartPosition = FormStartPosition.CenterScreen, ShowInTaskbar = false };
+            var f = new Form { Text = SourceName, FormBorderStyle = FormBorderStyle.FixedDialog, MinimizeBox = false, MaximizeBox = false, ClientSize = new Size(360, 110), StartPosition = FormStartPosition.CenterScreen, ShowInTaskbar = false };
             var label = new Label { Text = "Pages: " + PageFolder, Location = new Point(12, 12), Size = new Size(336, 50) };
             var ok = new Button { Text = okText, DialogResult = DialogResult.OK, Location = new Point(184, 72) };
             var cancel = new Button { Text = "Cancel", DialogResult = DialogResult.Cancel, Location = new Point(268, 72) };

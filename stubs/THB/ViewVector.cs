@@ -49,13 +49,14 @@ namespace THB
 
         private thbViewButton? tool_;
         private readonly List<double[]> drawing_ = new List<double[]>();
-        private double[] cursor_, snap_;
+        private double[] cursor_, snap_, dragVertex_;
+        private readonly List<List<double[]>> distances_ = new List<List<double[]>>();
         private Point? clickStart_;
         private THBRegion hover_;
         private ToolTip tip_;
         private int nextGeometryId_ = 1;
 
-        private enum ToolKind { Point, Line, Polygon, Rectangle, Ellipse, Freehand }
+        private enum ToolKind { Point, Line, Polygon, Rectangle, Ellipse, Freehand, Distance, Vertex }
 
         private static ToolKind? KindOf(thbViewButton b)
         {
@@ -65,15 +66,18 @@ namespace THB
             if (b == thbViewButton.THBBTN_DRAWRECT) return ToolKind.Rectangle;
             if (b == thbViewButton.THBBTN_DRAWELLIPSE) return ToolKind.Ellipse;
             if (b == thbViewButton.THBBTN_DRAWFREEHAND) return ToolKind.Freehand;
+            if (b == thbViewButton.THB_BTN_DISTANCE_TOOL) return ToolKind.Distance;
+            if (b == thbViewButton.THB_BTN_EDIT_VERTEX) return ToolKind.Vertex;
             return null;
         }
 
         private ToolKind? Tool { get { return tool_.HasValue ? KindOf(tool_.Value) : null; } }
         private bool Dragging { get { return (Tool == ToolKind.Rectangle || Tool == ToolKind.Ellipse || Tool == ToolKind.Freehand) && drawing_.Count > 0; } }
 
-        /// <summary>A drawing tool's button starts the tool; pressed again, it stops it.</summary>
+        /// <summary>A tool's button starts the tool; pressed again, it stops it. Delete removes the selected regions.</summary>
         partial void VectorButton(thbViewButton button, ref bool handled)
         {
+            if (button == thbViewButton.THB_BTN_EDIT_DELETE) { DeleteSelected(); handled = true; return; }
             if (KindOf(button) == null) return;
             tool_ = tool_ == button ? (thbViewButton?)null : button;
             drawing_.Clear();
@@ -96,6 +100,7 @@ namespace THB
                 if (e.Button == MouseButtons.Left) clickStart_ = e.Location;
                 return;
             }
+            if (e.Button == MouseButtons.Right && drawing_.Count == 0) return;
             handled = true;
             double[] w = snap_ ?? WorldAt(e);
             if (e.Button == MouseButtons.Right || e.Clicks >= 2) { Finish(); return; }
@@ -103,7 +108,8 @@ namespace THB
             switch (Tool.Value)
             {
                 case ToolKind.Point: drawing_.Add(w); Finish(); break;
-                case ToolKind.Line: case ToolKind.Polygon: drawing_.Add(w); break;
+                case ToolKind.Vertex: dragVertex_ = NearestVertex(e.Location); break;
+                case ToolKind.Line: case ToolKind.Polygon: case ToolKind.Distance: drawing_.Add(w); break;
                 default: drawing_.Clear(); drawing_.Add(w); break;
             }
             Invalidate();
@@ -115,7 +121,9 @@ namespace THB
             if (Tool != null)
             {
                 handled = true;
-                snap_ = SnapPoint(e.Location);
+                if (dragVertex_ != null) { dragVertex_[0] = cursor_[0]; dragVertex_[1] = cursor_[1]; Invalidate(); return; }
+                double[] near = NearestVertex(e.Location);
+                snap_ = near == null ? null : new[] { near[0], near[1] };
                 if (Tool == ToolKind.Freehand && Dragging) drawing_.Add(cursor_);
                 Invalidate();
                 return;
@@ -132,7 +140,9 @@ namespace THB
         {
             if (Tool != null)
             {
+                if (e.Button == MouseButtons.Right && drawing_.Count == 0) return;
                 handled = true;
+                dragVertex_ = null;
                 if (Dragging && e.Button == MouseButtons.Left)
                 {
                     drawing_.Add(snap_ ?? WorldAt(e));
@@ -165,6 +175,7 @@ namespace THB
             var pts = new List<double[]>(drawing_);
             drawing_.Clear();
             Invalidate();
+            if (kind == ToolKind.Distance) { if (pts.Count > 1) distances_.Add(pts); return; }
             THBGeometry geo = Shape(kind, pts);
             if (geo == null) return;
             geo.Id = nextGeometryId_++;
@@ -232,8 +243,8 @@ namespace THB
             return null;
         }
 
-        /// <summary>The nearest corner of a shape within the hit tolerance, for the drawing tools to snap to.</summary>
-        private double[] SnapPoint(Point p)
+        /// <summary>The nearest corner of a shape within the hit tolerance (the stored coordinate itself): tools snap to it, Vertex moves it.</summary>
+        private double[] NearestVertex(Point p)
         {
             double best = Selected.HitToleranceInScreenPixels;
             double[] found = null;
@@ -245,15 +256,56 @@ namespace THB
                             {
                                 PointF q = Transform.ToScreen(c[0], c[1]);
                                 double d = Math.Sqrt((q.X - p.X) * (q.X - p.X) + (q.Y - p.Y) * (q.Y - p.Y));
-                                if (d <= best) { best = d; found = new[] { c[0], c[1] }; }
+                                if (d <= best) { best = d; found = c; }
                             }
             return found;
+        }
+
+        /// <summary>Takes the selected regions out of their layers (sealed layers keep theirs).</summary>
+        private void DeleteSelected()
+        {
+            foreach (THBViewLayer layer in LayerList)
+            {
+                var content = layer.Content as VectorLayerContent;
+                if (content == null || content.Vector.Layers.Sealed) continue;
+                foreach (THBLayer l in content.Vector.Layers.Items) l.Geometries.RemoveAll(g => Selected.Regions.Contains(g));
+            }
+            Selected.Regions.Clear();
+            hover_ = null;
+            Invalidate();
+        }
+
+        /// <summary>The popup's distance entries clear the last or all measurements; Edit geometry starts the Vertex tool.</summary>
+        partial void VectorMenuEntry(thbViewMenuEntry entry, ref bool handled)
+        {
+            if (entry == thbViewMenuEntry.THB_POPUP_DISTANCE_CLEAR && distances_.Count > 0) distances_.RemoveAt(distances_.Count - 1);
+            else if (entry == thbViewMenuEntry.THB_POPUP_DISTANCE_CLEAR_ALL) distances_.Clear();
+            else if (entry == thbViewMenuEntry.thbMenuEditGeometry) tool_ = thbViewButton.THB_BTN_EDIT_VERTEX;
+            else return;
+            handled = true;
+            Invalidate();
+        }
+
+        /// <summary>A measured line and its length (world units) at its end.</summary>
+        private void DrawDistance(Graphics g, ViewTransform t, List<double[]> pts)
+        {
+            THBGeometry line = Shape(ToolKind.Line, new List<double[]>(pts));
+            if (line == null) return;
+            THBGeometryStyle style = Styles.CommandsStyle ?? VectorPaint.Plain;
+            VectorPaint.Draw(g, t, line, style);
+            double length = 0;
+            for (int i = 1; i < pts.Count; i++) length += Math.Sqrt(Math.Pow(pts[i][0] - pts[i - 1][0], 2) + Math.Pow(pts[i][1] - pts[i - 1][1], 2));
+            var label = new THBGeometry(thbGeometryType.THB_GEOMETRY_TEXT) { Text = length.ToString("0.##"), Alignment = thbPosition.PICPOS_LD };
+            label.Parts.Add(new THBCoords3D());
+            label.Parts[0].Add(pts[pts.Count - 1][0], pts[pts.Count - 1][1]);
+            VectorPaint.Draw(g, t, label, style);
         }
 
         /// <summary>Selection, highlight, the shape being drawn and the snap point, over the layers.</summary>
         partial void VectorPaintOverlay(Graphics g)
         {
             ViewTransform t = Transform;
+            foreach (var d in distances_) DrawDistance(g, t, d);
             if (Styles.SelectionStyle != null)
                 foreach (THBRegion r in Selected.Regions.Where(Shown)) VectorPaint.Draw(g, t, r.Geometry, Styles.SelectionStyle);
             THBGeometryStyle high = hover_ != null && Shown(hover_) ? hover_.StyleHighlight ?? Styles.HighlightStyle : null;
@@ -262,9 +314,13 @@ namespace THB
             {
                 var pts = new List<double[]>(drawing_);
                 if (cursor_ != null && Tool != ToolKind.Freehand) pts.Add(snap_ ?? cursor_);
-                ToolKind kind = Tool == ToolKind.Polygon && pts.Count >= 3 ? ToolKind.Polygon : Tool == ToolKind.Polygon ? ToolKind.Line : Tool.Value;
-                THBGeometry shape = Shape(kind, pts);
-                if (shape != null) VectorPaint.Draw(g, t, shape, Styles.CommandsStyle ?? VectorPaint.Plain);
+                if (Tool == ToolKind.Distance) DrawDistance(g, t, pts);
+                else
+                {
+                    ToolKind kind = Tool == ToolKind.Polygon && pts.Count >= 3 ? ToolKind.Polygon : Tool == ToolKind.Polygon ? ToolKind.Line : Tool.Value;
+                    THBGeometry shape = Shape(kind, pts);
+                    if (shape != null) VectorPaint.Draw(g, t, shape, Styles.CommandsStyle ?? VectorPaint.Plain);
+                }
             }
             if (Tool != null && snap_ != null)
             {

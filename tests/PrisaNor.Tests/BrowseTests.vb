@@ -41,7 +41,8 @@ Public Class BrowseTests
     Public Sub BrowserShowsThePickedPicture()
         Ui.Run(Sub()
                    Dim root = MakePictures()
-                   Dim f As New FormBrowser(New ViewSettings(False, True))
+                   Dim f As FormBrowser = Nothing
+                   Assert.Empty(Ui.CaptureMessages(Sub() f = New FormBrowser(New ViewSettings(False, True))))
                    f.Show()
                    Ui.Pump()
                    ClickFolder(f.thbFolderListBox1, root)
@@ -68,7 +69,8 @@ Public Class BrowseTests
     Public Sub ThumbnailsFillSelectAndOpenTheViewer()
         Ui.Run(Sub()
                    Dim root = MakePictures()
-                   Dim f As New FormThumbnail(New ViewSettings(False, True))
+                   Dim f As FormThumbnail = Nothing
+                   Assert.Empty(Ui.CaptureMessages(Sub() f = New FormThumbnail(New ViewSettings(False, True))))
                    f.Show()
                    Ui.Pump()
                    ClickFolder(f.thbFolderListBox1, root)
@@ -86,8 +88,9 @@ Public Class BrowseTests
                    Click(grid, 270, 60, 8)
                    Assert.Equal("a.png, b.png", f.lblSelected.Text)
 
+                   Dim before = Application.OpenForms.OfType(Of FormShow)().ToList()
                    Click(grid, 90, 60, 0, True)
-                   Dim show = Application.OpenForms.OfType(Of FormShow)().Single()
+                   Dim show = Application.OpenForms.OfType(Of FormShow)().Except(before).Single()
                    Dim img = CType(show.ThbView1.Layers.GetByIndex(0).InterfaceITHBObject, THBImageStandard)
                    Assert.Equal(40, img.Width)
                    Assert.Equal(30, img.Height)

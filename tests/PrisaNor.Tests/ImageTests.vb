@@ -56,14 +56,14 @@ Public Class ImageTests
         Return b
     End Function
 
-    ''' <summary>Makes and shows a dialog; the messages of its set-up are closed.</summary>
+    ''' <summary>Makes and shows a dialog, which must set itself up without a message.</summary>
     Private Shared Function Open(Of T As Form)(ByVal make As Func(Of T)) As T
         Dim f As T = Nothing
-        Ui.CaptureMessages(Sub()
-                               f = make()
-                               f.Show()
-                               Ui.Pump()
-                           End Sub)
+        Assert.Empty(Ui.CaptureMessages(Sub()
+                                            f = make()
+                                            f.Show()
+                                            Ui.Pump()
+                                        End Sub))
         Return f
     End Function
 

@@ -8,13 +8,13 @@ Public Class TwainTests
 
     Private Const Source As String = "THB Folder Scanner"
 
-    ''' <summary>Runs body with the scanner's pages in a new temp folder: white pictures (96 dpi) of the given sizes.</summary>
-    Private Shared Sub WithPages(ByVal sizes As Size(), ByVal body As Action(Of String))
+    ''' <summary>Runs body with the scanner's pages in a new temp folder: pictures (96 dpi, white unless a colour is given) of the given sizes.</summary>
+    Private Shared Sub WithPages(ByVal sizes As Size(), ByVal body As Action(Of String), Optional ByVal fill As Color = Nothing)
         Dim dir = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
         For i = 0 To sizes.Length - 1
             Using b As New Bitmap(sizes(i).Width, sizes(i).Height)
                 Using g = Graphics.FromImage(b)
-                    g.Clear(Color.White)
+                    g.Clear(If(fill.IsEmpty, Color.White, fill))
                 End Using
                 b.Save(Path.Combine(dir, "page" & i & ".png"))
             End Using
@@ -27,8 +27,9 @@ Public Class TwainTests
         End Try
     End Sub
 
-    ''' <summary>Runs body; meanwhile a timer hands the first open form that matches to act (whose failure is the test's).</summary>
-    Private Shared Sub OnForm(ByVal match As Func(Of Form, Boolean), ByVal act As Action(Of Form), ByVal body As Action)
+    ''' <summary>Runs body; meanwhile a timer hands the first open form that matches to act (whose failure is the test's).
+    ''' True if one was found.</summary>
+    Private Shared Function OnForm(ByVal match As Func(Of Form, Boolean), ByVal act As Action(Of Form), ByVal body As Action)
         Dim found As Form = Nothing
         Dim failure As Exception = Nothing
         Dim timer As New Timer With {.Interval = 50}
@@ -51,13 +52,13 @@ Public Class TwainTests
             timer.Dispose()
         End Try
         If failure IsNot Nothing Then Throw failure
-        Assert.NotNull(found)
-    End Sub
+        Return found IsNot Nothing
+    End Function
 
     ''' <summary>Presses a button of the scanner's own dialog while body runs.</summary>
     Private Shared Sub InSourceDialog(ByVal button As String, ByVal body As Action)
-        OnForm(Function(f) f.Text.StartsWith(Source),
-               Sub(f) f.Controls.OfType(Of Button)().First(Function(b) b.Text = button).PerformClick(), body)
+        Assert.True(OnForm(Function(f) f.Text = Source,
+                           Sub(f) f.Controls.OfType(Of Button)().First(Function(b) b.Text = button).PerformClick(), body))
     End Sub
 
     Private Shared Function Viewers() As List(Of Size)
@@ -84,7 +85,7 @@ Public Class TwainTests
         Dim cwd = Environment.CurrentDirectory
         Environment.CurrentDirectory = Path.GetDirectoryName(drive)
         Try
-            Assert.Empty(Ui.CaptureMessages(Sub() f.butAcquireFile.PerformClick()))
+            InSourceDialog("Scan", Sub() Assert.Empty(Ui.CaptureMessages(Sub() f.butAcquireFile.PerformClick())))
         Finally
             Environment.CurrentDirectory = cwd
         End Try
@@ -119,6 +120,26 @@ Public Class TwainTests
                       Assert.Equal({New Size(200, 400), New Size(100, 200)}, Viewers())
                       f.Close()
                   End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AcquireWithoutUIScansAtTheSettingsItMakes()
+        WithPages({New Size(480, 480)},
+                  Sub(dir)
+                      Dim f As New FormTwain(New ViewSettings(False, True))
+                      f.Show()
+                      Ui.Pump()
+                      Assert.False(OnForm(Function(x) x.Text = Source, Sub(x) x.Close(), Sub() Assert.Empty(Ui.CaptureMessages(Sub() f.butAcquireNoUI.PerformClick()))))
+                      Assert.Equal({New Size(600, 1200)}, Viewers())
+                      ' Brightness 50 adds 50/1000 of 255, contrast 50 spreads from 128 by 5 %: gray 128 becomes 141.
+                      Dim file = Path.Combine(dir, "scan.png")
+                      Dim ie = CType(Application.OpenForms.OfType(Of FormShow)().First().ThbView1.Layers.GetByIndex(0).InterfaceITHBObject, THBImageEdit)
+                      ie.SavePictureToFile(file, thbImgFormat.PNG)
+                      Using s As New FileStream(file, FileMode.Open), b As New Bitmap(s)
+                          Assert.Equal(Color.FromArgb(141, 141, 141).ToArgb(), b.GetPixel(10, 10).ToArgb())
+                      End Using
+                      f.Close()
+                  End Sub, Color.FromArgb(128, 128, 128))
     End Sub
 
     <Fact>
@@ -168,7 +189,7 @@ Public Class TwainTests
                       Dim f As New FormTwain(New ViewSettings(False, True))
                       f.Show()
                       Ui.Pump()
-                      OnForm(Function(x) TypeOf x Is FormCapabilities,
+                      Assert.True(OnForm(Function(x) TypeOf x Is FormCapabilities,
                              Sub(x)
                                  Dim c = CType(x, FormCapabilities)
                                  SelectCap(c, "ICAP_PIXELTYPE")
@@ -177,7 +198,7 @@ Public Class TwainTests
                                  Assert.Empty(Ui.CaptureMessages(Sub() c.butSetCapability.PerformClick()))
                                  c.Close()
                              End Sub,
-                             Sub() f.butCapabilitiesForm.PerformClick())
+                             Sub() f.butCapabilitiesForm.PerformClick()))
                       Assert.Equal({200, 100, 8}, Targa(Path.Combine(AcquireFile(f, dir), "File1.tga")))
                       f.Close()
                   End Sub)
@@ -190,7 +211,7 @@ Public Class TwainTests
                       Dim f As New FormTwain(New ViewSettings(False, True))
                       f.Show()
                       Ui.Pump()
-                      OnForm(Function(x) TypeOf x Is FormCapabilities,
+                      Assert.True(OnForm(Function(x) TypeOf x Is FormCapabilities,
                              Sub(x)
                                  Dim c = CType(x, FormCapabilities)
                                  SelectCap(c, "ICAP_XRESOLUTION")
@@ -204,7 +225,7 @@ Public Class TwainTests
                                  Assert.Equal(125, c.tbValues.Value)
                                  c.Close()
                              End Sub,
-                             Sub() f.butCapabilitiesForm.PerformClick())
+                             Sub() f.butCapabilitiesForm.PerformClick()))
                       f.Close()
                   End Sub)
     End Sub
@@ -217,7 +238,7 @@ Public Class TwainTests
                       f.Show()
                       Ui.Pump()
                       Dim atScan = -1
-                      OnForm(Function(x) x.Text.StartsWith(Source),
+                      Assert.True(OnForm(Function(x) x.Text = Source,
                              Sub(x)
                                  x.Controls.OfType(Of Button)().First(Function(b) b.Text = "Scan").PerformClick()
                                  atScan = Viewers().Count
@@ -225,7 +246,7 @@ Public Class TwainTests
                              Sub()
                                  f.butAcquire.PerformClick()
                                  Ui.Pump(800)
-                             End Sub)
+                             End Sub))
                       Assert.Equal(0, atScan)
                       Assert.Equal({New Size(100, 100), New Size(200, 100)}, Viewers())
                       f.Close()

@@ -46,12 +46,19 @@ Public Class VectorTests
         Return c.R > 245 AndAlso c.G > 245 AndAlso c.B > 245
     End Function
 
+    ''' <summary>Opens a dialog as the launcher does; it must open without an error message.</summary>
+    Private Shared Function Open(Of T As Form)(ByVal make As Func(Of T)) As T
+        Dim f As T = Nothing
+        Assert.Empty(Ui.CaptureMessages(Sub() f = make()))
+        f.Show()
+        Ui.Pump()
+        Return f
+    End Function
+
     <Fact>
     Public Sub Viewing_ListsTheLayers_NamesAClickedState_AndHidesAnUntickedLayer()
         Ui.Run(Sub()
-                   Dim f As New FormVectorViewing(New ViewSettings(False, True))
-                   f.Show()
-                   Ui.Pump()
+                   Dim f = Open(Function() New FormVectorViewing(New ViewSettings(False, True)))
                    Assert.Equal({"Layer0 VL", "Vector VL", " States (49)VL", " Labels (48)VL"}, Items(f.lbLayers))
                    ' Inside Texas, away from its label.
                    Dim p = At(f.thbView1, 600, -700)
@@ -68,9 +75,7 @@ Public Class VectorTests
     <Fact>
     Public Sub Drawing_RegionTool_AddsAFilledRegionWithItsUrlToLayer0()
         Ui.Run(Sub()
-                   Dim f As New FormVectorDrawing(New ViewSettings(False, True))
-                   f.Show()
-                   Ui.Pump()
+                   Dim f = Open(Function() New FormVectorDrawing(New ViewSettings(False, True)))
                    f.cbFill.Checked = True
                    f.tbRegionUrl.Text = "http://example.com/map"
                    Dim v = f.thbView1
@@ -101,11 +106,36 @@ Public Class VectorTests
     End Sub
 
     <Fact>
+    Public Sub Drawing_VertexToolMovesACorner_AndDeleteRemovesTheSelectedRegion()
+        Ui.Run(Sub()
+                   Dim f = Open(Function() New FormVectorDrawing(New ViewSettings(False, True)))
+                   f.cbFill.Checked = True
+                   Dim v = f.thbView1
+                   Press(v, thbViewButton.THB_BTN_EDIT_REGION)
+                   Click(v, New Point(40, 40))
+                   Click(v, New Point(200, 40))
+                   Click(v, New Point(120, 200))
+                   Click(v, New Point(120, 200), 2)
+                   Assert.True(IsWhite(Shot(v).GetPixel(150, 240)))
+                   Press(v, thbViewButton.THB_BTN_EDIT_VERTEX)
+                   Mouse(v, "OnMouseDown", New Point(122, 198))
+                   Mouse(v, "OnMouseMove", New Point(150, 260))
+                   Mouse(v, "OnMouseUp", New Point(150, 260))
+                   Press(v, thbViewButton.THB_BTN_EDIT_VERTEX)
+                   Assert.False(IsWhite(Shot(v).GetPixel(148, 240)))
+                   Dim vec = New THBCast().CastToTHBVector(v.Layers.GetByIndex(0).InterfaceITHBObject)
+                   Ui.CaptureMessages(Sub() Click(v, New Point(120, 80)))
+                   Press(v, thbViewButton.THB_BTN_EDIT_DELETE)
+                   Assert.Equal(0, vec.GetLayer("0").Count)
+                   Assert.True(IsWhite(Shot(v).GetPixel(120, 80)))
+                   f.Close()
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub Drawing_PointTool_DrawsTheMarkerPictureWhenTicked()
         Ui.Run(Sub()
-                   Dim f As New FormVectorDrawing(New ViewSettings(False, True))
-                   f.Show()
-                   Ui.Pump()
+                   Dim f = Open(Function() New FormVectorDrawing(New ViewSettings(False, True)))
                    f.cbUseMarkerImage.Checked = True
                    Press(f.thbView1, thbViewButton.THB_BTN_EDIT_POINT)
                    Click(f.thbView1, New Point(100, 100))
@@ -119,9 +149,7 @@ Public Class VectorTests
     <Fact>
     Public Sub Browser_RectangleTool_HandsTheShapeToTheForm()
         Ui.Run(Sub()
-                   Dim f As New FormBrowser(New ViewSettings(False, True))
-                   f.Show()
-                   Ui.Pump()
+                   Dim f = Open(Function() New FormBrowser(New ViewSettings(False, True)))
                    Press(f.thbView1, thbViewButton.THBBTN_DRAWRECT)
                    Dim texts = Ui.CaptureMessages(Sub()
                                                       Mouse(f.thbView1, "OnMouseDown", New Point(50, 80))
@@ -136,9 +164,7 @@ Public Class VectorTests
     <Fact>
     Public Sub NorthAmerica_LoadsTheShapefiles_AndShowsRoadsOnlyInsideTheirZoomRange()
         Ui.Run(Sub()
-                   Dim f As New FormVectorNorthAmerica(New ViewSettings(False, True))
-                   f.Show()
-                   Ui.Pump()
+                   Dim f = Open(Function() New FormVectorNorthAmerica(New ViewSettings(False, True)))
                    Assert.Equal({"Roads VL", " road_l (4)VL", "Railroad VL", " rail_l (2)VL", "Political V ", " bound_l (2)VL",
                                  "Populated Places VL", " pop_pnt (12)VL", "Populated Places Label VL", " pop_pnt (12)VL"}, Items(f.lbLayers))
                    Dim v = f.thbView1

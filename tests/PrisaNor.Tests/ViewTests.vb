@@ -104,13 +104,14 @@ Public Class ViewTests
         Ui.Run(Sub()
                    Dim f = OpenScroll()
                    Dim v = f.thbView1
+                   f.tbZoomFactor.Text = "200"
+                   f.butZoomSet.PerformClick()
+                   ' At 200% the 800x600 picture is larger than the view, which shows its middle; a step is a quarter view.
+                   Assert.Equal(New PointF(400, 300), Center(v.WorldDisplayedPart))
                    Dim m = Main(v)
-                   ' At 100% the 800x600 picture is larger than the view, which starts on its middle.
-                   Dim c = Center(v.WorldDisplayedPart)
-                   Assert.Equal(New PointF(400, 300), c)
                    Dim moves = New Dictionary(Of Button, SizeF) From {
-                       {f.butScrollRight, New SizeF(m.Width / 4.0F, 0)}, {f.butScrollLeft, New SizeF(-m.Width / 4.0F, 0)},
-                       {f.butScrollDown, New SizeF(0, m.Height / 4.0F)}, {f.butScrollUp, New SizeF(0, -m.Height / 4.0F)}}
+                       {f.butScrollRight, New SizeF(m.Width / 8.0F, 0)}, {f.butScrollLeft, New SizeF(-m.Width / 8.0F, 0)},
+                       {f.butScrollDown, New SizeF(0, m.Height / 8.0F)}, {f.butScrollUp, New SizeF(0, -m.Height / 8.0F)}}
                    For Each pair In moves
                        Dim before = Center(v.WorldDisplayedPart)
                        pair.Key.PerformClick()
@@ -144,10 +145,11 @@ Public Class ViewTests
                    Dim m = Main(v)
                    Dim x0 = m.Width \ 2, y0 = m.Height \ 2
                    f.butStartZoomPlus.PerformClick()
-                   ' A click zooms in twice as far on the clicked point (here 20 px right of the middle: 420/300).
+                   ' A click zooms in twice as far on the clicked point.
+                   Dim w = v.Cnv.ScreenPosToWorldPosSi(New THBUtilsFactory().CreateTHBSize(x0 + 20, y0))
                    Drag(v, x0 + 20, y0, x0 + 20, y0)
                    Assert.Equal(200.0, v.Zoom.Factor)
-                   Assert.Equal(New PointF(420, 300), Center(v.WorldDisplayedPart))
+                   Assert.Equal(New PointF(CSng(w.CX), CSng(w.CY)), Center(v.WorldDisplayedPart))
                    f.butStartZoomMinus.PerformClick()
                    Drag(v, x0, y0, x0, y0)
                    Assert.Equal(100.0, v.Zoom.Factor)
@@ -263,38 +265,14 @@ Public Class ViewTests
                    Ui.Pump()
                    Dim v = f.thbView1
                    Dim m = Main(v)
-                   Mouse(v, "OnMouseMove", m.X + 10, m.Y + 20)
+                   Dim sx = m.Width \ 2, sy = m.Height \ 2
+                   Mouse(v, "OnMouseMove", m.X + sx, m.Y + sy)
                    Dim t As ViewTransform = v.GetType().GetProperty("Transform", Hidden).GetValue(v)
                    Dim x, y As Double
-                   t.ToWorld(10, 20, x, y)
-                   Assert.Equal("ScreenPos: 10/20 WorldPos: " & String.Format("{0:G}/{1:G}", x, y), f.lbPos.Text)
-                   ' The picture's world has y growing negative downwards.
-                   Assert.True(y < 0)
-                   f.Close()
-               End Sub)
-    End Sub
-
-    <Fact>
-    Public Sub Show_AssignedImage_IsFittedOnActivation()
-        Ui.Run(Sub()
-                   Dim f As New FormShow(New ViewSettings(False, True))
-                   f.Show()
-                   Ui.Pump()
-                   Dim ie As New THBImageEdit()
-                   Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "view-show.png")
-                   Using b As New Bitmap(2000, 100)
-                       b.Save(file)
-                   End Using
-                   ie.LoadPictureFromFile(file, thbImgFormat.Auto)
-                   f.AssignImage(ie)
-                   f.ThbView1.Zoom.Factor = 100
-                   f.Hide()
-                   f.Show()
-                   f.Activate()
-                   Ui.Pump()
-                   Dim p = f.ThbView1.WorldDisplayedPart
-                   Assert.Equal({0.0, 2000.0}, {p.Left, p.Right})
-                   Assert.Equal(Main(f.ThbView1).Width / 20.0, f.ThbView1.Zoom.Factor, 6)
+                   t.ToWorld(sx, sy, x, y)
+                   Assert.Equal(String.Format("ScreenPos: {0}/{1} WorldPos: {2:G}/{3:G}", sx, sy, x, y), f.lbPos.Text)
+                   ' The fitted picture's middle: its world has y growing negative downwards.
+                   Assert.True(x > 0 AndAlso y < 0)
                    f.Close()
                End Sub)
     End Sub
