@@ -62,8 +62,8 @@ namespace THB
 
     /// <summary>
     /// The viewer: paints its layers over the main panel's background in the client area left free by the
-    /// button strips, the scroll bars and the progress bar (the main panel, MainRect). Mouse positions handed
-    /// on are relative to the main panel.
+    /// button strips and the scroll bars (the main panel, MainRect); the progress bar lies over the panel's
+    /// bottom. Mouse positions handed on are relative to the main panel.
     /// </summary>
     public partial class THBView : UserControl
     {
@@ -84,6 +84,8 @@ namespace THB
         private Control oldParent_;
         private Rectangle oldBounds_;
         private DockStyle oldDock_;
+        private AnchorStyles oldAnchor_;
+        private int oldIndex_;
         private readonly Thread creator_ = Thread.CurrentThread;
 
         public THBView()
@@ -177,13 +179,12 @@ namespace THB
         internal double WorldTop { get { return yUp_ ? maxY_ : minY_; } }
         internal bool YUp { get { return yUp_; } }
 
-        /// <summary>The client area less the strips and the progress bar: the main panel with its scroll bars.</summary>
+        /// <summary>The client area less the button strips: the main panel with its scroll bars.</summary>
         internal Rectangle Frame
         {
             get
             {
                 Rectangle r = ClientRectangle;
-                r.Height -= UserInterface.ProgressHeight;
                 if (UserInterface.Enabled && !UserInterface.OverlapImage)
                 {
                     r = Rectangle.FromLTRB(r.Left, r.Top + UserInterface.Strip(thbControlAlign.THBALIGN_TOP_CLIENT),
@@ -582,7 +583,7 @@ namespace THB
             VectorMenuEntry(entry, ref handled);
         }
 
-        /// <summary>Shows the view alone on the whole screen, or puts it back where it was.</summary>
+        /// <summary>Shows the view alone on the whole screen, or puts it back where it was (Escape too).</summary>
         private void ToggleFullScreen()
         {
             if (fullScreen_ == null)
@@ -590,11 +591,15 @@ namespace THB
                 oldParent_ = Parent;
                 oldBounds_ = Bounds;
                 oldDock_ = Dock;
-                fullScreen_ = new Form { FormBorderStyle = FormBorderStyle.None, WindowState = FormWindowState.Maximized, KeyPreview = true, Text = Text };
+                oldAnchor_ = Anchor;
+                oldIndex_ = Parent == null ? 0 : Parent.Controls.GetChildIndex(this);
+                fullScreen_ = new Form { FormBorderStyle = FormBorderStyle.None, StartPosition = FormStartPosition.Manual, Bounds = Screen.PrimaryScreen.Bounds, KeyPreview = true, Text = Text };
                 fullScreen_.KeyDown += (s, e) => { if (e.KeyCode == System.Windows.Forms.Keys.Escape) ToggleFullScreen(); };
                 fullScreen_.FormClosing += (s, e) => { if (Parent == fullScreen_) ToggleFullScreen(); };
+                Dock = DockStyle.None;
+                Anchor = AnchorStyles.Top | AnchorStyles.Left;
                 Parent = fullScreen_;
-                Dock = DockStyle.Fill;
+                Bounds = fullScreen_.ClientRectangle;
                 fullScreen_.Show();
             }
             else
@@ -602,8 +607,10 @@ namespace THB
                 Form f = fullScreen_;
                 fullScreen_ = null;
                 Parent = oldParent_;
-                Dock = oldDock_;
                 Bounds = oldBounds_;
+                Dock = oldDock_;
+                Anchor = oldAnchor_;
+                if (oldParent_ != null) oldParent_.Controls.SetChildIndex(this, oldIndex_);
                 f.Close();
             }
             Changed();

@@ -98,7 +98,7 @@ namespace THB
         public THBFont Font { get; set; }
     }
 
-    /// <summary>The view's progress bar: shown at the bottom while its control is visible.</summary>
+    /// <summary>The view's progress bar: shown over the bottom of the main panel while its control is visible.</summary>
     public class THBProgressBar : THBObject
     {
         private readonly THBView view_;
@@ -219,9 +219,9 @@ namespace THB
         {
             get
             {
-                Rectangle c = view_.ClientRectangle;
+                Rectangle m = view_.MainRect;
                 int w = ProgressBarControl.InterfaceITHBControl.Width;
-                return new Rectangle(0, c.Bottom - ProgressHeight, w > 0 ? Math.Min(w, c.Width) : c.Width, ProgressHeight);
+                return new Rectangle(m.X, m.Bottom - ProgressHeight, w > 0 ? Math.Min(w, m.Width) : m.Width, ProgressHeight);
             }
         }
 
@@ -236,7 +236,6 @@ namespace THB
                 dirty_ = false;
             }
             Rectangle c = view_.ClientRectangle;
-            c.Height -= ProgressHeight;
             int right = Strip(thbControlAlign.thbAlignRight), top = Strip(thbControlAlign.THBALIGN_TOP_CLIENT), bottom = Strip(thbControlAlign.thbAlignBottom);
             int xb = 2, xt = 2, y = top + 2;
             for (int i = 0; i < controls_.Count; i++)

@@ -20,6 +20,7 @@ Public Class TwainTests
             End Using
         Next
         Environment.SetEnvironmentVariable("THB_TWAIN_PAGES", dir)
+        earlier_ = Application.OpenForms.OfType(Of FormShow)().ToList()
         Try
             Ui.Run(Sub() body(dir))
         Finally
@@ -29,7 +30,7 @@ Public Class TwainTests
 
     ''' <summary>Runs body; meanwhile a timer hands the first open form that matches to act (whose failure is the test's).
     ''' True if one was found.</summary>
-    Private Shared Function OnForm(ByVal match As Func(Of Form, Boolean), ByVal act As Action(Of Form), ByVal body As Action)
+    Private Shared Function OnForm(ByVal match As Func(Of Form, Boolean), ByVal act As Action(Of Form), ByVal body As Action) As Boolean
         Dim found As Form = Nothing
         Dim failure As Exception = Nothing
         Dim timer As New Timer With {.Interval = 50}
@@ -61,11 +62,16 @@ Public Class TwainTests
                            Sub(f) f.Controls.OfType(Of Button)().First(Function(b) b.Text = button).PerformClick(), body))
     End Sub
 
+    ''' <summary>Viewers open before the test: not its own.</summary>
+    Private Shared earlier_ As List(Of FormShow)
+
+    ''' <summary>The image sizes of the viewers the test opened.</summary>
     Private Shared Function Viewers() As List(Of Size)
-        Return Application.OpenForms.OfType(Of FormShow)().Select(Function(s)
-                                                                      Dim ie = CType(s.ThbView1.Layers.GetByIndex(0).InterfaceITHBObject, THBImageEdit)
-                                                                      Return New Size(ie.Width, ie.Height)
-                                                                  End Function).ToList()
+        Return Application.OpenForms.OfType(Of FormShow)().Except(earlier_).Select(Function(s) ViewerImage(s)).Select(Function(ie) New Size(ie.Width, ie.Height)).ToList()
+    End Function
+
+    Private Shared Function ViewerImage(ByVal s As FormShow) As THBImageEdit
+        Return CType(s.ThbView1.Layers.GetByIndex(0).InterfaceITHBObject, THBImageEdit)
     End Function
 
     ''' <summary>Width, height and bits per pixel from a TARGA header.</summary>
@@ -133,7 +139,7 @@ Public Class TwainTests
                       Assert.Equal({New Size(600, 1200)}, Viewers())
                       ' Brightness 50 adds 50/1000 of 255, contrast 50 spreads from 128 by 5 %: gray 128 becomes 141.
                       Dim file = Path.Combine(dir, "scan.png")
-                      Dim ie = CType(Application.OpenForms.OfType(Of FormShow)().First().ThbView1.Layers.GetByIndex(0).InterfaceITHBObject, THBImageEdit)
+                      Dim ie = ViewerImage(Application.OpenForms.OfType(Of FormShow)().Except(earlier_).First())
                       ie.SavePictureToFile(file, thbImgFormat.PNG)
                       Using s As New FileStream(file, FileMode.Open), b As New Bitmap(s)
                           Assert.Equal(Color.FromArgb(141, 141, 141).ToArgb(), b.GetPixel(10, 10).ToArgb())

@@ -284,17 +284,18 @@ Public Class ViewTests
                    f.Show()
                    Ui.Pump()
                    Dim v = f.thbView1
-                   Dim h = Main(v).Height
+                   Dim m = Main(v)
+                   Dim row = m.Bottom - 9
+                   Dim before = Shot(v).GetPixel(m.X + 50, row)
                    Utils.DoProgressOpen(v)
                    Utils.DoProgress(v, 0.5)
-                   ' The 200 px bar under the panel is half filled.
+                   ' The 200 px bar over the panel's bottom is half filled.
                    Dim b = Shot(v)
-                   Dim row = v.ClientSize.Height - 9
-                   Assert.True(Main(v).Height < h)
-                   Assert.NotEqual(b.GetPixel(50, row).ToArgb(), b.GetPixel(150, row).ToArgb())
-                   Assert.Equal(b.GetPixel(150, row).ToArgb(), b.GetPixel(190, row).ToArgb())
+                   Assert.NotEqual(b.GetPixel(m.X + 50, row), b.GetPixel(m.X + 150, row))
+                   Assert.Equal(b.GetPixel(m.X + 150, row), b.GetPixel(m.X + 190, row))
+                   Assert.NotEqual(before, b.GetPixel(m.X + 50, row))
                    Utils.DoProgressClose(v)
-                   Assert.Equal(h, Main(v).Height)
+                   Assert.Equal(before, Shot(v).GetPixel(m.X + 50, row))
                    f.Close()
                End Sub)
     End Sub
