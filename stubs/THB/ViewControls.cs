@@ -6,6 +6,7 @@ using System.Drawing;
 using System.Drawing.Drawing2D;
 using System.Drawing.Imaging;
 using System.IO;
+using System.Linq;
 using System.Windows.Forms;
 
 namespace THB
@@ -150,6 +151,7 @@ namespace THB
         private readonly List<KeyValuePair<thbViewButton, thbControlAlign>> buttons_ = new List<KeyValuePair<thbViewButton, thbControlAlign>>();
         private readonly List<Button> controls_ = new List<Button>();
         private readonly ToolTip tip_ = new ToolTip();
+        private readonly Dictionary<thbControlAlign, int> strips_ = new Dictionary<thbControlAlign, int>();
         private bool enabled_ = true, overlap_, scrollBars_ = true, previewButton_, progress_, dirty_;
 
         internal THBViewUserInterface(THBView view)
@@ -199,16 +201,11 @@ namespace THB
             if (dirty_) view_.Changed();
         }
 
-        /// <summary>Room the strip of one side takes (a right-top strip shares the right side).</summary>
+        /// <summary>Room the strip of one side takes (right-top buttons share the right side).</summary>
         internal int Strip(thbControlAlign side)
         {
-            int size = 0;
-            for (int i = 0; i < controls_.Count; i++)
-            {
-                thbControlAlign a = Side(buttons_[i].Value);
-                if (a == side) size = Math.Max(size, side == thbControlAlign.thbAlignRight ? controls_[i].Width + 4 : controls_[i].Height + 4);
-            }
-            return size;
+            int size;
+            return strips_.TryGetValue(side, out size) ? size : 0;
         }
 
         private static thbControlAlign Side(thbControlAlign a) { return a == thbControlAlign.thbRightTop ? thbControlAlign.thbAlignRight : a; }
@@ -236,19 +233,31 @@ namespace THB
                 dirty_ = false;
             }
             Rectangle c = view_.ClientRectangle;
-            int right = Strip(thbControlAlign.thbAlignRight), top = Strip(thbControlAlign.THBALIGN_TOP_CLIENT), bottom = Strip(thbControlAlign.thbAlignBottom);
-            int xb = 2, xt = 2, y = top + 2;
-            for (int i = 0; i < controls_.Count; i++)
+            Func<thbControlAlign, List<Button>> on = side => controls_.Where((b, i) => Side(buttons_[i].Value) == side).ToList();
+            List<Button> top = on(thbControlAlign.THBALIGN_TOP_CLIENT), bottom = on(thbControlAlign.thbAlignBottom), right = on(thbControlAlign.thbAlignRight);
+            int t = Flow(top, c.Width, true, Point.Empty), bo = Flow(bottom, c.Width, true, Point.Empty);
+            Flow(bottom, c.Width, true, new Point(0, c.Bottom - bo));
+            int r = Flow(right, c.Height - t - bo, false, Point.Empty);
+            Flow(right, c.Height - t - bo, false, new Point(c.Right - r, t));
+            strips_[thbControlAlign.THBALIGN_TOP_CLIENT] = t;
+            strips_[thbControlAlign.thbAlignBottom] = bo;
+            strips_[thbControlAlign.thbAlignRight] = r;
+            foreach (Button b in controls_) b.Visible = enabled_;
+        }
+
+        /// <summary>Puts buttons in rows (or columns) from origin, a new one where limit is reached; returns the strip's thickness.</summary>
+        private static int Flow(List<Button> buttons, int limit, bool rows, Point origin)
+        {
+            int along = 2, across = 2, line = 0;
+            foreach (Button b in buttons)
             {
-                Button b = controls_[i];
-                b.Visible = enabled_;
-                switch (Side(buttons_[i].Value))
-                {
-                    case thbControlAlign.thbAlignRight: b.Location = new Point(c.Right - right + 2, y); y += b.Height + 2; break;
-                    case thbControlAlign.THBALIGN_TOP_CLIENT: b.Location = new Point(xt, 2); xt += b.Width + 2; break;
-                    default: b.Location = new Point(xb, c.Bottom - bottom + 2); xb += b.Width + 2; break;
-                }
+                int length = rows ? b.Width : b.Height;
+                if (along > 2 && along + length > limit) { across += line + 2; along = 2; line = 0; }
+                b.Location = rows ? new Point(origin.X + along, origin.Y + across) : new Point(origin.X + across, origin.Y + along);
+                along += length + 2;
+                line = Math.Max(line, rows ? b.Height : b.Width);
             }
+            return buttons.Count == 0 ? 0 : across + line + 2;
         }
 
         private Button Make(thbViewButton button)

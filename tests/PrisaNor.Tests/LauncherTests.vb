@@ -20,10 +20,11 @@ Public Class LauncherTests
 
         ' A double-click with nothing selected reports it instead of opening a viewer.
         list.SelectedIndex = -1
+        Dim openForms = Application.OpenForms.Count
         Dim raise = GetType(Control).GetMethod("OnMouseDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
         Dim texts = Ui.CaptureMessages(Sub() raise.Invoke(list, {New MouseEventArgs(MouseButtons.Left, 2, 5, 5, 0)}))
         Assert.Equal({"Please double click on a listbox entry!"}, texts.ToArray())
-        Assert.Equal(1, Application.OpenForms.Count)
+        Assert.Equal(openForms, Application.OpenForms.Count)
         form.Close()
     End Sub
 

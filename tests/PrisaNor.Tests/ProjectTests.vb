@@ -1,4 +1,3 @@
-Imports System.Collections.Generic
 Imports System.Diagnostics
 Imports System.IO
 Imports System.Net
