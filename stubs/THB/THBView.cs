@@ -11,8 +11,8 @@ namespace THB
 {
     public enum thbViewButton
     {
-        THBBTN_ZOOMIN = 0, thbButtonZoomIn = 0,
-        THBBTN_ZOOMOUT = 1, thbButtonZoomOut = 1,
+        THBBTN_ZOOMIN = 0,
+        THBBTN_ZOOMOUT = 1,
         THBBTN_ZOOMFIT = 2, thbButtonZoomFit = 2,
         THBBTN_ZOOMACTUAL = 3,
         THBBTN_FULLSCREEN = 4,
@@ -68,8 +68,8 @@ namespace THB
     public partial class THBView : UserControl
     {
         internal readonly List<THBViewLayer> LayerList = new List<THBViewLayer>();
-        /// <summary>Screen pixels per world unit, and the world point shown in the middle of the main panel.</summary>
-        internal double Scale = 1, CenterX, CenterY;
+        /// <summary>Screen pixels per world unit (the zoom factor / 100), and the world point shown in the middle of the main panel.</summary>
+        internal double PixelsPerUnit = 1, CenterX, CenterY;
         // The layers' world: x from minX_ to maxX_, y from minY_ to maxY_; yUp_ when its Top is above its Bottom.
         private bool hasWorld_, yUp_;
         private double minX_, maxX_, minY_, maxY_;
@@ -94,7 +94,7 @@ namespace THB
             Layers = new THBViewLayers(this);
             Zoom = new THBViewZoom(this);
             Scroll = new THBViewScroll(this);
-            Commands = new THBViewCommands(this);
+            Commands = new THBViewCommands();
             Cnv = new THBViewCnv(this);
             Options = new THBViewOptions();
             Style = new THBViewStyle(this);
@@ -138,8 +138,8 @@ namespace THB
             {
                 if (!hasWorld_) throw new InvalidOperationException("The view holds no layers.");
                 ViewTransform t = Transform;
-                double l = Math.Max(minX_, t.WorldLeft), r = Math.Min(maxX_, t.WorldLeft + MainRect.Width / Scale);
-                double top = t.WorldTop, bottom = yUp_ ? top - MainRect.Height / Scale : top + MainRect.Height / Scale;
+                double l = Math.Max(minX_, t.WorldLeft), r = Math.Min(maxX_, t.WorldLeft + MainRect.Width / PixelsPerUnit);
+                double top = t.WorldTop, bottom = yUp_ ? top - MainRect.Height / PixelsPerUnit : top + MainRect.Height / PixelsPerUnit;
                 return yUp_ ? new THBRectd { Left = l, Right = r, Top = Math.Min(maxY_, top), Bottom = Math.Max(minY_, bottom) }
                             : new THBRectd { Left = l, Right = r, Top = Math.Max(minY_, top), Bottom = Math.Min(maxY_, bottom) };
             }
@@ -160,8 +160,8 @@ namespace THB
                 Rectangle m = MainRect;
                 return new ViewTransform
                 {
-                    Scale = Scale, YUp = yUp_, WorldLeft = CenterX - m.Width / 2.0 / Scale,
-                    WorldTop = yUp_ ? CenterY + m.Height / 2.0 / Scale : CenterY - m.Height / 2.0 / Scale,
+                    Scale = PixelsPerUnit, YUp = yUp_, WorldLeft = CenterX - m.Width / 2.0 / PixelsPerUnit,
+                    WorldTop = yUp_ ? CenterY + m.Height / 2.0 / PixelsPerUnit : CenterY - m.Height / 2.0 / PixelsPerUnit,
                 };
             }
         }
@@ -226,7 +226,7 @@ namespace THB
         {
             Relayout();
             int p = (int)Scroll.ViewAreaPosition;
-            double ax = p % 3 / 2.0, ay = p / 3 / 2.0, vw = MainRect.Width / Scale, vh = MainRect.Height / Scale;
+            double ax = p % 3 / 2.0, ay = p / 3 / 2.0, vw = MainRect.Width / PixelsPerUnit, vh = MainRect.Height / PixelsPerUnit;
             CenterX = minX_ + ax * WorldWidth + (0.5 - ax) * vw;
             double top = minY_ + ay * WorldHeight + (0.5 - ay) * vh;
             CenterY = yUp_ ? maxY_ + minY_ - top : top;
@@ -254,8 +254,8 @@ namespace THB
                 {
                     for (int pass = 0; pass < 2; pass++)
                     {
-                        h = WorldWidth * Scale > f.Width - (v ? sw : 0) + 1;
-                        v = WorldHeight * Scale > f.Height - (h ? sh : 0) + 1;
+                        h = WorldWidth * PixelsPerUnit > f.Width - (v ? sw : 0) + 1;
+                        v = WorldHeight * PixelsPerUnit > f.Height - (h ? sh : 0) + 1;
                     }
                 }
                 MainRect = new Rectangle(f.X, f.Y, Math.Max(1, f.Width - (v ? sw : 0)), Math.Max(1, f.Height - (h ? sh : 0)));
@@ -264,8 +264,8 @@ namespace THB
                 hScroll_.BackColor = vScroll_.BackColor = back;
                 hScroll_.Bounds = new Rectangle(f.X, MainRect.Bottom, MainRect.Width, sh);
                 vScroll_.Bounds = new Rectangle(MainRect.Right, f.Y, sw, MainRect.Height);
-                if (h) SetBar(hScroll_, WorldWidth * Scale, MainRect.Width, (Transform.WorldLeft - minX_) * Scale);
-                if (v) SetBar(vScroll_, WorldHeight * Scale, MainRect.Height, (yUp_ ? maxY_ - Transform.WorldTop : Transform.WorldTop - minY_) * Scale);
+                if (h) SetBar(hScroll_, WorldWidth * PixelsPerUnit, MainRect.Width, (Transform.WorldLeft - minX_) * PixelsPerUnit);
+                if (v) SetBar(vScroll_, WorldHeight * PixelsPerUnit, MainRect.Height, (yUp_ ? maxY_ - Transform.WorldTop : Transform.WorldTop - minY_) * PixelsPerUnit);
                 hScroll_.Visible = h;
                 vScroll_.Visible = v;
                 previewButton_.Bounds = new Rectangle(MainRect.Right, MainRect.Bottom, sw, sh);
@@ -288,9 +288,9 @@ namespace THB
         {
             if (!hasWorld_) return;
             int p = (int)Scroll.ViewAreaPosition;
-            CenterX = KeepAxis(CenterX, minX_, maxX_, MainRect.Width / Scale, p % 3 / 2.0);
+            CenterX = KeepAxis(CenterX, minX_, maxX_, MainRect.Width / PixelsPerUnit, p % 3 / 2.0);
             double top = yUp_ ? maxY_ + minY_ - CenterY : CenterY;
-            top = KeepAxis(top, minY_, maxY_, MainRect.Height / Scale, p / 3 / 2.0);
+            top = KeepAxis(top, minY_, maxY_, MainRect.Height / PixelsPerUnit, p / 3 / 2.0);
             CenterY = yUp_ ? maxY_ + minY_ - top : top;
         }
 
@@ -303,10 +303,10 @@ namespace THB
         private void ScrollBarMoved()
         {
             if (layingOut_) return;
-            if (hScroll_.Visible) CenterX = minX_ + (hScroll_.Value + MainRect.Width / 2.0) / Scale;
+            if (hScroll_.Visible) CenterX = minX_ + (hScroll_.Value + MainRect.Width / 2.0) / PixelsPerUnit;
             if (vScroll_.Visible)
             {
-                double d = (vScroll_.Value + MainRect.Height / 2.0) / Scale;
+                double d = (vScroll_.Value + MainRect.Height / 2.0) / PixelsPerUnit;
                 CenterY = yUp_ ? maxY_ - d : minY_ + d;
             }
             Changed();
@@ -406,7 +406,7 @@ namespace THB
                 {
                     ViewTransform v = Transform;
                     PointF a = t.ToScreen(v.WorldLeft, v.WorldTop);
-                    using (var pen = new Pen(Color.Red, 2)) pg.DrawRectangle(pen, a.X, a.Y, (float)(MainRect.Width * t.Scale / Scale), (float)(MainRect.Height * t.Scale / Scale));
+                    using (var pen = new Pen(Color.Red, 2)) pg.DrawRectangle(pen, a.X, a.Y, (float)(MainRect.Width * t.Scale / PixelsPerUnit), (float)(MainRect.Height * t.Scale / PixelsPerUnit));
                     g.DrawImageUnscaled(preview, r.X, r.Y);
                 }
                 g.DrawRectangle(Pens.Black, r);
@@ -415,7 +415,7 @@ namespace THB
             {
                 const int size = 120;
                 Point p = mouse_.Value;
-                double wx, wy, s = Scale * 2;
+                double wx, wy, s = PixelsPerUnit * 2;
                 Transform.ToWorld(p.X, p.Y, out wx, out wy);
                 var lens = new ViewTransform { Scale = s, YUp = yUp_, WorldLeft = wx - size / 2.0 / s, WorldTop = yUp_ ? wy + size / 2.0 / s : wy - size / 2.0 / s };
                 var at = new Point(Math.Min(p.X + 16, MainRect.Width - size - 2), Math.Min(p.Y + 16, MainRect.Height - size - 2));
@@ -430,7 +430,7 @@ namespace THB
             t = null;
             if (!PreviewScrollWindow.Enabled || !hasWorld_ || (UserInterface.PreviewScrollButton && !previewShown_)) return Rectangle.Empty;
             Rectangle m = MainRect;
-            if (WorldWidth * Scale <= m.Width + 1 && WorldHeight * Scale <= m.Height + 1) return Rectangle.Empty;
+            if (WorldWidth * PixelsPerUnit <= m.Width + 1 && WorldHeight * PixelsPerUnit <= m.Height + 1) return Rectangle.Empty;
             double s = Math.Min(Math.Min(120, m.Width / 3) / WorldWidth, Math.Min(90, m.Height / 3) / WorldHeight);
             int w = Math.Max(1, (int)(WorldWidth * s)), h = Math.Max(1, (int)(WorldHeight * s));
             t = new ViewTransform { Scale = s, YUp = yUp_, WorldLeft = minX_, WorldTop = WorldTop };
@@ -477,8 +477,8 @@ namespace THB
                 {
                     if (Commands.Active == thbCommand.Pan)
                     {
-                        CenterX -= (m.X - dragNow_.X) / Scale;
-                        CenterY += (yUp_ ? 1 : -1) * (m.Y - dragNow_.Y) / Scale;
+                        CenterX -= (m.X - dragNow_.X) / PixelsPerUnit;
+                        CenterY += (yUp_ ? 1 : -1) * (m.Y - dragNow_.Y) / PixelsPerUnit;
                         Relayout();
                     }
                     dragNow_ = m.Location;

@@ -123,19 +123,22 @@ namespace THB
             if (!File.Exists(path)) throw new FileNotFoundException("Can't find the shapefile '" + file + "'.", path);
             THBLayer layer = GetLayer(Path.GetFileNameWithoutExtension(path));
             string column = FileFormatSettings.SHPTextColumn;
+            int record = 0;
             foreach (var feature in Shapefile.ReadAllFeatures(path))
             {
+                record++;
                 string text = null;
                 if (!string.IsNullOrEmpty(column))
                 {
                     if (!feature.Attributes.Exists(column)) throw new InvalidDataException("'" + file + "' has no column '" + column + "'.");
                     text = Convert.ToString(feature.Attributes[column]).Trim();
                 }
-                AddShape(layer, feature.Geometry, text);
+                AddShape(layer, feature.Geometry, text, record);
             }
         }
 
-        private void AddShape(THBLayer layer, Geometry shape, string text)
+        /// <summary>Adds a shapefile record; its geometries take the record number as Id.</summary>
+        private void AddShape(THBLayer layer, Geometry shape, string text, int id)
         {
             if (shape == null || shape.IsEmpty) return;
             if (shape is NetTopologySuite.Geometries.Point || shape is MultiPoint)
@@ -143,7 +146,7 @@ namespace THB
                 foreach (Coordinate c in shape.Coordinates)
                 {
                     var g = new THBGeometry(text != null ? thbGeometryType.THB_GEOMETRY_TEXT : thbGeometryType.THB_GEOMETRY_POINT)
-                    { Text = text, Alignment = FileFormatSettings.SHPTextAlignment };
+                    { Text = text, Alignment = FileFormatSettings.SHPTextAlignment, Id = id };
                     g.Parts.Add(Coords(new[] { c }));
                     layer.AddGeometry(g);
                 }
@@ -152,7 +155,7 @@ namespace THB
             bool polygon = shape is Polygon || shape is MultiPolygon;
             if (!polygon && !(shape is LineString || shape is MultiLineString))
                 throw new NotSupportedException("Shapes of type " + shape.GeometryType + " are not supported.");
-            var geo = new THBGeometry(polygon ? thbGeometryType.THB_GEOMETRY_POLYGON : thbGeometryType.THB_GEOMETRY_LINE);
+            var geo = new THBGeometry(polygon ? thbGeometryType.THB_GEOMETRY_POLYGON : thbGeometryType.THB_GEOMETRY_LINE) { Id = id };
             for (int i = 0; i < shape.NumGeometries; i++)
             {
                 Geometry part = shape.GetGeometryN(i);

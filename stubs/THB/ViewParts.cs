@@ -41,11 +41,11 @@ namespace THB
         /// <summary>Zooming keeps the middle of the displayed part.</summary>
         public double Factor
         {
-            get { return view_.Scale * 100; }
+            get { return view_.PixelsPerUnit * 100; }
             set
             {
                 if (!(value > 0) || double.IsInfinity(value)) throw new ArgumentOutOfRangeException("Factor", value, "The zoom factor must be a positive number of percent.");
-                view_.Scale = value / 100;
+                view_.PixelsPerUnit = value / 100;
                 view_.Changed();
             }
         }
@@ -130,7 +130,7 @@ namespace THB
         {
             if (!view_.HasWorld) return;
             Rectangle m = view_.MainRect;
-            ToWorldPos(view_.WorldLeft + m.Width / 2.0 / view_.Scale, view_.WorldTop + (view_.YUp ? -1 : 1) * m.Height / 2.0 / view_.Scale);
+            ToWorldPos(view_.WorldLeft + m.Width / 2.0 / view_.PixelsPerUnit, view_.WorldTop + (view_.YUp ? -1 : 1) * m.Height / 2.0 / view_.PixelsPerUnit);
         }
 
         /// <summary>Puts the world point (x, y) in the middle of the view, as far as the world goes.</summary>
@@ -144,8 +144,8 @@ namespace THB
         private void Step(int dx, int down)
         {
             Rectangle m = view_.MainRect;
-            view_.CenterX += dx * m.Width / 4.0 / view_.Scale;
-            view_.CenterY += (view_.YUp ? -down : down) * m.Height / 4.0 / view_.Scale;
+            view_.CenterX += dx * m.Width / 4.0 / view_.PixelsPerUnit;
+            view_.CenterY += (view_.YUp ? -down : down) * m.Height / 4.0 / view_.PixelsPerUnit;
             view_.Changed();
         }
     }
@@ -153,8 +153,6 @@ namespace THB
     /// <summary>The mouse mode of the main panel.</summary>
     public class THBViewCommands : THBObject
     {
-        private readonly THBView view_;
-        internal THBViewCommands(THBView view) { view_ = view; }
         internal thbCommand Active { get; set; }
 
         public void Start(thbCommand command) { Active = command; }

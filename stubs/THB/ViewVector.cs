@@ -56,7 +56,7 @@ namespace THB
         private ToolTip tip_;
         private int nextGeometryId_ = 1;
 
-        private enum ToolKind { Point, Line, Polygon, Rectangle, Ellipse, Freehand, Distance, Vertex }
+        private enum ToolKind { Point, Line, Polygon, Rectangle, Ellipse, Freehand, Distance, Vertex, Info }
 
         private static ToolKind? KindOf(thbViewButton b)
         {
@@ -68,6 +68,7 @@ namespace THB
             if (b == thbViewButton.THBBTN_DRAWFREEHAND) return ToolKind.Freehand;
             if (b == thbViewButton.THB_BTN_DISTANCE_TOOL) return ToolKind.Distance;
             if (b == thbViewButton.THB_BTN_EDIT_VERTEX) return ToolKind.Vertex;
+            if (b == thbViewButton.thbButtonInfo) return ToolKind.Info;
             return null;
         }
 
@@ -82,6 +83,7 @@ namespace THB
             tool_ = tool_ == button ? (thbViewButton?)null : button;
             drawing_.Clear();
             snap_ = null;
+            hover_ = null;
             handled = true;
             Invalidate();
         }
@@ -109,6 +111,7 @@ namespace THB
             {
                 case ToolKind.Point: drawing_.Add(w); Finish(); break;
                 case ToolKind.Vertex: dragVertex_ = NearestVertex(e.Location); break;
+                case ToolKind.Info: ShowInfo(e.Location); break;
                 case ToolKind.Line: case ToolKind.Polygon: case ToolKind.Distance: drawing_.Add(w); break;
                 default: drawing_.Clear(); drawing_.Add(w); break;
             }
@@ -259,6 +262,24 @@ namespace THB
                                 if (d <= best) { best = d; found = c; }
                             }
             return found;
+        }
+
+        /// <summary>Names the topmost shape at a screen point: its layer, kind, id and text.</summary>
+        private void ShowInfo(Point p)
+        {
+            foreach (THBVector vec in LocateableVectors())
+                foreach (THBLayer layer in Enumerable.Reverse(vec.Layers.Items).Where(l => l.Visible && l.Locateable))
+                    for (int i = layer.Geometries.Count - 1; i >= 0; i--)
+                    {
+                        var region = layer.Geometries[i] as THBRegion;
+                        THBGeometry geo = region != null ? region.Geometry : layer.Geometries[i];
+                        if (!VectorPaint.Hit(geo, vec.StyleOf(geo), Transform, p, Selected.HitToleranceInScreenPixels)) continue;
+                        string text = region != null && region.StringData != "" ? region.StringData : geo.Text;
+                        MessageBox.Show("Layer '" + layer.Name + "': " + new[] { "", "point", "line", "polygon", "text", "region" }[(int)geo.GeometryType] +
+                            " " + geo.Id + (string.IsNullOrEmpty(text) ? "" : " '" + text + "'"));
+                        return;
+                    }
+            MessageBox.Show("No shape here.");
         }
 
         /// <summary>Takes the selected regions out of their layers (sealed layers keep theirs).</summary>

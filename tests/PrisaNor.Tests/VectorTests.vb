@@ -73,6 +73,17 @@ Public Class VectorTests
     End Sub
 
     <Fact>
+    Public Sub Viewing_InfoTool_NamesTheShapeUnderTheMouse()
+        Ui.Run(Sub()
+                   Dim f = Open(Function() New FormVectorViewing(New ViewSettings(False, True)))
+                   Press(f.thbView1, thbViewButton.thbButtonInfo)
+                   Dim texts = Ui.CaptureMessages(Sub() Click(f.thbView1, At(f.thbView1, 600, -700)))
+                   Assert.Equal({"Layer 'States': polygon 40 'Texas'"}, texts.ToArray())
+                   f.Close()
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub Drawing_RegionTool_AddsAFilledRegionWithItsUrlToLayer0()
         Ui.Run(Sub()
                    Dim f = Open(Function() New FormVectorDrawing(New ViewSettings(False, True)))

@@ -245,10 +245,11 @@ Public Class ViewTests
                    Assert.Equal(Color.White.ToArgb(), shots(0).GetPixel(mains(0).X + 1, mains(0).Y + 1).ToArgb())
                    Assert.Equal(pic.ToArgb(), mid(1))
                    Assert.Equal(pic.ToArgb(), shots(1).GetPixel(mains(1).X + 1, mains(1).Y + 1).ToArgb())
-                   ' 3: stretched keeping its aspect, the picture spans the panel's width with white above and below.
+                   ' 3: stretched as far as its aspect lets it, the picture touches two sides of the panel.
                    Dim box = PictureBox(f.thbView3)
-                   Assert.Equal(mains(2).Width, box.Width)
-                   Assert.InRange(box.Height, mains(2).Width * 200 \ 320 - 1, mains(2).Width * 200 \ 320 + 1)
+                   Dim fit = Math.Min(mains(2).Width / 320, mains(2).Height / 200)
+                   Assert.InRange(box.Width, CInt(320 * fit) - 1, CInt(320 * fit) + 1)
+                   Assert.InRange(box.Height, CInt(200 * fit) - 1, CInt(200 * fit) + 1)
                    ' 4: the red to black gradient around the logo.
                    Dim top = shots(3).GetPixel(mains(3).X + 1, mains(3).Y + 1), bottom = shots(3).GetPixel(mains(3).X + 1, mains(3).Bottom - 2)
                    Assert.True(top.R > 240 AndAlso top.G < 15 AndAlso top.B < 15, top.ToString())
