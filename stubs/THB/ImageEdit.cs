@@ -69,12 +69,12 @@ namespace THB
                 {
                     if (y % step == 0)
                     {
-                        Progress?.Invoke(100.0 * y / h);
+                        Progress?.Invoke((double)y / h);
                         if (ProgressCancel) { ProgressCancel = false; throw new OperationCanceledException("The operation was cancelled."); }
                     }
                     row(y);
                 }
-                Progress?.Invoke(100);
+                Progress?.Invoke(1.0);
             }
             finally { ProgressClose?.Invoke(); }
         }

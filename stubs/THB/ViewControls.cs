@@ -7,6 +7,7 @@ using System.Drawing.Drawing2D;
 using System.Drawing.Imaging;
 using System.IO;
 using System.Linq;
+using System.Runtime.CompilerServices;
 using System.Windows.Forms;
 
 namespace THB
@@ -152,7 +153,8 @@ namespace THB
         private readonly List<Button> controls_ = new List<Button>();
         private readonly ToolTip tip_ = new ToolTip();
         private readonly Dictionary<thbControlAlign, int> strips_ = new Dictionary<thbControlAlign, int>();
-        private bool enabled_ = true, overlap_, scrollBars_ = true, previewButton_, progress_, dirty_;
+        private bool enabled_ = true, overlap_, scrollBars_ = true, previewButton_, progress_;
+        private string built_;
 
         internal THBViewUserInterface(THBView view)
         {
@@ -160,7 +162,6 @@ namespace THB
             ProgressBarControl = new THBProgressBar(view, view.Style.ProgressBar);
             foreach (thbViewButton b in new[] { thbViewButton.THBBTN_ZOOMIN, thbViewButton.THBBTN_ZOOMOUT, thbViewButton.THBBTN_ZOOMFIT, thbViewButton.THBBTN_ZOOMACTUAL })
                 buttons_.Add(new KeyValuePair<thbViewButton, thbControlAlign>(b, thbControlAlign.thbAlignBottom));
-            dirty_ = true;
         }
 
         /// <summary>Shows the button strips.</summary>
@@ -189,17 +190,9 @@ namespace THB
             Recreate();
         }
 
-        /// <summary>Builds the buttons again from the list, the icons and the style.</summary>
-        public void Recreate()
-        {
-            dirty_ = true;
-            view_.Changed();
-        }
-
-        public void RecreateIfRequired()
-        {
-            if (dirty_) view_.Changed();
-        }
+        /// <summary>Builds the buttons again where the list, the icons or the button size changed, and lays the view out.</summary>
+        public void Recreate() { view_.Changed(); }
+        public void RecreateIfRequired() { view_.Changed(); }
 
         /// <summary>Room the strip of one side takes (right-top buttons share the right side).</summary>
         internal int Strip(thbControlAlign side)
@@ -222,15 +215,17 @@ namespace THB
             }
         }
 
-        /// <summary>Makes the button controls when the list changed and puts them on their sides.</summary>
+        /// <summary>Makes the button controls when what they show changed, and puts them on their sides.</summary>
         internal void Arrange()
         {
-            if (dirty_)
+            string key = string.Join(",", buttons_.Select(p => p.Key + ":" + p.Value)) + "|" + view_.Style.ButtonWidth + "x" + view_.Style.ButtonHeight
+                + "|" + RuntimeHelpers.GetHashCode(view_.ImageList) + "|" + RuntimeHelpers.GetHashCode(SkinImageList);
+            if (key != built_)
             {
                 foreach (Button b in controls_) { view_.Controls.Remove(b); b.Dispose(); }
                 controls_.Clear();
                 foreach (var pair in buttons_) controls_.Add(Make(pair.Key));
-                dirty_ = false;
+                built_ = key;
             }
             Rectangle c = view_.ClientRectangle;
             Func<thbControlAlign, List<Button>> on = side => controls_.Where((b, i) => Side(buttons_[i].Value) == side).ToList();
@@ -315,7 +310,7 @@ namespace THB
             }
         }
 
-        /// <summary>Paints the progress bar: the control's background, the done part and the percentage.</summary>
+        /// <summary>Paints the progress bar: the control's background, the done part and the percentage in its colour and font.</summary>
         internal void PaintProgress(Graphics g)
         {
             Rectangle r = ProgressRect;
@@ -326,7 +321,9 @@ namespace THB
             using (var b = new SolidBrush(System.Drawing.Color.FromArgb(160, SystemColors.Highlight)))
                 g.FillRectangle(b, r.X + 1, r.Y + 1, (int)((r.Width - 2) * part), r.Height - 2);
             g.DrawRectangle(Pens.Gray, r.X, r.Y, r.Width - 1, r.Height - 1);
-            TextRenderer.DrawText(g, (int)Math.Round(part * 100) + "%", view_.Font, r, System.Drawing.Color.Black);
+            THBControl c = p.InterfaceITHBControl;
+            using (Font font = c.Font == null ? (Font)view_.Font.Clone() : c.Font.ToFont())
+                TextRenderer.DrawText(g, (int)Math.Round(part * 100) + "%", font, r, THBImageStandard.FromTHBColor(c.ForeColor));
         }
     }
 
