@@ -273,10 +273,14 @@ namespace THB
             g.PixelOffsetMode = PixelOffsetMode.Half;
             using (var attr = new ImageAttributes())
             {
-                if (DrawMode == thbDrawMode.THBDRAW_TRANSPARENT_BACKCOLOR) attr.SetColorKey(BackColor, BackColor);
+                bool key = DrawMode == thbDrawMode.THBDRAW_TRANSPARENT_BACKCOLOR;
+                if (key) attr.SetColorKey(BackColor, BackColor);
                 attr.SetWrapMode(WrapMode.TileFlipXY);
-                g.DrawImage(b, new[] { dest.Location, new PointF(dest.Right, dest.Top), new PointF(dest.Left, dest.Bottom) },
+                // libgdiplus keys no colour out of a palette picture: such a picture is drawn from a 32-bit copy.
+                Bitmap copy = key && (b.PixelFormat & PixelFormat.Indexed) != 0 ? new Bitmap(b) : null;
+                g.DrawImage(copy ?? b, new[] { dest.Location, new PointF(dest.Right, dest.Top), new PointF(dest.Left, dest.Bottom) },
                     src, GraphicsUnit.Pixel, attr);
+                copy?.Dispose();
             }
         }
 
