@@ -3,6 +3,7 @@ using System;
 using System.Collections.Generic;
 using System.Drawing;
 using System.Drawing.Drawing2D;
+using System.Drawing.Imaging;
 using System.IO;
 using System.Threading;
 using System.Windows.Forms;
@@ -571,6 +572,8 @@ namespace THB
                 case thbViewButton.thbViewButtonExtentsAll: Zoom.Fit(); return;
                 case thbViewButton.THBBTN_ZOOMACTUAL: Zoom.Factor = 100; return;
                 case thbViewButton.THBBTN_FULLSCREEN: ToggleFullScreen(); return;
+                case thbViewButton.thbCapture: CopyPicture(); return;
+                case thbViewButton.thbSaveAs: SavePicture(); return;
             }
             bool handled = false;
             VectorButton(button, ref handled);
@@ -579,8 +582,61 @@ namespace THB
 
         internal void MenuEntryChosen(thbViewMenuEntry entry)
         {
+            if (entry == thbViewMenuEntry.thbMenuCapture || entry == thbViewMenuEntry.thbMenuWebCapture) { CopyPicture(); return; }
             bool handled = false;
             VectorMenuEntry(entry, ref handled);
+        }
+
+        /// <summary>What the main panel shows: the layers and the vector tools' drawings over them.</summary>
+        private Bitmap Picture()
+        {
+            Bitmap b = Render(MainRect.Size, Transform);
+            using (Graphics g = Graphics.FromImage(b)) VectorPaintOverlay(g);
+            return b;
+        }
+
+        /// <summary>Puts the view's picture on the clipboard as a bitmap and as PNG data (which Mono's X11 clipboard hands back).</summary>
+        private void CopyPicture()
+        {
+            try
+            {
+                using (Bitmap b = Picture())
+                {
+                    var d = new DataObject();
+                    var png = new MemoryStream();
+                    b.Save(png, ImageFormat.Png);
+                    d.SetData(DataFormats.Bitmap, true, new Bitmap(b));
+                    d.SetData("PNG", false, png);
+                    Clipboard.SetDataObject(d, true);
+                }
+            }
+            catch (Exception ex) { MessageBox.Show(this, "Can't copy the picture: " + ex.Message); }
+        }
+
+        /// <summary>Writes the view's picture to a file picked in a dialog; its extension names the format (PNG where it names none known).</summary>
+        private void SavePicture()
+        {
+            string file = AskFile(new SaveFileDialog { Filter = "PNG|*.png|JPEG|*.jpg;*.jpeg|BMP|*.bmp|GIF|*.gif|TIFF|*.tif;*.tiff", DefaultExt = "png" });
+            if (file == null) return;
+            string ext = Path.GetExtension(file).ToLowerInvariant();
+            ImageFormat f = ext == ".jpg" || ext == ".jpeg" ? ImageFormat.Jpeg : ext == ".bmp" ? ImageFormat.Bmp : ext == ".gif" ? ImageFormat.Gif
+                : ext == ".tif" || ext == ".tiff" ? ImageFormat.Tiff : ImageFormat.Png;
+            try
+            {
+                using (Bitmap b = Picture())
+                using (var fs = new FileStream(Paths.Fix(file), FileMode.Create, FileAccess.Write)) b.Save(fs, f);
+            }
+            catch (Exception ex) { MessageBox.Show(this, "Can't save the picture: " + ex.Message); }
+        }
+
+        /// <summary>When set, answers the view's file dialogs instead of showing them (tests set the file name and return OK).</summary>
+        internal static Func<FileDialog, DialogResult> AnswerFileDialog = null;
+
+        /// <summary>The file picked in the dialog; null when it was cancelled.</summary>
+        internal string AskFile(FileDialog dialog)
+        {
+            using (dialog)
+                return (AnswerFileDialog != null ? AnswerFileDialog(dialog) : dialog.ShowDialog(this)) == DialogResult.OK ? dialog.FileName : null;
         }
 
         /// <summary>Shows the view alone on the whole screen, or puts it back where it was (Escape too).</summary>

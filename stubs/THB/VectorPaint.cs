@@ -68,6 +68,7 @@ namespace THB
                 if (geo.GeometryType == thbGeometryType.THB_GEOMETRY_POLYGON)
                     using (Brush fill = MakeFill(s, path.GetBounds()))
                         if (fill != null) g.FillPath(fill, path);
+                if (geo is PictureGeometry) ((PictureGeometry)geo).Paint(g, t);
                 if (pen != null) g.DrawPath(pen, path);
             }
         }

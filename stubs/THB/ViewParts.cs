@@ -189,6 +189,7 @@ namespace THB
 
         private readonly List<KeyValuePair<string, thbViewMenuEntry>> entries_ = new List<KeyValuePair<string, thbViewMenuEntry>>();
         private ContextMenuStrip menu_;
+        private ToolStripMenuItem layers_;
 
         public bool Enabled { get; set; }
         public bool NewStyle { get; set; }
@@ -202,27 +203,48 @@ namespace THB
             Dirty = true;
         }
 
+        /// <summary>The menu; a layers entry lists the view's layers as they are now.</summary>
         internal ContextMenuStrip Menu
         {
             get
             {
-                if (menu_ != null && !Dirty) return menu_;
-                if (menu_ != null) menu_.Dispose();
-                menu_ = new ContextMenuStrip();
-                menu_.Items.Add("Zoom in", null, (s, e) => view_.ButtonPressed(thbViewButton.THBBTN_ZOOMIN));
-                menu_.Items.Add("Zoom out", null, (s, e) => view_.ButtonPressed(thbViewButton.THBBTN_ZOOMOUT));
-                menu_.Items.Add("Fit", null, (s, e) => view_.ButtonPressed(thbViewButton.THBBTN_ZOOMFIT));
-                menu_.Items.Add("100%", null, (s, e) => view_.ButtonPressed(thbViewButton.THBBTN_ZOOMACTUAL));
-                foreach (var pair in entries_)
-                {
-                    thbViewMenuEntry entry = pair.Value;
-                    if (entry == thbViewMenuEntry.thbMenuNone) continue;
-                    if (entry == thbViewMenuEntry.thbViewMenuEntrySeparator) menu_.Items.Add(new ToolStripSeparator());
-                    else menu_.Items.Add(string.IsNullOrEmpty(pair.Key) ? Caption(entry) : pair.Key, null, (s, e) => view_.MenuEntryChosen(entry));
-                }
-                Dirty = false;
+                if (menu_ == null || Dirty) Build();
+                if (layers_ != null) ListLayers(layers_);
                 return menu_;
             }
+        }
+
+        private void Build()
+        {
+            if (menu_ != null) menu_.Dispose();
+            menu_ = new ContextMenuStrip();
+            layers_ = null;
+            menu_.Items.Add("Zoom in", null, (s, e) => view_.ButtonPressed(thbViewButton.THBBTN_ZOOMIN));
+            menu_.Items.Add("Zoom out", null, (s, e) => view_.ButtonPressed(thbViewButton.THBBTN_ZOOMOUT));
+            menu_.Items.Add("Fit", null, (s, e) => view_.ButtonPressed(thbViewButton.THBBTN_ZOOMFIT));
+            menu_.Items.Add("100%", null, (s, e) => view_.ButtonPressed(thbViewButton.THBBTN_ZOOMACTUAL));
+            foreach (var pair in entries_)
+            {
+                thbViewMenuEntry entry = pair.Value;
+                string text = string.IsNullOrEmpty(pair.Key) ? Caption(entry) : pair.Key;
+                if (entry == thbViewMenuEntry.thbMenuNone) continue;
+                if (entry == thbViewMenuEntry.thbViewMenuEntrySeparator) menu_.Items.Add(new ToolStripSeparator());
+                else if (entry == thbViewMenuEntry.thbViewMenuEntryLayers) menu_.Items.Add(layers_ = new ToolStripMenuItem(text));
+                else menu_.Items.Add(text, null, (s, e) => view_.MenuEntryChosen(entry));
+            }
+            Dirty = false;
+        }
+
+        /// <summary>One entry a layer, checked while the layer is visible; a click shows or hides it.</summary>
+        private void ListLayers(ToolStripMenuItem menu)
+        {
+            menu.DropDownItems.Clear();
+            foreach (THBViewLayer layer in view_.LayerList)
+            {
+                THBViewLayer l = layer;
+                menu.DropDownItems.Add(new ToolStripMenuItem(l.Name, null, (s, e) => { l.Visible = !l.Visible; view_.Invalidate(); }) { Checked = l.Visible });
+            }
+            menu.Enabled = menu.DropDownItems.Count > 0;
         }
 
         internal void Show(Point at) { Menu.Show(view_, at); }

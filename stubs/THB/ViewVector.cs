@@ -34,6 +34,16 @@ namespace THB
         public THBGeometryStyle SnapStyle { get; set; }
     }
 
+    /// <summary>A rectangle drawn with a picture (the picture tool makes it): the picture fills the rectangle's bounds, under its outline.</summary>
+    internal sealed class PictureGeometry : THBGeometry
+    {
+        internal readonly Bitmap Picture;
+
+        internal PictureGeometry(Bitmap picture) : base(thbGeometryType.THB_GEOMETRY_POLYGON) { Picture = picture; }
+
+        internal void Paint(Graphics g, ViewTransform t) { g.DrawImage(Picture, t.ToScreen(Bounds())); }
+    }
+
     public partial class THBView
     {
         public delegate void RegionClickHandler(THBRegion region);
@@ -48,6 +58,7 @@ namespace THB
         public THBViewStyles Styles { get; } = new THBViewStyles();
 
         private thbViewButton? tool_;
+        private Bitmap picture_;
         private readonly List<double[]> drawing_ = new List<double[]>();
         private double[] cursor_, snap_, dragVertex_;
         private readonly List<List<double[]>> distances_ = new List<List<double[]>>();
@@ -56,7 +67,7 @@ namespace THB
         private ToolTip tip_;
         private int nextGeometryId_ = 1;
 
-        private enum ToolKind { Point, Line, Polygon, Rectangle, Ellipse, Freehand, Distance, Vertex, Info }
+        private enum ToolKind { Point, Line, Polygon, Rectangle, Ellipse, Freehand, Distance, Vertex, Info, Picture }
 
         private static ToolKind? KindOf(thbViewButton b)
         {
@@ -69,17 +80,31 @@ namespace THB
             if (b == thbViewButton.THB_BTN_DISTANCE_TOOL) return ToolKind.Distance;
             if (b == thbViewButton.THB_BTN_EDIT_VERTEX) return ToolKind.Vertex;
             if (b == thbViewButton.thbButtonInfo) return ToolKind.Info;
+            if (b == thbViewButton.THB_BTN_EDIT_INSERT_PICTURE) return ToolKind.Picture;
             return null;
         }
 
         private ToolKind? Tool { get { return tool_.HasValue ? KindOf(tool_.Value) : null; } }
         private bool Dragging { get { return (Tool == ToolKind.Rectangle || Tool == ToolKind.Ellipse || Tool == ToolKind.Freehand) && drawing_.Count > 0; } }
 
-        /// <summary>A tool's button starts the tool; pressed again, it stops it. Delete removes the selected regions.</summary>
+        /// <summary>
+        /// A tool's button starts the tool; pressed again, it stops it. The picture tool first asks for its picture.
+        /// Delete and Copy act on the selected regions; Navigation stops the tool and turns panning on or off.
+        /// </summary>
         partial void VectorButton(thbViewButton button, ref bool handled)
         {
             if (button == thbViewButton.THB_BTN_EDIT_DELETE) { DeleteSelected(); handled = true; return; }
+            if (button == thbViewButton.THB_BTN_EDIT_COPY) { CopySelected(); handled = true; return; }
+            if (button == thbViewButton.thbViewButtonNavigation)
+            {
+                tool_ = null;
+                drawing_.Clear();
+                Commands.Active = Commands.Active == thbCommand.Pan ? thbCommand.None : thbCommand.Pan;
+                handled = true;
+                return;
+            }
             if (KindOf(button) == null) return;
+            if (button == thbViewButton.THB_BTN_EDIT_INSERT_PICTURE && tool_ != button && (picture_ = PickPicture()) == null) { handled = true; return; }
             tool_ = tool_ == button ? (thbViewButton?)null : button;
             drawing_.Clear();
             snap_ = null;
@@ -109,8 +134,8 @@ namespace THB
             if (e.Button != MouseButtons.Left) return;
             switch (Tool.Value)
             {
-                case ToolKind.Point: drawing_.Add(w); Finish(); break;
-                case ToolKind.Vertex: dragVertex_ = NearestVertex(e.Location); break;
+                case ToolKind.Point: case ToolKind.Picture: drawing_.Add(w); Finish(); break;
+                case ToolKind.Vertex: dragVertex_ = NearestVertex(e.Location, Selected.Regions.Contains) ?? NearestVertex(e.Location); break;
                 case ToolKind.Info: ShowInfo(e.Location); break;
                 case ToolKind.Line: case ToolKind.Polygon: case ToolKind.Distance: drawing_.Add(w); break;
                 default: drawing_.Clear(); drawing_.Add(w); break;
@@ -179,7 +204,8 @@ namespace THB
             drawing_.Clear();
             Invalidate();
             if (kind == ToolKind.Distance) { if (pts.Count > 1) distances_.Add(pts); return; }
-            THBGeometry geo = Shape(kind, pts);
+            if (kind == ToolKind.Picture) tool_ = null;
+            THBGeometry geo = kind != ToolKind.Picture ? Shape(kind, pts) : pts.Count > 0 ? PictureAt(pts[0]) : null;
             if (geo == null) return;
             geo.Id = nextGeometryId_++;
             if (EventNewGeometry != null) EventNewGeometry(geo);
@@ -246,14 +272,17 @@ namespace THB
             return null;
         }
 
-        /// <summary>The nearest corner of a shape within the hit tolerance (the stored coordinate itself): tools snap to it, Vertex moves it.</summary>
-        private double[] NearestVertex(Point p)
+        /// <summary>
+        /// The nearest corner of a shape (of those only takes, where given) within the hit tolerance (the stored coordinate
+        /// itself): tools snap to it, Vertex moves it (a corner of a selected region before any other).
+        /// </summary>
+        private double[] NearestVertex(Point p, Func<THBGeometry, bool> only = null)
         {
             double best = Selected.HitToleranceInScreenPixels;
             double[] found = null;
             foreach (THBVector vec in LocateableVectors())
                 foreach (THBLayer layer in vec.Layers.Items.Where(l => l.Visible && l.Locateable))
-                    foreach (THBGeometry g in layer.Geometries)
+                    foreach (THBGeometry g in layer.Geometries.Where(g => only == null || only(g)))
                         foreach (var part in (g is THBRegion ? ((THBRegion)g).Geometry : g).Parts)
                             foreach (var c in part.Points)
                             {
@@ -296,12 +325,67 @@ namespace THB
             Invalidate();
         }
 
-        /// <summary>The popup's distance entries clear the last or all measurements; Edit geometry starts the Vertex tool.</summary>
+        /// <summary>Puts copies of the selected regions, 10 pixels right and down, into their layers; the copies become the selection.</summary>
+        private void CopySelected()
+        {
+            double dx = 10 / PixelsPerUnit, dy = (YUp ? -10 : 10) / PixelsPerUnit;
+            var copies = new List<THBRegion>();
+            foreach (THBVector vec in LayerList.Select(l => l.Content).OfType<VectorLayerContent>().Select(c => c.Vector).Distinct())
+            {
+                if (vec.Layers.Sealed) continue;
+                foreach (THBLayer l in vec.Layers.Items)
+                    foreach (THBRegion r in l.Geometries.OfType<THBRegion>().Where(Selected.Regions.Contains).ToList())
+                    {
+                        THBGeometry g = r.Geometry, moved = g is PictureGeometry ? new PictureGeometry(((PictureGeometry)g).Picture) : new THBGeometry(g.GeometryType);
+                        moved.Id = nextGeometryId_++;
+                        moved.Text = g.Text; moved.Style = g.Style; moved.Alignment = g.Alignment; moved.Angle = g.Angle; moved.Name = g.Name;
+                        foreach (var part in g.Parts)
+                        {
+                            var c = new THBCoords3D();
+                            foreach (var p in part.Points) c.Add(p[0] + dx, p[1] + dy, p[2]);
+                            moved.Parts.Add(c);
+                        }
+                        var copy = new THBRegion(moved) { Id = moved.Id, StyleHighlight = r.StyleHighlight, StringData = r.StringData, ToolTip = r.ToolTip, HyperlinkURL = r.HyperlinkURL };
+                        l.Geometries.Add(copy);
+                        copies.Add(copy);
+                    }
+            }
+            Selected.Regions.Clear();
+            Selected.Regions.AddRange(copies);
+            Invalidate();
+        }
+
+        /// <summary>The picture chosen in an open dialog; null when none was (a file that can't be read is reported).</summary>
+        private Bitmap PickPicture()
+        {
+            string file = AskFile(new OpenFileDialog { Filter = "Pictures|*.bmp;*.gif;*.jpg;*.jpeg;*.png;*.tif;*.tiff;*.pcx;*.tga;*.psd|All files|*.*" });
+            if (file == null) return null;
+            var image = new THBImageStandard();
+            try { image.LoadPictureFromFile(file); }
+            catch (Exception ex) { MessageBox.Show(this, "Can't load '" + file + "': " + ex.Message); return null; }
+            return image.Bitmap;
+        }
+
+        /// <summary>The picture tool's geometry: the picture in its size at the current zoom, centred on c.</summary>
+        private THBGeometry PictureAt(double[] c)
+        {
+            double w = picture_.Width / PixelsPerUnit / 2, h = picture_.Height / PixelsPerUnit / 2;
+            var geo = new PictureGeometry(picture_);
+            var ring = new THBCoords3D();
+            ring.Add(c[0] - w, c[1] - h);
+            ring.Add(c[0] + w, c[1] - h);
+            ring.Add(c[0] + w, c[1] + h);
+            ring.Add(c[0] - w, c[1] + h);
+            geo.Parts.Add(ring);
+            return geo;
+        }
+
+        /// <summary>The popup's distance entries clear the last or all measurements; Edit geometry starts or stops the Vertex tool.</summary>
         partial void VectorMenuEntry(thbViewMenuEntry entry, ref bool handled)
         {
             if (entry == thbViewMenuEntry.THB_POPUP_DISTANCE_CLEAR && distances_.Count > 0) distances_.RemoveAt(distances_.Count - 1);
             else if (entry == thbViewMenuEntry.THB_POPUP_DISTANCE_CLEAR_ALL) distances_.Clear();
-            else if (entry == thbViewMenuEntry.thbMenuEditGeometry) tool_ = thbViewButton.THB_BTN_EDIT_VERTEX;
+            else if (entry == thbViewMenuEntry.thbMenuEditGeometry) tool_ = tool_ == thbViewButton.THB_BTN_EDIT_VERTEX ? (thbViewButton?)null : thbViewButton.THB_BTN_EDIT_VERTEX;
             else return;
             handled = true;
             Invalidate();
