@@ -131,27 +131,21 @@ namespace THB
     public partial class THBUtilsFactory : THBObject
     {
         public THBSize CreateTHBSize(int cx, int cy) { return new THBSize { CX = cx, CY = cy }; }
-        public THBSized CreateTHBSized(double cx, double cy) { return new THBSized { CX = cx, CY = cy }; }
-        public THBRect CreateTHBRect(int left, int top, int right, int bottom) { return new THBRect { Left = left, Top = top, Right = right, Bottom = bottom }; }
         public THBRectd CreateTHBRectd(double left, double top, double right, double bottom) { return new THBRectd { Left = left, Top = top, Right = right, Bottom = bottom }; }
         public THBFont CreateTHBFont(string name, double size) { return new THBFont { Name = name, Size = size }; }
         public THBArrayLong CreateTHBArrayLong() { return new THBArrayLong(); }
-        public THBArrayDouble CreateTHBArrayDouble() { return new THBArrayDouble(); }
         public THBArrayString CreateTHBArrayString() { return new THBArrayString(); }
-        public THBArrayByte CreateTHBArrayByte() { return new THBArrayByte(); }
-        public THBArrayAny CreateTHBArrayAny() { return new THBArrayAny(); }
-        public THBArrayObject CreateTHBArrayObject() { return new THBArrayObject(); }
     }
 
     public enum thbPosition
     {
-        PICPOS_LU = 0, thbLeftTop = 0,
-        PICPOS_CU = 1, thbCenterTop = 1,
+        PICPOS_LU = 0,
+        PICPOS_CU = 1,
         PICPOS_RU = 2, thbRightTop = 2,
-        PICPOS_LC = 3, thbLeftCenter = 3,
+        PICPOS_LC = 3,
         PICPOS_CC = 4, THBPOS_CENTER = 4, thbPosCenterMiddle = 4, thbPositionCenter = 4, Center = 4,
         PICPOS_RC = 5, thbRightCenter = 5,
-        PICPOS_LD = 6, thbLeftBottom = 6,
+        PICPOS_LD = 6,
         PICPOS_CD = 7, thbBottom = 7, THB_BOTTOM = 7, tbpBottom = 7,
         PICPOS_RD = 8, thbBottomRight = 8,
     }
@@ -249,9 +243,8 @@ namespace THB
         public bool Locateable { get; set; }
         public double MinZoomFactor { get; set; }
         public double MaxZoomFactor { get; set; }
-        internal bool IsDirty { get; private set; }
-        public void SetIsDirty(bool dirty) { IsDirty = dirty; }
-        public void SetIsDirty() { IsDirty = true; }
+        /// <summary>The view paints every layer afresh on each repaint, so there is no cached picture to mark.</summary>
+        public void SetIsDirty(bool dirty) { }
 
         /// <summary>The layer's world; the content's own unless set.</summary>
         public THBRectd WorldCoordinates
