@@ -132,6 +132,12 @@ Public Class FormOverlay
         DrawOverlay()
         DrawResult()
     End Sub
+
+    Private Sub panels_Paint(ByVal sender As Object, ByVal e As PaintEventArgs) Handles panMask.Paint, panOverlay.Paint, panResult.Paint
+        DrawMask()
+        DrawOverlay()
+        DrawResult()
+    End Sub
 #End Region
 
 End Class

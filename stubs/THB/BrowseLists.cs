@@ -26,6 +26,33 @@ namespace THB
                 TextRenderer.DrawText(e.Graphics, items[e.Index].ToString(), e.Font ?? c.Font, e.Bounds, e.ForeColor, TextFormatFlags.VerticalCenter | TextFormatFlags.NoPrefix);
             e.DrawFocusRectangle();
         }
+
+        internal const string Up = "[..]";
+
+        /// <summary>Lists the names of the folder's entries in the box (after an up entry where asked); "" lists nothing.
+        /// Returns the folder's full path.</summary>
+        internal static string Fill(ListBox box, string folder, bool up, Func<string, IEnumerable<string>> entries)
+        {
+            string p = Paths.Fix(folder ?? "");
+            if (p.Length > 0)
+            {
+                p = System.IO.Path.GetFullPath(p);
+                if (!Directory.Exists(p)) throw new DirectoryNotFoundException("The folder '" + folder + "' does not exist.");
+            }
+            box.BeginUpdate();
+            try
+            {
+                box.Items.Clear();
+                if (p.Length == 0) return p;
+                if (up && Directory.GetParent(p) != null) box.Items.Add(Up);
+                string[] names;
+                try { names = entries(p).ToArray(); }
+                catch (UnauthorizedAccessException) { names = new string[0]; }
+                foreach (string n in names.OrderBy(n => n, StringComparer.OrdinalIgnoreCase)) box.Items.Add(System.IO.Path.GetFileName(n));
+            }
+            finally { box.EndUpdate(); }
+            return p;
+        }
     }
 
     /// <summary>Lists the machine's drives (the mounted roots on Linux, "/" first).</summary>
@@ -62,7 +89,6 @@ namespace THB
     /// <summary>Lists the sub-folders of Path (with ".." to go up); a click moves into the folder and raises ClickFolder.</summary>
     public class THBFolderListBox : ListBox
     {
-        private const string Up = "[..]";
         private string path_ = "";
 
         public event EventHandler ClickFolder;
@@ -71,29 +97,7 @@ namespace THB
         public string Path
         {
             get { return path_; }
-            set
-            {
-                string p = Paths.Fix(value ?? "");
-                if (p.Length > 0)
-                {
-                    p = System.IO.Path.GetFullPath(p);
-                    if (!Directory.Exists(p)) throw new DirectoryNotFoundException("The folder '" + value + "' does not exist.");
-                }
-                path_ = p;
-                BeginUpdate();
-                try
-                {
-                    Items.Clear();
-                    if (p.Length == 0) return;
-                    if (Directory.GetParent(p) != null) Items.Add(Up);
-                    string[] dirs;
-                    try { dirs = Directory.GetDirectories(p); }
-                    catch (UnauthorizedAccessException) { dirs = new string[0]; }
-                    foreach (string d in dirs.OrderBy(d => d, StringComparer.OrdinalIgnoreCase))
-                        Items.Add(System.IO.Path.GetFileName(d));
-                }
-                finally { EndUpdate(); }
-            }
+            set { path_ = BrowseUtil.Fill(this, value, true, Directory.GetDirectories); }
         }
 
         protected override void OnClick(EventArgs e)
@@ -101,7 +105,7 @@ namespace THB
             base.OnClick(e);
             if (SelectedIndex < 0 || path_.Length == 0) return;
             string item = (string)Items[SelectedIndex];
-            string target = item == Up ? Directory.GetParent(path_).FullName : System.IO.Path.Combine(path_, item);
+            string target = item == BrowseUtil.Up ? Directory.GetParent(path_).FullName : System.IO.Path.Combine(path_, item);
             try { Path = target; }
             catch (Exception ex) { MessageBox.Show(ex.Message); return; }
             ClickFolder?.Invoke(this, EventArgs.Empty);
@@ -117,7 +121,6 @@ namespace THB
     /// <summary>Lists the picture files of Path; picking one raises SelectedIndexChanged.</summary>
     public class THBFileListBox : ListBox
     {
-        private const string Up = "[..]";
         private string path_ = "";
         private bool filling_;
 
@@ -129,27 +132,9 @@ namespace THB
             get { return path_; }
             set
             {
-                string p = Paths.Fix(value ?? "");
-                if (p.Length > 0)
-                {
-                    p = System.IO.Path.GetFullPath(p);
-                    if (!Directory.Exists(p)) throw new DirectoryNotFoundException("The folder '" + value + "' does not exist.");
-                }
-                path_ = p;
                 filling_ = true;
-                BeginUpdate();
-                try
-                {
-                    Items.Clear();
-                    if (p.Length == 0) return;
-                    if (AddUpDirEntry && Directory.GetParent(p) != null) Items.Add(Up);
-                    string[] files;
-                    try { files = Directory.GetFiles(p); }
-                    catch (UnauthorizedAccessException) { files = new string[0]; }
-                    foreach (string f in files.Where(BrowseUtil.IsPicture).OrderBy(f => f, StringComparer.OrdinalIgnoreCase))
-                        Items.Add(System.IO.Path.GetFileName(f));
-                }
-                finally { EndUpdate(); filling_ = false; }
+                try { path_ = BrowseUtil.Fill(this, value, AddUpDirEntry, d => Directory.GetFiles(d).Where(BrowseUtil.IsPicture)); }
+                finally { filling_ = false; }
             }
         }
 
@@ -158,7 +143,7 @@ namespace THB
         {
             get
             {
-                if (SelectedIndex < 0 || (string)Items[SelectedIndex] == Up) return "";
+                if (SelectedIndex < 0 || (string)Items[SelectedIndex] == BrowseUtil.Up) return "";
                 return System.IO.Path.Combine(path_, (string)Items[SelectedIndex]);
             }
         }
@@ -166,7 +151,7 @@ namespace THB
         protected override void OnSelectedIndexChanged(EventArgs e)
         {
             if (filling_ || SelectedIndex < 0) return;
-            if ((string)Items[SelectedIndex] == Up)
+            if ((string)Items[SelectedIndex] == BrowseUtil.Up)
             {
                 Path = Directory.GetParent(path_).FullName;
                 return;

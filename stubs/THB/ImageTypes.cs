@@ -25,7 +25,6 @@ namespace THB
         BPP_1 = 1, thbBitsPerPixel1 = 1,
         BPP_8 = 8, thbBitsPerPixel8 = 8,
         BPP_24 = 24, Bpp24 = 24,
-        BPP_32 = 32,
     }
 
     public enum thbDither

@@ -375,6 +375,7 @@ namespace THB
                 if (closeSource) open_ = false;
                 Raise(UIClosing);
                 Raise(UIClosed);
+                if (file != null) Raise(FilesaveCancelled);
                 Raise(AcquireCancelled);
                 Raise(AcquireTerminated);
             });
@@ -415,7 +416,7 @@ namespace THB
         private void Page(string file, Transfer transfer, List<Bitmap> scanned, string target, List<string> saveErrors)
         {
             Bitmap page;
-            try { page = scanner_.Scan(file, thbDTWAIN_PixelType.thbPT_DEFAULT); }
+            try { page = scanner_.Scan(file); }
             catch (IOException) { Raise(PageFailed); return; }
             catch (UnauthorizedAccessException) { Raise(PageFailed); return; }
             catch (Exception) { Raise(InvalidImageFormat); return; }

@@ -48,7 +48,7 @@ namespace THB
                 if (Container == thbDTWAIN_ContainerType.thbDTWAIN_CONTRANGE)
                 {
                     if (v < Min || v > Max) throw new ArgumentOutOfRangeException(null, v + " is outside the range " + Min + ".." + Max + ".");
-                    return Math.Min(Max, Min + Math.Round((v - Min) / Step, MidpointRounding.AwayFromZero) * Step);
+                    return TwainRange.Nearest(new[] { Min, Max, Step }, v);
                 }
                 if (!Values.Contains(v)) throw new ArgumentException(v + " is not one of the values " + string.Join(", ", Values) + ".");
                 return v;
@@ -101,8 +101,8 @@ namespace THB
         }
 
         /// <summary>Scans one page: the acquire area at the current resolution, rotated, with the current
-        /// brightness, contrast and pixel flavor, in the pixel type asked for. Null when the area misses the page.</summary>
-        internal Bitmap Scan(string file, thbDTWAIN_PixelType pixelType)
+        /// brightness, contrast, pixel flavor and pixel type. Null when the area misses the page.</summary>
+        internal Bitmap Scan(string file)
         {
             Bitmap page;
             using (var fs = new FileStream(file, FileMode.Open, FileAccess.Read))
@@ -131,7 +131,7 @@ namespace THB
                 }
                 using (rgb)
                 {
-                    Bitmap result = Convert(rgb, pixelType == thbDTWAIN_PixelType.thbPT_DEFAULT ? (thbDTWAIN_PixelType)(int)this[thbDTWAIN_Capabilities.ICAP_PIXELTYPE] : pixelType);
+                    Bitmap result = Convert(rgb, (thbDTWAIN_PixelType)(int)this[thbDTWAIN_Capabilities.ICAP_PIXELTYPE]);
                     result.SetResolution((float)(turned ? yres : xres), (float)(turned ? xres : yres));
                     return result;
                 }

@@ -30,22 +30,25 @@ Public Class BrowseTests
         Ui.Pump(50)
     End Sub
 
-    Private Shared Sub ClickFolder(ByVal list As THBFolderListBox, ByVal root As String)
+    ''' <summary>Makes the form (no messages), shows it and clicks its folder list from root into "pics".</summary>
+    Private Shared Function OpenInPics(Of T As Form)(ByVal make As Func(Of T), ByVal folders As Func(Of T, THBFolderListBox), ByVal root As String) As T
+        Dim f As T = Nothing
+        Assert.Empty(Ui.CaptureMessages(Sub() f = make()))
+        f.Show()
+        Ui.Pump()
+        Dim list = folders(f)
         list.Path = root
         Dim r = list.GetItemRectangle(list.Items.IndexOf("pics"))
         Click(list, r.X + 5, r.Y + 5)
         Assert.Equal(Path.Combine(root, "pics"), list.Path)
-    End Sub
+        Return f
+    End Function
 
     <Fact>
     Public Sub BrowserShowsThePickedPicture()
         Ui.Run(Sub()
                    Dim root = MakePictures()
-                   Dim f As FormBrowser = Nothing
-                   Assert.Empty(Ui.CaptureMessages(Sub() f = New FormBrowser(New ViewSettings(False, True))))
-                   f.Show()
-                   Ui.Pump()
-                   ClickFolder(f.thbFolderListBox1, root)
+                   Dim f = OpenInPics(Function() New FormBrowser(New ViewSettings(False, True)), Function(x) x.thbFolderListBox1, root)
                    Dim files = f.thbFileListBox1
                    Assert.Equal({"a.png", "b.png", "bad.png"}, files.Items.Cast(Of String)().ToArray())
                    Assert.Empty(Ui.CaptureMessages(Sub() files.SelectedIndex = 1))
@@ -69,11 +72,7 @@ Public Class BrowseTests
     Public Sub ThumbnailsFillSelectAndOpenTheViewer()
         Ui.Run(Sub()
                    Dim root = MakePictures()
-                   Dim f As FormThumbnail = Nothing
-                   Assert.Empty(Ui.CaptureMessages(Sub() f = New FormThumbnail(New ViewSettings(False, True))))
-                   f.Show()
-                   Ui.Pump()
-                   ClickFolder(f.thbFolderListBox1, root)
+                   Dim f = OpenInPics(Function() New FormThumbnail(New ViewSettings(False, True)), Function(x) x.thbFolderListBox1, root)
                    f.ThbThumbnail1.WaitForThreads(False)
                    Ui.Pump()
                    Dim grid = f.ThbThumbnail1.Controls(0)

@@ -1,33 +1,26 @@
 Imports System.Diagnostics
 Imports System.IO
+Imports System.Linq
 Imports System.Net
 Imports THB
 
 Public Class ProjectTests
 
     <Fact>
-    Public Sub LauncherEntryOpensViewerWithProjectLayers()
+    Public Sub LauncherEntriesOpenViewersWithTheProjectLayers()
         Ui.Run(Sub()
+                   ' Vancouver: two pictures, each over its world rectangle.
                    Dim f = OpenEntry(0)
                    Dim layers = f.ThbView1.Layers
-                   Assert.Equal(2, layers.Size)
-                   Assert.Equal("Vancouver West", layers.GetByIndex(0).Name)
-                   Assert.Equal("Vancouver East", layers.GetByIndex(1).Name)
+                   Assert.Equal({"Vancouver West", "Vancouver East"}, Names(layers))
                    Dim world = layers.GetByIndex(1).WorldCoordinates
                    Assert.Equal({-123.1, 49.35, -122.9, 49.15}, {world.Left, world.Top, world.Right, world.Bottom})
                    Assert.Equal(200, CType(layers.GetByIndex(1).InterfaceITHBObject, THBImageEdit).Width)
                    f.Close()
-               End Sub)
-    End Sub
-
-    <Fact>
-    Public Sub ShapefileLayersOfAProjectLoadWithTheirStyle()
-        Ui.Run(Sub()
-                   Dim f = OpenEntry(5)
-                   Dim layers = f.ThbView1.Layers
-                   Assert.Equal(3, layers.Size)
-                   Assert.Equal("World", layers.GetByIndex(0).Name)
-                   Assert.Equal("Populated Places", layers.GetByIndex(2).Name)
+                   ' World data: a picture under two shapefiles drawn with their styles.
+                   f = OpenEntry(5)
+                   layers = f.ThbView1.Layers
+                   Assert.Equal({"World", "Political", "Populated Places"}, Names(layers))
                    Dim places = CType(layers.GetByIndex(2).InterfaceITHBObject, THBVector)
                    Assert.True(places.Layers.GetAtIndex(0).Count > 0)
                    Assert.Equal(Utils.RGB(255, 120, 100), places.DefaultStyles.PointStyle.BackgroundColor)
@@ -99,6 +92,10 @@ Public Class ProjectTests
             WebRequest.DefaultWebProxy = proxy
         End Try
     End Sub
+
+    Private Shared Function Names(ByVal layers As THBViewLayers) As String()
+        Return Enumerable.Range(0, layers.Size).Select(Function(i) layers.GetByIndex(i).Name).ToArray()
+    End Function
 
     ''' <summary>Opens the launcher's project entry as the launcher does; returns the viewer.</summary>
     Private Shared Function OpenEntry(ByVal index As Integer) As FormShow

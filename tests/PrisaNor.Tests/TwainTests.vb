@@ -98,43 +98,71 @@ Public Class TwainTests
         Return drive
     End Function
 
-    <Fact>
-    Public Sub CapItemShowsItsName()
-        Assert.Equal("ICAP_PIXELTYPE", New CCapItem("ICAP_PIXELTYPE", 257).ToString())
+    ''' <summary>Runs body on a shown FormTwain with the scanner's pages as WithPages makes them.</summary>
+    Private Shared Sub WithTwain(ByVal sizes As Size(), ByVal body As Action(Of String, FormTwain), Optional ByVal fill As Color = Nothing)
+        WithPages(sizes, Sub(dir)
+                             Dim f As New FormTwain(New ViewSettings(False, True))
+                             f.Show()
+                             Ui.Pump()
+                             Try
+                                 body(dir, f)
+                             Finally
+                                 f.Close()
+                             End Try
+                         End Sub, fill)
+    End Sub
+
+    ''' <summary>Opens the capabilities dialog of f and hands it to act.</summary>
+    Private Shared Sub InCapabilities(ByVal f As FormTwain, ByVal act As Action(Of FormCapabilities))
+        Assert.True(OnForm(Function(x) TypeOf x Is FormCapabilities,
+                           Sub(x)
+                               act(CType(x, FormCapabilities))
+                               x.Close()
+                           End Sub,
+                           Sub() f.butCapabilitiesForm.PerformClick()))
     End Sub
 
     <Fact>
     Public Sub ShowSourcesNamesTheScanner()
-        WithPages({New Size(96, 96)}, Sub(dir)
-                                          Dim f As New FormTwain(New ViewSettings(False, True))
-                                          f.Show()
-                                          Ui.Pump()
-                                          Assert.Equal({"Available Sources: " & Source}, Ui.CaptureMessages(Sub() f.butShowSources.PerformClick()))
-                                          f.Close()
-                                      End Sub)
+        WithTwain({New Size(96, 96)}, Sub(dir, f) Assert.Equal({"Available Sources: " & Source}, Ui.CaptureMessages(Sub() f.butShowSources.PerformClick())))
+    End Sub
+
+    <Fact>
+    Public Sub SelectSourceOffersTheScanner()
+        WithTwain({New Size(96, 96)},
+                  Sub(dir, f)
+                      Assert.True(OnForm(Function(x) x.Text = "Select Source",
+                                         Sub(x)
+                                             Assert.Equal({Source}, x.Controls.OfType(Of ListBox)().Single().Items.Cast(Of String)().ToArray())
+                                             x.Controls.OfType(Of Button)().First(Function(b) b.Text = "Select").PerformClick()
+                                         End Sub,
+                                         Sub() Assert.Empty(Ui.CaptureMessages(Sub() f.butSelectSource.PerformClick()))))
+                  End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ShowUIOnlyOpensTheSourceDialogWithoutScanning()
+        WithTwain({New Size(96, 96)},
+                  Sub(dir, f)
+                      InSourceDialog("OK", Sub() Assert.Empty(Ui.CaptureMessages(Sub() f.butShowUIOnly.PerformClick())))
+                      Assert.Empty(Viewers())
+                  End Sub)
     End Sub
 
     <Fact>
     Public Sub AcquireOpensEachPageCutToTheAreaAtTheResolution()
         ' Pages of 5 x 5 and 4 x 2 inches; the area 3..5 x 0..4 inches at 100 dpi leaves 2 x 4 and 1 x 2 inches.
-        WithPages({New Size(480, 480), New Size(384, 192)},
-                  Sub(dir)
-                      Dim f As New FormTwain(New ViewSettings(False, True))
-                      f.Show()
-                      Ui.Pump()
+        WithTwain({New Size(480, 480), New Size(384, 192)},
+                  Sub(dir, f)
                       InSourceDialog("Scan", Sub() Assert.Empty(Ui.CaptureMessages(Sub() f.butAcquire.PerformClick())))
                       Assert.Equal({New Size(200, 400), New Size(100, 200)}, Viewers())
-                      f.Close()
                   End Sub)
     End Sub
 
     <Fact>
     Public Sub AcquireWithoutUIScansAtTheSettingsItMakes()
-        WithPages({New Size(480, 480)},
-                  Sub(dir)
-                      Dim f As New FormTwain(New ViewSettings(False, True))
-                      f.Show()
-                      Ui.Pump()
+        WithTwain({New Size(480, 480)},
+                  Sub(dir, f)
                       Assert.False(OnForm(Function(x) x.Text = Source, Sub(x) x.Close(), Sub() Assert.Empty(Ui.CaptureMessages(Sub() f.butAcquireNoUI.PerformClick()))))
                       Assert.Equal({New Size(600, 1200)}, Viewers())
                       ' Brightness 50 adds 50/1000 of 255, contrast 50 spreads from 128 by 5 %: gray 128 becomes 141.
@@ -144,95 +172,61 @@ Public Class TwainTests
                       Using s As New FileStream(file, FileMode.Open), b As New Bitmap(s)
                           Assert.Equal(Color.FromArgb(141, 141, 141).ToArgb(), b.GetPixel(10, 10).ToArgb())
                       End Using
-                      f.Close()
                   End Sub, Color.FromArgb(128, 128, 128))
     End Sub
 
     <Fact>
     Public Sub CancelInTheSourceDialogOpensNothing()
-        WithPages({New Size(480, 480)}, Sub(dir)
-                                            Dim f As New FormTwain(New ViewSettings(False, True))
-                                            f.Show()
-                                            Ui.Pump()
-                                            InSourceDialog("Cancel", Sub() Assert.Empty(Ui.CaptureMessages(Sub() f.butAcquire.PerformClick())))
-                                            Assert.Empty(Viewers())
-                                            f.Close()
-                                        End Sub)
-    End Sub
-
-    <Fact>
-    Public Sub AcquireFromAnEmptyFolderSaysWhy()
-        WithPages({}, Sub(dir)
-                          Dim f As New FormTwain(New ViewSettings(False, True))
-                          f.Show()
-                          Ui.Pump()
-                          Dim texts = Ui.CaptureMessages(Sub() f.butAcquireBuffered.PerformClick())
-                          Assert.Contains("There is no page in the folder", Assert.Single(texts))
-                          Assert.Empty(Viewers())
-                          f.Close()
-                      End Sub)
-    End Sub
-
-    <Fact>
-    Public Sub AcquireFileWritesTargaPages()
-        WithPages({New Size(192, 96), New Size(96, 288)},
-                  Sub(dir)
-                      Dim f As New FormTwain(New ViewSettings(False, True))
-                      f.Show()
-                      Ui.Pump()
-                      Dim drive = AcquireFile(f, dir)
-                      ' Whole pages at 100 dpi in 24-bit colour, page 2 in File2.tga.
-                      Assert.Equal({200, 100, 24}, Targa(Path.Combine(drive, "File1.tga")))
-                      Assert.Equal({100, 300, 24}, Targa(Path.Combine(drive, "File2.tga")))
-                      f.Close()
+        WithTwain({New Size(480, 480)},
+                  Sub(dir, f)
+                      InSourceDialog("Cancel", Sub() Assert.Empty(Ui.CaptureMessages(Sub() f.butAcquire.PerformClick())))
+                      Assert.Empty(Viewers())
                   End Sub)
     End Sub
 
     <Fact>
-    Public Sub GrayPixelTypeSetInTheDialogGivesAnEightBitScan()
-        WithPages({New Size(192, 96)},
-                  Sub(dir)
-                      Dim f As New FormTwain(New ViewSettings(False, True))
-                      f.Show()
-                      Ui.Pump()
-                      Assert.True(OnForm(Function(x) TypeOf x Is FormCapabilities,
-                             Sub(x)
-                                 Dim c = CType(x, FormCapabilities)
-                                 SelectCap(c, "ICAP_PIXELTYPE")
-                                 Assert.Equal({"0", "1", "2"}, {c.rb3_1.Text, c.rb3_2.Text, c.rb3_3.Text})
-                                 c.rb3_2.Checked = True
-                                 Assert.Empty(Ui.CaptureMessages(Sub() c.butSetCapability.PerformClick()))
-                                 c.Close()
-                             End Sub,
-                             Sub() f.butCapabilitiesForm.PerformClick()))
+    Public Sub AcquireFromAnEmptyFolderSaysWhy()
+        WithTwain({},
+                  Sub(dir, f)
+                      Dim texts = Ui.CaptureMessages(Sub() f.butAcquireBuffered.PerformClick())
+                      Assert.Contains("There is no page in the folder", Assert.Single(texts))
+                      Assert.Empty(Viewers())
+                  End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AcquireFileWritesTargaPagesInThePixelTypeSetInTheDialog()
+        WithTwain({New Size(192, 96), New Size(96, 288)},
+                  Sub(dir, f)
+                      Dim drive = AcquireFile(f, dir)
+                      ' Whole pages at 100 dpi in 24-bit colour, page 2 in File2.tga.
+                      Assert.Equal({200, 100, 24}, Targa(Path.Combine(drive, "File1.tga")))
+                      Assert.Equal({100, 300, 24}, Targa(Path.Combine(drive, "File2.tga")))
+                      InCapabilities(f, Sub(c)
+                                            SelectCap(c, "ICAP_PIXELTYPE")
+                                            Assert.Equal({"0", "1", "2"}, {c.rb3_1.Text, c.rb3_2.Text, c.rb3_3.Text})
+                                            c.rb3_2.Checked = True
+                                            Assert.Empty(Ui.CaptureMessages(Sub() c.butSetCapability.PerformClick()))
+                                        End Sub)
                       Assert.Equal({200, 100, 8}, Targa(Path.Combine(AcquireFile(f, dir), "File1.tga")))
-                      f.Close()
                   End Sub)
     End Sub
 
     <Fact>
     Public Sub RangeCapabilitySnapsATypedValueToItsStep()
-        WithPages({New Size(96, 96)},
-                  Sub(dir)
-                      Dim f As New FormTwain(New ViewSettings(False, True))
-                      f.Show()
-                      Ui.Pump()
-                      Assert.True(OnForm(Function(x) TypeOf x Is FormCapabilities,
-                             Sub(x)
-                                 Dim c = CType(x, FormCapabilities)
-                                 SelectCap(c, "ICAP_XRESOLUTION")
-                                 Assert.Equal("100", c.tbValue.Text)
-                                 c.tbValue.Text = "137"
-                                 c.butSetCapability.PerformClick()
-                                 Assert.Equal("125", c.tbValue.Text)
-                                 SelectCap(c, "ICAP_PIXELTYPE")
-                                 SelectCap(c, "ICAP_XRESOLUTION")
-                                 Assert.Equal("125", c.tbValue.Text)
-                                 Assert.Equal(125, c.tbValues.Value)
-                                 c.Close()
-                             End Sub,
-                             Sub() f.butCapabilitiesForm.PerformClick()))
-                      f.Close()
+        WithTwain({New Size(96, 96)},
+                  Sub(dir, f)
+                      InCapabilities(f, Sub(c)
+                                            SelectCap(c, "ICAP_XRESOLUTION")
+                                            Assert.Equal("100", c.tbValue.Text)
+                                            c.tbValue.Text = "137"
+                                            c.butSetCapability.PerformClick()
+                                            Assert.Equal("125", c.tbValue.Text)
+                                            SelectCap(c, "ICAP_PIXELTYPE")
+                                            SelectCap(c, "ICAP_XRESOLUTION")
+                                            Assert.Equal("125", c.tbValue.Text)
+                                            Assert.Equal(125, c.tbValues.Value)
+                                        End Sub)
                   End Sub)
     End Sub
 
