@@ -27,10 +27,11 @@ namespace THB
 
         internal THBLayer(THBLayers owner, string name) { owner_ = owner; Name = name; }
 
-        public string Name { get; set; }
+        public string Name { get; private set; }
         public int Count { get { return Geometries.Count; } }
         public bool Visible { get; set; } = true;
-        public bool Locateable { get; set; } = true;
+        /// <summary>A layer's geometries can always be reached by the mouse; the view layer's Locateable decides for the whole vector.</summary>
+        public bool Locateable { get { return true; } }
 
         /// <summary>The world rectangle around the geometries (Top is the largest y); null while empty.</summary>
         public THBRectd Boundary
@@ -170,7 +171,7 @@ namespace THB
         private static THBCoords3D Coords(IEnumerable<Coordinate> points)
         {
             var c = new THBCoords3D();
-            foreach (var p in points) c.Add(p.X, p.Y, double.IsNaN(p.Z) ? 0 : p.Z);
+            foreach (var p in points) c.Add(p.X, p.Y);
             return c;
         }
 

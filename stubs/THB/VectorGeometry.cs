@@ -14,20 +14,19 @@ namespace THB
 
     public enum thbFillStyle
     {
-        THB_BRUSH_SOLID = 0, thbFillSolid = 0,
-        thbFillSolidOrHatchGradient = 1,
-        thbFillStyleTransparent = 2,
+        /// <summary>A fill: solid, hatched or a gradient as the style's gradient mode and background fill mode say.</summary>
+        THB_BRUSH_SOLID = 0, thbFillSolid = 0, thbFillSolidOrHatchGradient = 0,
+        thbFillStyleTransparent = 1,
     }
 
     /// <summary>How a fill runs from the brush colour to the style's BackgroundColor.</summary>
     public enum thbGradientMode
     {
         thbGradientModeNoGradient = 0,
-        THB_GM_HORIZONTAL = 1, thbGradHorizontal = 1,
+        THB_GM_HORIZONTAL = 1, thbGradHorizontal = 1, thbGradLinear = 1,
         THB_GM_HORIZONTAL_TO_LEFT = 2,
         THB_GM_VERTICAL_TO_CENTER = 3,
-        thbGradLinear = 4,
-        THB_GM_TRANSPARENT = 5,
+        THB_GM_TRANSPARENT = 4,
     }
 
     public enum thbFillBkMode
@@ -46,12 +45,12 @@ namespace THB
         THB_GEOMETRY_REGION = 5,
     }
 
-    /// <summary>A list of points (x, y, z) in world coordinates.</summary>
+    /// <summary>A list of points in world coordinates (the view is flat: a z value is not kept).</summary>
     public class THBCoords3D : THBObject
     {
         internal readonly List<double[]> Points = new List<double[]>();
         internal int Count { get { return Points.Count; } }
-        internal void Add(double x, double y, double z = 0) { Points.Add(new[] { x, y, z }); }
+        internal void Add(double x, double y) { Points.Add(new[] { x, y }); }
     }
 
     /// <summary>A point, line, polygon or text in world coordinates; a line or polygon may have several parts.</summary>
@@ -60,13 +59,12 @@ namespace THB
         internal readonly List<THBCoords3D> Parts = new List<THBCoords3D>();
         internal thbPosition Alignment = thbPosition.thbPosCenterMiddle;
         internal double Angle;
-        internal string Name;
 
         internal THBGeometry(thbGeometryType type) { GeometryType = type; }
 
         public thbGeometryType GeometryType { get; private set; }
-        public int Id { get; set; }
-        public string Text { get; set; }
+        public int Id { get; internal set; }
+        public string Text { get; internal set; }
         public THBGeometryStyle Style { get; set; }
         public THBGeometry InterfaceITHBGeometry { get { return this; } }
 
@@ -95,7 +93,7 @@ namespace THB
     {
         internal THBRegion(THBGeometry geometry) : base(thbGeometryType.THB_GEOMETRY_REGION) { Geometry = geometry; }
 
-        public THBGeometry Geometry { get; set; }
+        public THBGeometry Geometry { get; private set; }
         public THBGeometryStyle StyleHighlight { get; set; }
         public string StringData { get; set; } = "";
         public string ToolTip { get; set; } = "";
@@ -133,7 +131,6 @@ namespace THB
     public class THBGeometryStyle : THBObject
     {
         private int? background_;
-        internal string Name;
         internal THBBrushGeometryStyle Brush;
         internal THBFontGeometryStyle Font;
 
@@ -155,7 +152,7 @@ namespace THB
     {
         public THBGeometryStyle CreateTHBGeometryStyle(string name, THBPenGeometryStyle pen, THBBrushGeometryStyle brush, THBFontGeometryStyle font)
         {
-            return new THBGeometryStyle { Name = name, Pen = pen, Brush = brush, Font = font };
+            return new THBGeometryStyle { Pen = pen, Brush = brush, Font = font };
         }
 
         public THBGeometryStyle CreateTHBGeometryStyle1(string name, THBPenGeometryStyle pen, THBBrushGeometryStyle brush)
@@ -190,7 +187,7 @@ namespace THB
 
         public THBGeometry CreateTHBPolygonGeometry1(THBCoords3D coords, THBGeometryStyle style, int id, string name)
         {
-            var g = new THBGeometry(thbGeometryType.THB_GEOMETRY_POLYGON) { Style = style, Id = id, Name = name };
+            var g = new THBGeometry(thbGeometryType.THB_GEOMETRY_POLYGON) { Style = style, Id = id };
             g.Parts.Add(coords);
             return g;
         }
@@ -198,7 +195,7 @@ namespace THB
         /// <summary>Text at the first point; <paramref name="position"/> names the point of the text box that lies there.</summary>
         public THBGeometry CreateTHBTextGeometry3(THBCoords3D coords, string text, thbPosition position, double angle, THBGeometryStyle style, int id, string name)
         {
-            var g = new THBGeometry(thbGeometryType.THB_GEOMETRY_TEXT) { Text = text, Alignment = position, Angle = angle, Style = style, Id = id, Name = name };
+            var g = new THBGeometry(thbGeometryType.THB_GEOMETRY_TEXT) { Text = text, Alignment = position, Angle = angle, Style = style, Id = id };
             g.Parts.Add(coords);
             return g;
         }
@@ -213,7 +210,7 @@ namespace THB
     {
         public THBCast CreateTHBCast() { return new THBCast(); }
 
-        /// <summary>Reads "x;y|x;y|..." (an optional third value is z).</summary>
+        /// <summary>Reads "x;y|x;y|..." (a z after the y is dropped).</summary>
         public THBCoords3D CreateTHBCoords3D1(string coords)
         {
             var c = new THBCoords3D();
@@ -221,8 +218,7 @@ namespace THB
             {
                 string[] v = pt.Split(';');
                 if (v.Length < 2) throw new FormatException("A coordinate needs x;y: '" + pt + "'.");
-                c.Add(double.Parse(v[0], CultureInfo.InvariantCulture), double.Parse(v[1], CultureInfo.InvariantCulture),
-                      v.Length > 2 ? double.Parse(v[2], CultureInfo.InvariantCulture) : 0);
+                c.Add(double.Parse(v[0], CultureInfo.InvariantCulture), double.Parse(v[1], CultureInfo.InvariantCulture));
             }
             return c;
         }

@@ -48,7 +48,6 @@ namespace THB
             {
                 case thbGradientMode.THB_GM_HORIZONTAL: return new LinearGradientBrush(bounds, fore, back, b.Angle);
                 case thbGradientMode.THB_GM_HORIZONTAL_TO_LEFT: return new LinearGradientBrush(bounds, back, fore, b.Angle);
-                case thbGradientMode.thbGradLinear: return new LinearGradientBrush(bounds, fore, back, 45 + b.Angle);
                 default:
                     var lg = new LinearGradientBrush(bounds, back, fore, 90 + b.Angle);
                     lg.SetBlendTriangularShape(0.5f);

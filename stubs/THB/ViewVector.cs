@@ -159,8 +159,13 @@ namespace THB
             THBRegion hit = HitRegion(e.Location);
             if (hit == hover_) return;
             hover_ = hit;
-            if (tip_ == null) tip_ = new ToolTip();
-            tip_.SetToolTip(this, hit != null ? hit.ToolTip : "");
+            if (tip_ == null)
+            {
+                tip_ = new ToolTip();
+                MouseLeave += delegate { hover_ = null; tip_.Hide(this); Invalidate(); };
+            }
+            if (hit != null && hit.ToolTip != "") tip_.Show(hit.ToolTip, this, e.X + MainRect.X + 12, e.Y + MainRect.Y + 20, tip_.AutoPopDelay);
+            else tip_.Hide(this);
             Invalidate();
         }
 
@@ -252,25 +257,28 @@ namespace THB
         /// <summary>True while the region's layer is shown and can be reached.</summary>
         private bool Shown(THBRegion region)
         {
-            return LocateableVectors().Any(v => v.Layers.Items.Any(l => l.Visible && l.Locateable && l.Geometries.Contains(region)));
+            return LocateableVectors().Any(v => v.Layers.Items.Any(l => l.Visible && l.Geometries.Contains(region)));
         }
 
-        /// <summary>The topmost region at a screen point, within the hit tolerance.</summary>
-        private THBRegion HitRegion(Point p)
+        /// <summary>
+        /// The topmost shape (a region, where only regions count) at a screen point, and its layer; only where none lies
+        /// there, the topmost within the hit tolerance.
+        /// </summary>
+        private THBGeometry ShapeAt(Point p, bool regionsOnly, out THBLayer found)
         {
-            float tolerance = Selected.HitToleranceInScreenPixels;
-            foreach (THBVector vec in LocateableVectors())
-                foreach (THBLayer layer in Enumerable.Reverse(vec.Layers.Items))
-                {
-                    if (!layer.Visible || !layer.Locateable) continue;
-                    for (int i = layer.Geometries.Count - 1; i >= 0; i--)
-                    {
-                        var region = layer.Geometries[i] as THBRegion;
-                        if (region != null && VectorPaint.Hit(region.Geometry, vec.StyleOf(region.Geometry), Transform, p, tolerance)) return region;
-                    }
-                }
+            foreach (float tolerance in new[] { 0f, Selected.HitToleranceInScreenPixels })
+                foreach (THBVector vec in LocateableVectors())
+                    foreach (THBLayer layer in Enumerable.Reverse(vec.Layers.Items).Where(l => l.Visible))
+                        for (int i = layer.Geometries.Count - 1; i >= 0; i--)
+                        {
+                            THBGeometry g = layer.Geometries[i], geo = g is THBRegion ? ((THBRegion)g).Geometry : g;
+                            if ((g is THBRegion || !regionsOnly) && VectorPaint.Hit(geo, vec.StyleOf(geo), Transform, p, tolerance)) { found = layer; return g; }
+                        }
+            found = null;
             return null;
         }
+
+        private THBRegion HitRegion(Point p) { THBLayer layer; return (THBRegion)ShapeAt(p, true, out layer); }
 
         /// <summary>
         /// The nearest corner of a shape (of those only takes, where given) within the hit tolerance (the stored coordinate
@@ -281,7 +289,7 @@ namespace THB
             double best = Selected.HitToleranceInScreenPixels;
             double[] found = null;
             foreach (THBVector vec in LocateableVectors())
-                foreach (THBLayer layer in vec.Layers.Items.Where(l => l.Visible && l.Locateable))
+                foreach (THBLayer layer in vec.Layers.Items.Where(l => l.Visible))
                     foreach (THBGeometry g in layer.Geometries.Where(g => only == null || only(g)))
                         foreach (var part in (g is THBRegion ? ((THBRegion)g).Geometry : g).Parts)
                             foreach (var c in part.Points)
@@ -296,19 +304,14 @@ namespace THB
         /// <summary>Names the topmost shape at a screen point: its layer, kind, id and text.</summary>
         private void ShowInfo(Point p)
         {
-            foreach (THBVector vec in LocateableVectors())
-                foreach (THBLayer layer in Enumerable.Reverse(vec.Layers.Items).Where(l => l.Visible && l.Locateable))
-                    for (int i = layer.Geometries.Count - 1; i >= 0; i--)
-                    {
-                        var region = layer.Geometries[i] as THBRegion;
-                        THBGeometry geo = region != null ? region.Geometry : layer.Geometries[i];
-                        if (!VectorPaint.Hit(geo, vec.StyleOf(geo), Transform, p, Selected.HitToleranceInScreenPixels)) continue;
-                        string text = region != null && region.StringData != "" ? region.StringData : geo.Text;
-                        MessageBox.Show("Layer '" + layer.Name + "': " + new[] { "", "point", "line", "polygon", "text", "region" }[(int)geo.GeometryType] +
-                            " " + geo.Id + (string.IsNullOrEmpty(text) ? "" : " '" + text + "'"));
-                        return;
-                    }
-            MessageBox.Show("No shape here.");
+            THBLayer layer;
+            THBGeometry g = ShapeAt(p, false, out layer);
+            if (g == null) { MessageBox.Show("No shape here."); return; }
+            var region = g as THBRegion;
+            THBGeometry geo = region != null ? region.Geometry : g;
+            string text = region != null && region.StringData != "" ? region.StringData : geo.Text;
+            MessageBox.Show("Layer '" + layer.Name + "': " + new[] { "", "point", "line", "polygon", "text" }[(int)geo.GeometryType] +
+                " " + geo.Id + (string.IsNullOrEmpty(text) ? "" : " '" + text + "'"));
         }
 
         /// <summary>Takes the selected regions out of their layers (sealed layers keep theirs).</summary>
@@ -338,11 +341,11 @@ namespace THB
                     {
                         THBGeometry g = r.Geometry, moved = g is PictureGeometry ? new PictureGeometry(((PictureGeometry)g).Picture) : new THBGeometry(g.GeometryType);
                         moved.Id = nextGeometryId_++;
-                        moved.Text = g.Text; moved.Style = g.Style; moved.Alignment = g.Alignment; moved.Angle = g.Angle; moved.Name = g.Name;
+                        moved.Text = g.Text; moved.Style = g.Style; moved.Alignment = g.Alignment; moved.Angle = g.Angle;
                         foreach (var part in g.Parts)
                         {
                             var c = new THBCoords3D();
-                            foreach (var p in part.Points) c.Add(p[0] + dx, p[1] + dy, p[2]);
+                            foreach (var p in part.Points) c.Add(p[0] + dx, p[1] + dy);
                             moved.Parts.Add(c);
                         }
                         var copy = new THBRegion(moved) { Id = moved.Id, StyleHighlight = r.StyleHighlight, StringData = r.StringData, ToolTip = r.ToolTip, HyperlinkURL = r.HyperlinkURL };

@@ -1,8 +1,9 @@
+Imports System.IO
 Imports System.Linq
 Imports PrisaNor
 Imports THB
 
-''' <summary>The vector dialogs: Geometry Viewing, Geometry Drawing and North America.</summary>
+''' <summary>The vector dialogs: Geometry Viewing, Geometry Drawing, North America, and the drawing tools of the Simple Browser.</summary>
 Public Class VectorTests
 
     Private Const Hidden As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
@@ -24,8 +25,8 @@ Public Class VectorTests
         Return New Point(CInt(p.X) + m.X, CInt(p.Y) + m.Y)
     End Function
 
-    Private Shared Sub Mouse(ByVal v As THBView, ByVal name As String, ByVal p As Point, Optional ByVal clicks As Integer = 1)
-        GetType(Control).GetMethod(name, Hidden).Invoke(v, {New MouseEventArgs(MouseButtons.Left, clicks, p.X, p.Y, 0)})
+    Private Shared Sub Mouse(ByVal v As THBView, ByVal name As String, ByVal p As Point, Optional ByVal clicks As Integer = 1, Optional ByVal button As MouseButtons = MouseButtons.Left)
+        GetType(Control).GetMethod(name, Hidden).Invoke(v, {New MouseEventArgs(button, clicks, p.X, p.Y, 0)})
     End Sub
 
     Private Shared Sub Click(ByVal v As THBView, ByVal p As Point, Optional ByVal clicks As Integer = 1)
@@ -46,12 +47,37 @@ Public Class VectorTests
         Return c.R > 245 AndAlso c.G > 245 AndAlso c.B > 245
     End Function
 
+    ''' <summary>How many pixels (every second one) of the view's picture pass the test.</summary>
+    Private Shared Function Count(ByVal v As THBView, ByVal test As Func(Of Color, Boolean)) As Integer
+        Dim b = Shot(v), n = 0
+        For x = 0 To b.Width - 1 Step 2
+            For y = 0 To b.Height - 1 Step 2
+                If test(b.GetPixel(x, y)) Then n += 1
+            Next
+        Next
+        Return n
+    End Function
+
     ''' <summary>Opens a dialog as the launcher does; it must open without an error message.</summary>
     Private Shared Function Open(Of T As Form)(ByVal make As Func(Of T)) As T
         Dim f As T = Nothing
         Assert.Empty(Ui.CaptureMessages(Sub() f = make()))
         f.Show()
         Ui.Pump()
+        Return f
+    End Function
+
+    ''' <summary>Geometry Drawing with Fill ticked and a triangle drawn with the region tool.</summary>
+    Private Shared Function DrawingWithTriangle(Optional ByVal url As String = "") As FormVectorDrawing
+        Dim f = Open(Function() New FormVectorDrawing(New ViewSettings(False, True)))
+        f.cbFill.Checked = True
+        f.tbRegionUrl.Text = url
+        Press(f.thbView1, thbViewButton.THB_BTN_EDIT_REGION)
+        For Each p In {New Point(40, 40), New Point(200, 40), New Point(120, 200)}
+            Click(f.thbView1, p)
+        Next
+        Click(f.thbView1, New Point(120, 200), 2)
+        Press(f.thbView1, thbViewButton.THB_BTN_EDIT_REGION)
         Return f
     End Function
 
@@ -73,6 +99,29 @@ Public Class VectorTests
     End Sub
 
     <Fact>
+    Public Sub Viewing_HoverHighlightsTheStateUnderTheMouse_BeforeANeighbourWithinTheTolerance()
+        Ui.Run(Sub()
+                   Dim f = Open(Function() New FormVectorViewing(New ViewSettings(False, True)))
+                   Dim v = f.thbView1
+                   ' The highlight style's wide opaque outline.
+                   Dim gold As Func(Of Point, Boolean) = Function(p)
+                                                             Dim c = Shot(v).GetPixel(p.X, p.Y)
+                                                             Return c.R > 170 AndAlso c.R < 200 AndAlso c.G > 125 AndAlso c.G < 150 AndAlso c.B < 30
+                                                         End Function
+                   ' Just inside Nevada's eastern border, and inside California's western one.
+                   Dim nevada = At(v, 231.5, -330.5) - New Size(3, 0), california = At(v, 24, -288) + New Size(3, 0)
+                   ' Out at sea first, wherever the pointer was.
+                   Mouse(v, "OnMouseMove", At(v, 1250, -750), 0, MouseButtons.None)
+                   Assert.False(gold(nevada))
+                   ' Inside Nevada, a few pixels from California's outline.
+                   Mouse(v, "OnMouseMove", At(v, 151.5, -381.9), 0, MouseButtons.None)
+                   Assert.True(gold(nevada))
+                   Assert.False(gold(california))
+                   f.Close()
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub Viewing_InfoTool_NamesTheShapeUnderTheMouse()
         Ui.Run(Sub()
                    Dim f = Open(Function() New FormVectorViewing(New ViewSettings(False, True)))
@@ -86,16 +135,8 @@ Public Class VectorTests
     <Fact>
     Public Sub Drawing_RegionTool_AddsAFilledRegionWithItsUrlToLayer0()
         Ui.Run(Sub()
-                   Dim f = Open(Function() New FormVectorDrawing(New ViewSettings(False, True)))
-                   f.cbFill.Checked = True
-                   f.tbRegionUrl.Text = "http://example.com/map"
+                   Dim f = DrawingWithTriangle("http://example.com/map")
                    Dim v = f.thbView1
-                   Press(v, thbViewButton.THB_BTN_EDIT_REGION)
-                   Click(v, New Point(40, 40))
-                   Click(v, New Point(200, 40))
-                   Click(v, New Point(120, 200))
-                   Click(v, New Point(120, 200), 2)
-                   Press(v, thbViewButton.THB_BTN_EDIT_REGION)
                    Dim vec = New THBCast().CastToTHBVector(v.Layers.GetByIndex(0).InterfaceITHBObject)
                    Assert.Equal(1, vec.Layers.Size)
                    Assert.Equal("0", vec.Layers.GetAtIndex(0).Name)
@@ -119,14 +160,8 @@ Public Class VectorTests
     <Fact>
     Public Sub Drawing_VertexToolMovesACorner_AndDeleteRemovesTheSelectedRegion()
         Ui.Run(Sub()
-                   Dim f = Open(Function() New FormVectorDrawing(New ViewSettings(False, True)))
-                   f.cbFill.Checked = True
+                   Dim f = DrawingWithTriangle()
                    Dim v = f.thbView1
-                   Press(v, thbViewButton.THB_BTN_EDIT_REGION)
-                   Click(v, New Point(40, 40))
-                   Click(v, New Point(200, 40))
-                   Click(v, New Point(120, 200))
-                   Click(v, New Point(120, 200), 2)
                    Assert.True(IsWhite(Shot(v).GetPixel(150, 240)))
                    Press(v, thbViewButton.THB_BTN_EDIT_VERTEX)
                    Mouse(v, "OnMouseDown", New Point(122, 198))
@@ -173,30 +208,40 @@ Public Class VectorTests
     End Sub
 
     <Fact>
-    Public Sub NorthAmerica_LoadsTheShapefiles_AndShowsRoadsOnlyInsideTheirZoomRange()
+    Public Sub NorthAmerica_LoadsTheShapefiles_AndShowsEachLayerOnlyInsideItsZoomRange()
         Ui.Run(Sub()
                    Dim f = Open(Function() New FormVectorNorthAmerica(New ViewSettings(False, True)))
                    Assert.Equal({"Roads VL", " road_l (4)VL", "Railroad VL", " rail_l (2)VL", "Political V ", " bound_l (2)VL",
                                  "Populated Places VL", " pop_pnt (12)VL", "Populated Places Label VL", " pop_pnt (12)VL"}, Items(f.lbLayers))
                    Dim v = f.thbView1
-                   Dim blue As Func(Of Integer) = Function()
-                                                      Dim b = Shot(v)
-                                                      Dim n = 0
-                                                      For x = 0 To b.Width - 1 Step 2
-                                                          For y = 0 To b.Height - 1 Step 2
-                                                              Dim c = b.GetPixel(x, y)
-                                                              If c.B > 200 AndAlso c.R < 80 AndAlso c.G < 80 Then n += 1
-                                                          Next
-                                                      Next
-                                                      Return n
-                                                  End Function
+                   Dim blue As Func(Of Color, Boolean) = Function(c) c.B > 200 AndAlso c.R < 80 AndAlso c.G < 80
+                   Dim black As Func(Of Color, Boolean) = Function(c) c.R < 60 AndAlso c.G < 60 AndAlso c.B < 60
                    ' Around Winnipeg, where the Trans-Canada Highway runs.
                    v.Zoom.ToWorldRectangle(New THBUtilsFactory().CreateTHBRectd(-99, 51, -95, 49))
                    v.Zoom.Factor = 4000
-                   Assert.Equal(0, blue())
+                   Assert.Equal(0, Count(v, blue))
                    v.Zoom.Factor = 6000
-                   Assert.True(blue() > 10)
+                   Assert.True(Count(v, blue) > 10)
+                   ' The place names show from 10000 on.
+                   Dim before = Count(v, black)
+                   v.Zoom.Factor = 12000
+                   Assert.True(Count(v, black) > before + 10)
                    f.Close()
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Project_MissingShapefileShowsTheLoadError()
+        Ui.Run(Sub()
+                   Dim dir = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
+                   Dim file = Path.Combine(dir, "roads.thbvp")
+                   IO.File.WriteAllText(file, "shapes;Roads;roads\road_l.shp;1;#0000FF;#FFFFFF" & vbLf)
+                   Dim f As FormShow = Nothing
+                   Dim messages = Ui.CaptureMessages(Sub() f = New FormShow(file, ""))
+                   Assert.Contains("Can't find the shapefile", Assert.Single(messages))
+                   Assert.Equal(0, f.ThbView1.Layers.Size)
+                   f.Close()
+                   Directory.Delete(dir, True)
                End Sub)
     End Sub
 
