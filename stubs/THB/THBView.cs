@@ -53,8 +53,9 @@ namespace THB
 
     public enum thbDrawingProvider { thbAPI = 0, thbGDIP = 1, THB_DRAWING_GDI_PLUS = 1, thbDrawingProviderVectorEngine = 2 }
 
+    /// <summary>The Windows MK_ flags of the mouse buttons and keys held: 1 left, 2 right, 4 Shift, 8 Ctrl, 16 middle.</summary>
     [Flags]
-    public enum thbMouseKeys { thbMouseNone = 0, thbMouseLeft = 1, thbMouseRight = 2, thbMouseShift = 4, thbMouseControl = 8, thbMouseMiddle = 16 }
+    public enum thbMouseKeys { }
 
     public enum thbCommand { None = 0, ZoomPlus = 1, ZoomMinus = 2, ZoomWindow = 3, Pan = 4 }
 
@@ -110,7 +111,6 @@ namespace THB
             Controls.Add(hScroll_);
             Controls.Add(vScroll_);
             Controls.Add(previewButton_);
-            UserInterface.Recreate();
         }
 
         public event THBViewMouseMoveHandler EventMouseMove;
@@ -329,8 +329,24 @@ namespace THB
             base.Dispose(disposing);
         }
 
-        /// <summary>The view places its own children; the form's scaling must not move them.</summary>
-        protected override bool ScaleChildren { get { return false; } }
+        /// <summary>The parent's client size when the view's bounds were last set.</summary>
+        private Size placedIn_;
+
+        protected override void SetBoundsCore(int x, int y, int width, int height, BoundsSpecified specified)
+        {
+            base.SetBoundsCore(x, y, width, height, specified);
+            if (Parent != null) placedIn_ = Parent.ClientSize;
+        }
+
+        /// <summary>
+        /// Under Mono a form's automatic scaling (AutoScaleBaseSize) resizes the form first, then scales its children. A view
+        /// the form's own OnResize has already placed for the new size is left where it is; the view places its own
+        /// children at every layout.
+        /// </summary>
+        protected override void ScaleCore(float dx, float dy)
+        {
+            if (Parent == null || Parent.ClientSize != placedIn_) base.ScaleCore(dx, dy);
+        }
 
         protected override void OnLayout(LayoutEventArgs e)
         {
@@ -407,7 +423,10 @@ namespace THB
                 {
                     ViewTransform v = Transform;
                     PointF a = t.ToScreen(v.WorldLeft, v.WorldTop);
-                    using (var pen = new Pen(Color.Red, 2)) pg.DrawRectangle(pen, a.X, a.Y, (float)(MainRect.Width * t.Scale / PixelsPerUnit), (float)(MainRect.Height * t.Scale / PixelsPerUnit));
+                    // The displayed part's frame, kept inside the preview so that its edges at the world's edges show.
+                    RectangleF frame = RectangleF.Intersect(new RectangleF(a.X, a.Y, (float)(MainRect.Width * t.Scale / PixelsPerUnit), (float)(MainRect.Height * t.Scale / PixelsPerUnit)),
+                        new RectangleF(1, 1, r.Width - 2, r.Height - 2));
+                    using (var pen = new Pen(Color.Red, 2)) pg.DrawRectangle(pen, frame.X, frame.Y, frame.Width, frame.Height);
                     g.DrawImageUnscaled(preview, r.X, r.Y);
                 }
                 g.DrawRectangle(Pens.Black, r);
@@ -550,13 +569,9 @@ namespace THB
 
         private static thbMouseKeys MouseKeys(MouseButtons b)
         {
-            thbMouseKeys k = thbMouseKeys.thbMouseNone;
-            if ((b & MouseButtons.Left) != 0) k |= thbMouseKeys.thbMouseLeft;
-            if ((b & MouseButtons.Right) != 0) k |= thbMouseKeys.thbMouseRight;
-            if ((b & MouseButtons.Middle) != 0) k |= thbMouseKeys.thbMouseMiddle;
-            if ((ModifierKeys & System.Windows.Forms.Keys.Shift) != 0) k |= thbMouseKeys.thbMouseShift;
-            if ((ModifierKeys & System.Windows.Forms.Keys.Control) != 0) k |= thbMouseKeys.thbMouseControl;
-            return k;
+            System.Windows.Forms.Keys m = ModifierKeys;
+            return (thbMouseKeys)(((b & MouseButtons.Left) != 0 ? 1 : 0) | ((b & MouseButtons.Right) != 0 ? 2 : 0) | ((m & System.Windows.Forms.Keys.Shift) != 0 ? 4 : 0)
+                | ((m & System.Windows.Forms.Keys.Control) != 0 ? 8 : 0) | ((b & MouseButtons.Middle) != 0 ? 16 : 0));
         }
 
         // ---- buttons and menu entries ----

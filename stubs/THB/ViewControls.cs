@@ -160,8 +160,6 @@ namespace THB
         {
             view_ = view;
             ProgressBarControl = new THBProgressBar(view, view.Style.ProgressBar);
-            foreach (thbViewButton b in new[] { thbViewButton.THBBTN_ZOOMIN, thbViewButton.THBBTN_ZOOMOUT, thbViewButton.THBBTN_ZOOMFIT, thbViewButton.THBBTN_ZOOMACTUAL })
-                buttons_.Add(new KeyValuePair<thbViewButton, thbControlAlign>(b, thbControlAlign.thbAlignBottom));
         }
 
         /// <summary>Shows the button strips.</summary>

@@ -191,7 +191,8 @@ namespace THB
         private ContextMenuStrip menu_;
         private ToolStripMenuItem layers_;
 
-        public bool Enabled { get; set; }
+        /// <summary>On unless turned off: the viewer adds its entries without turning the menu on.</summary>
+        public bool Enabled { get; set; } = true;
         public bool NewStyle { get; set; }
         /// <summary>Set when the menu must be built again before it shows next.</summary>
         public bool Dirty { get; set; }

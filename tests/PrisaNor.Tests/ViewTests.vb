@@ -1,15 +1,22 @@
+Imports System.Globalization
+Imports System.IO
 Imports System.Linq
 Imports PrisaNor
 Imports THB
 
-''' <summary>The view control through Scrolling/Zooming, Position, Background, Geometry Viewing, the viewer and Effects.</summary>
+''' <summary>
+''' The view control through Scrolling/Zooming, Position, Background, Geometry Viewing, Effects and the browser, and the
+''' buttons and popup entries the dialogs add: capture, save as, copy, picture, distance, navigation, layers.
+''' </summary>
 Public Class ViewTests
 
     Private Const Hidden As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
 
     Private Shared Function Shot(ByVal v As THBView) As Bitmap
         Dim b As New Bitmap(v.Width, v.Height)
-        v.DrawToBitmap(b, New Rectangle(0, 0, v.Width, v.Height))
+        Using g = Graphics.FromImage(b)
+            GetType(Control).GetMethod("OnPaint", Hidden).Invoke(v, {New PaintEventArgs(g, v.ClientRectangle)})
+        End Using
         Return b
     End Function
 
@@ -17,14 +24,28 @@ Public Class ViewTests
         Return v.GetType().GetProperty("MainRect", Hidden).GetValue(v)
     End Function
 
-    Private Shared Sub Mouse(ByVal v As THBView, ByVal name As String, ByVal x As Integer, ByVal y As Integer)
-        GetType(Control).GetMethod(name, Hidden).Invoke(v, {New MouseEventArgs(MouseButtons.Left, 1, x, y, 0)})
+    Private Shared Function Menu(ByVal v As THBView) As ContextMenuStrip
+        Return v.PopupMenu.GetType().GetProperty("Menu", Hidden).GetValue(v.PopupMenu)
+    End Function
+
+    Private Shared Sub Mouse(ByVal v As THBView, ByVal name As String, ByVal p As Point, Optional ByVal clicks As Integer = 1)
+        GetType(Control).GetMethod(name, Hidden).Invoke(v, {New MouseEventArgs(MouseButtons.Left, clicks, p.X, p.Y, 0)})
     End Sub
 
-    Private Shared Sub Drag(ByVal v As THBView, ByVal x1 As Integer, ByVal y1 As Integer, ByVal x2 As Integer, ByVal y2 As Integer)
-        Mouse(v, "OnMouseDown", x1, y1)
-        Mouse(v, "OnMouseMove", x2, y2)
-        Mouse(v, "OnMouseUp", x2, y2)
+    Private Shared Sub Click(ByVal v As THBView, ByVal p As Point, Optional ByVal clicks As Integer = 1)
+        Mouse(v, "OnMouseDown", p, clicks)
+        Mouse(v, "OnMouseUp", p, clicks)
+        Ui.Pump(20)
+    End Sub
+
+    Private Shared Sub Drag(ByVal v As THBView, ByVal a As Point, ByVal b As Point)
+        Mouse(v, "OnMouseDown", a)
+        Mouse(v, "OnMouseMove", b)
+        Mouse(v, "OnMouseUp", b)
+    End Sub
+
+    Private Shared Sub Press(ByVal v As THBView, ByVal button As thbViewButton)
+        v.Controls.OfType(Of Button)().First(Function(b) button.Equals(b.Tag)).PerformClick()
     End Sub
 
     ''' <summary>The box of the main panel's pixels that are not white (where a picture lies on a white panel).</summary>
@@ -147,23 +168,23 @@ Public Class ViewTests
                    f.butStartZoomPlus.PerformClick()
                    ' A click zooms in twice as far on the clicked point.
                    Dim w = v.Cnv.ScreenPosToWorldPosSi(New THBUtilsFactory().CreateTHBSize(x0 + 20, y0))
-                   Drag(v, x0 + 20, y0, x0 + 20, y0)
+                   Drag(v, New Point(x0 + 20, y0), New Point(x0 + 20, y0))
                    Assert.Equal(200.0, v.Zoom.Factor)
                    Assert.Equal(New PointF(CSng(w.CX), CSng(w.CY)), Center(v.WorldDisplayedPart))
                    f.butStartZoomMinus.PerformClick()
-                   Drag(v, x0, y0, x0, y0)
+                   Drag(v, New Point(x0, y0), New Point(x0, y0))
                    Assert.Equal(100.0, v.Zoom.Factor)
                    f.butZoomPan.PerformClick()
                    Dim before = Center(v.WorldDisplayedPart)
                    ' Dragging the picture 40 px left and 30 px up shows the part 40/30 world units further on.
-                   Drag(v, x0, y0, x0 - 40, y0 - 30)
+                   Drag(v, New Point(x0, y0), New Point(x0 - 40, y0 - 30))
                    Dim after = Center(v.WorldDisplayedPart)
                    Assert.Equal(before.X + 40, after.X, 3)
                    Assert.Equal(before.Y + 30, after.Y, 3)
                    f.butZoomWindow.PerformClick()
                    Dim p0 = v.WorldDisplayedPart
                    ' A 100x50 px window from the panel's left top is shown whole, as wide as the panel.
-                   Drag(v, 0, 0, 100, 50)
+                   Drag(v, New Point(0, 0), New Point(100, 50))
                    Assert.Equal(Main(v).Width, v.Zoom.Factor, 6)
                    Dim p = v.WorldDisplayedPart
                    Assert.Equal(p0.Left, p.Left, 6)
@@ -173,20 +194,30 @@ Public Class ViewTests
     End Sub
 
     <Fact>
-    Public Sub Scroll_ViewZoomButtons_Zoom()
+    Public Sub Browser_ViewZoomButtons_ZoomAndShowFullScreen()
         Ui.Run(Sub()
-                   Dim f = OpenScroll()
+                   Dim f = Open(Function() New FormBrowser(New ViewSettings(False, True)))
                    Dim v = f.thbView1
-                   Dim press = Sub(b As thbViewButton) v.Controls.OfType(Of Button)().First(Function(c) b.Equals(c.Tag)).PerformClick()
-                   press(thbViewButton.THBBTN_ZOOMIN)
+                   Dim img As New THBImageEdit()
+                   img.LoadPictureFromFile(Utils.GetPictureDir() & "bmw-z_01.jpg", thbImgFormat.Unknown)
+                   v.Layers.ClearAndAdd(img.InterfaceITHBViewLayer)
+                   v.Zoom.Factor = 100
+                   Press(v, thbViewButton.THBBTN_ZOOMIN)
                    Assert.Equal(125.0, v.Zoom.Factor, 6)
-                   press(thbViewButton.THBBTN_ZOOMOUT)
+                   Press(v, thbViewButton.THBBTN_ZOOMOUT)
                    Assert.Equal(100.0, v.Zoom.Factor, 6)
-                   press(thbViewButton.THBBTN_ZOOMFIT)
+                   Press(v, thbViewButton.THBBTN_ZOOMFIT)
                    Dim p = v.WorldDisplayedPart
                    Assert.Equal({0.0, 0.0, 800.0, 600.0}, {p.Left, p.Top, p.Right, p.Bottom})
-                   press(thbViewButton.THBBTN_ZOOMACTUAL)
+                   Press(v, thbViewButton.THBBTN_ZOOMACTUAL)
                    Assert.Equal(100.0, v.Zoom.Factor)
+                   Dim size = v.Size, home = v.Parent
+                   Press(v, thbViewButton.THBBTN_FULLSCREEN)
+                   Assert.NotSame(home, v.Parent)
+                   Assert.Equal(Screen.PrimaryScreen.Bounds.Size, v.Size)
+                   Press(v, thbViewButton.THBBTN_FULLSCREEN)
+                   Assert.Same(home, v.Parent)
+                   Assert.Equal(size, v.Size)
                    f.Close()
                End Sub)
     End Sub
@@ -237,6 +268,8 @@ Public Class ViewTests
                        pic = b.GetPixel(b.Width \ 2, b.Height \ 2)
                    End Using
                    Dim views = {f.thbView1, f.thbView2, f.thbView3, f.thbView4}
+                   ' The form's scaling leaves the views where its OnResize put them: all four within the form.
+                   Assert.All(views, Sub(v) Assert.True(f.ClientRectangle.Contains(v.Bounds), v.Bounds.ToString()))
                    Dim shots = views.Select(Function(v) Shot(v)).ToArray()
                    Dim mains = views.Select(Function(v) Main(v)).ToArray()
                    Dim mid = Function(i As Integer) shots(i).GetPixel(mains(i).X + mains(i).Width \ 2, mains(i).Y + mains(i).Height \ 2).ToArgb()
@@ -267,7 +300,7 @@ Public Class ViewTests
                    Dim v = f.thbView1
                    Dim m = Main(v)
                    Dim sx = m.Width \ 2, sy = m.Height \ 2
-                   Mouse(v, "OnMouseMove", m.X + sx, m.Y + sy)
+                   Mouse(v, "OnMouseMove", New Point(m.X + sx, m.Y + sy))
                    Dim t As ViewTransform = v.GetType().GetProperty("Transform", Hidden).GetValue(v)
                    Dim x, y As Double
                    t.ToWorld(sx, sy, x, y)
@@ -279,24 +312,250 @@ Public Class ViewTests
     End Sub
 
     <Fact>
-    Public Sub Effects_ProgressBar_ShowsTheDonePart()
+    Public Sub Effects_ProgressBar_ShowsWhileAnEditRuns()
+        InTempDir(Sub(dir)
+                   SavePlain(Path.Combine(dir, "white.png"), 300, 400, Color.White)
+                   Dim f = Open(Function() New FormEffects(New ViewSettings(False, True)))
+                   f.thbFileListBox1.Path = dir
+                   Assert.Empty(Ui.CaptureMessages(Sub() f.thbFileListBox1.SelectedIndex = 0))
+                   Dim v = f.thbView1, m = Main(v)
+                   ' Where the bar lies: the left end of a row over the panel's bottom, on the white picture.
+                   Dim at = New Point(m.X + 3, m.Bottom - 9)
+                   Assert.True(IsWhite(Shot(v).GetPixel(at.X, at.Y)))
+                   Dim seen As New List(Of Color), painting = False
+                   AddHandler v.Paint, Sub()
+                                           If painting Then Return
+                                           painting = True
+                                           seen.Add(Shot(v).GetPixel(at.X, at.Y))
+                                           painting = False
+                                       End Sub
+                   f.tbBlur.Text = "100"
+                   Assert.Empty(Ui.CaptureMessages(Sub() f.butBlur.PerformClick()))
+                   Assert.Contains(seen, Function(c) Not IsWhite(c))
+                   Assert.True(IsWhite(Shot(v).GetPixel(at.X, at.Y)))
+                   f.Close()
+               End Sub)
+    End Sub
+
+    Private Shared Function IsWhite(ByVal c As Color) As Boolean
+        Return c.R > 245 AndAlso c.G > 245 AndAlso c.B > 245
+    End Function
+
+    ''' <summary>The view's file dialogs answer OK with this file (Nothing: they show again).</summary>
+    Private Shared Sub Answer(ByVal file As String)
+        Dim hook = GetType(THBView).GetField("AnswerFileDialog", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
+        hook.SetValue(Nothing, If(file Is Nothing, Nothing, New Func(Of FileDialog, DialogResult)(Function(d)
+                                                                                                    d.FileName = file
+                                                                                                    Return DialogResult.OK
+                                                                                                End Function)))
+    End Sub
+
+    Private Shared Function Open(Of T As Form)(ByVal make As Func(Of T)) As T
+        Dim f As T = Nothing
+        Assert.Empty(Ui.CaptureMessages(Sub() f = make()))
+        f.Show()
+        Ui.Pump()
+        Return f
+    End Function
+
+    ''' <summary>Runs body on the forms' thread with a fresh temporary folder, removed afterwards (the file dialogs show again).</summary>
+    Private Shared Sub InTempDir(ByVal body As Action(Of String))
+        Dim dir = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
+        Try
+            Ui.Run(Sub() body(dir))
+        Finally
+            Answer(Nothing)
+            Directory.Delete(dir, True)
+        End Try
+    End Sub
+
+    ''' <summary>Writes a plain picture of one colour.</summary>
+    Private Shared Sub SavePlain(ByVal file As String, ByVal w As Integer, ByVal h As Integer, ByVal c As Color)
+        Using b As New Bitmap(w, h)
+            Using g = Graphics.FromImage(b)
+                g.Clear(c)
+            End Using
+            b.Save(file)
+        End Using
+    End Sub
+
+    ''' <summary>Geometry Drawing with a filled triangle drawn into sublayer "0".</summary>
+    Private Shared Function DrawingWithRegion() As FormVectorDrawing
+        Dim f = Open(Function() New FormVectorDrawing(New ViewSettings(False, True)))
+        f.cbFill.Checked = True
+        Dim v = f.thbView1
+        Press(v, thbViewButton.THB_BTN_EDIT_REGION)
+        For Each p In {New Point(40, 40), New Point(200, 40), New Point(120, 200)}
+            Click(v, p)
+        Next
+        Click(v, New Point(120, 200), 2)
+        Press(v, thbViewButton.THB_BTN_EDIT_REGION)
+        Return f
+    End Function
+
+    Private Shared Function Layer0(ByVal f As FormVectorDrawing) As THBLayer
+        Return New THBCast().CastToTHBVector(f.thbView1.Layers.GetByIndex(0).InterfaceITHBObject).GetLayer("0")
+    End Function
+
+    <Fact>
+    Public Sub Viewer_CaptureAndSaveAs_GiveTheViewsPicture()
+        InTempDir(Sub(dir)
+                   SavePlain(Path.Combine(dir, "red.png"), 80, 60, Color.Red)
+                   Dim project = Path.Combine(dir, "red.thbvp")
+                   IO.File.WriteAllText(project, "picture;Red;red.png;0;0;80;60" & vbLf)
+                   Dim f = Open(Function() New FormShow(project, ""))
+                   Dim v = f.ThbView1, m = Main(v)
+                   ' The button, and the popup entry of a right click: the viewer adds its entries without turning the menu on.
+                   Dim capture = Sub(action As Action)
+                                     Clipboard.Clear()
+                                     action()
+                                     Using pic = Image.FromStream(CType(Clipboard.GetData("PNG"), Stream)), copy As New Bitmap(pic)
+                                         Assert.Equal(m.Size, copy.Size)
+                                         Assert.Equal(Color.Red.ToArgb(), copy.GetPixel(m.Width \ 2, m.Height \ 2).ToArgb())
+                                     End Using
+                                 End Sub
+                   capture(Sub() Press(v, thbViewButton.thbCapture))
+                   GetType(Control).GetMethod("OnMouseUp", Hidden).Invoke(v, {New MouseEventArgs(MouseButtons.Right, 1, 20, 20, 0)})
+                   Assert.True(Menu(v).Visible)
+                   capture(Sub() Menu(v).Items.OfType(Of ToolStripItem)().First(Function(i) i.Text = "Copy web picture").PerformClick())
+                   Dim file = Path.Combine(dir, "view.png")
+                   Answer(file)
+                   Press(v, thbViewButton.thbSaveAs)
+                   Using s As New FileStream(file, FileMode.Open), saved As New Bitmap(s)
+                       Assert.Equal(m.Size, saved.Size)
+                       Assert.Equal(Color.Red.ToArgb(), saved.GetPixel(m.Width \ 2, m.Height \ 2).ToArgb())
+                   End Using
+                   f.Close()
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Drawing_Copy_DuplicatesTheSelectedRegionOffsetInLayer0()
         Ui.Run(Sub()
-                   Dim f As New FormEffects(New ViewSettings(False, True))
-                   f.Show()
-                   Ui.Pump()
+                   Dim f = DrawingWithRegion()
                    Dim v = f.thbView1
-                   Dim m = Main(v)
-                   Dim row = m.Bottom - 9
-                   Dim before = Shot(v).GetPixel(m.X + 50, row)
-                   Utils.DoProgressOpen(v)
-                   Utils.DoProgress(v, 0.5)
-                   ' The 200 px bar over the panel's bottom is half filled.
-                   Dim b = Shot(v)
-                   Assert.NotEqual(b.GetPixel(m.X + 50, row), b.GetPixel(m.X + 150, row))
-                   Assert.Equal(b.GetPixel(m.X + 150, row), b.GetPixel(m.X + 190, row))
-                   Assert.NotEqual(before, b.GetPixel(m.X + 50, row))
-                   Utils.DoProgressClose(v)
-                   Assert.Equal(before, Shot(v).GetPixel(m.X + 50, row))
+                   Ui.CaptureMessages(Sub() Click(v, New Point(120, 80)))
+                   ' Beside the triangle's right corner, where its copy lies.
+                   Assert.True(IsWhite(Shot(v).GetPixel(205, 52)))
+                   Press(v, thbViewButton.THB_BTN_EDIT_COPY)
+                   Assert.Equal(2, Layer0(f).Count)
+                   Assert.False(IsWhite(Shot(v).GetPixel(205, 52)))
+                   f.Close()
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Drawing_InsertPicture_PutsThePictureAtTheNextClick()
+        InTempDir(Sub(dir)
+                   Dim file = Path.Combine(dir, "blue.png")
+                   SavePlain(file, 30, 20, Color.Blue)
+                   IO.File.WriteAllText(Path.Combine(dir, "text.png"), "no picture")
+                   Dim f = Open(Function() New FormVectorDrawing(New ViewSettings(False, True)))
+                   Dim v = f.thbView1
+                   Answer(Path.Combine(dir, "text.png"))
+                   Dim texts = Ui.CaptureMessages(Sub() Press(v, thbViewButton.THB_BTN_EDIT_INSERT_PICTURE))
+                   Assert.Contains("Can't load", Assert.Single(texts))
+                   Answer(file)
+                   Press(v, thbViewButton.THB_BTN_EDIT_INSERT_PICTURE)
+                   Dim made As THBGeometry = Nothing
+                   AddHandler v.EventNewGeometry, Sub(g) made = g
+                   Click(v, New Point(100, 100))
+                   Assert.NotNull(made)
+                   Click(v, New Point(200, 100))
+                   Assert.Equal(1, Layer0(f).Count)
+                   Dim pic = Shot(v)
+                   Assert.Equal(Color.Blue.ToArgb(), pic.GetPixel(100, 100).ToArgb())
+                   Assert.True(IsWhite(pic.GetPixel(120, 100)))
+                   f.Close()
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Drawing_Distance_ShowsTheMeasuredLength_UntilCleared()
+        Ui.Run(Sub()
+                   Dim f = Open(Function() New FormVectorDrawing(New ViewSettings(False, True)))
+                   Dim v = f.thbView1, m = Main(v)
+                   Press(v, thbViewButton.THB_BTN_DISTANCE_TOOL)
+                   Click(v, New Point(60, 100))
+                   Click(v, New Point(160, 100))
+                   Click(v, New Point(160, 100), 2)
+                   Dim length = (100 / (v.Zoom.Factor / 100)).ToString("0.##")
+                   ' The label's inside: right of and above the measure's end.
+                   Dim label = New Rectangle(163, 90, 16, 7)
+                   Dim inside As Func(Of Bitmap, Color()) = Function(b) Enumerable.Range(0, label.Width * label.Height).Select(
+                                                                Function(i) b.GetPixel(label.X + i Mod label.Width, label.Y + i \ label.Width)).ToArray()
+                   Dim measured = inside(Shot(v))
+                   Menu(v).Items.OfType(Of ToolStripItem)().First(Function(i) i.Text = "Clear all distances").PerformClick()
+                   Assert.True(inside(Shot(v)).All(AddressOf IsWhite))
+                   ' The same text, drawn as a text geometry in the view's command style where the label was.
+                   Dim w = v.Cnv.ScreenPosToWorldPosSi(New THBUtilsFactory().CreateTHBSize(160 - m.X, 100 - m.Y))
+                   Dim coords = New THBUtilsFactory().CreateTHBCoords3D1(String.Format(CultureInfo.InvariantCulture, "{0};{1}", w.CX, w.CY))
+                   Dim vec As New THBVector()
+                   vec.GetLayer("t").AddGeometry(New THBVectorFactory().CreateTHBTextGeometry3(coords, length, thbPosition.PICPOS_LD, 0, v.Styles.CommandsStyle, 0, "t"))
+                   v.Layers.Add(vec.InterfaceITHBViewLayer)
+                   Assert.Equal(inside(Shot(v)), measured)
+                   Assert.False(measured.All(AddressOf IsWhite))
+                   f.Close()
+               End Sub)
+    End Sub
+
+    ''' <summary>North America around Winnipeg, where roads show.</summary>
+    Private Shared Function NorthAmerica() As FormVectorNorthAmerica
+        Dim f = Open(Function() New FormVectorNorthAmerica(New ViewSettings(False, True)))
+        f.thbView1.Zoom.ToWorldRectangle(New THBUtilsFactory().CreateTHBRectd(-99, 51, -95, 49))
+        f.thbView1.Zoom.Factor = 6000
+        Return f
+    End Function
+
+    <Fact>
+    Public Sub NorthAmerica_Navigation_DragPansTheView()
+        Ui.Run(Sub()
+                   Dim f = NorthAmerica()
+                   Dim v = f.thbView1
+                   Dim centre As Func(Of PointF) = Function() Center(v.WorldDisplayedPart)
+                   Dim m = Main(v), a = New Point(m.X + m.Width \ 2, m.Y + m.Height \ 2), b = a + New Size(40, 30)
+                   Dim before = centre()
+                   Drag(v, a, b)
+                   Assert.Equal(before, centre())
+                   Press(v, thbViewButton.thbViewButtonNavigation)
+                   Drag(v, a, b)
+                   Assert.Equal(before.X - 40 / 60.0, centre().X, 3)
+                   Assert.Equal(before.Y + 30 / 60.0, centre().Y, 3)
+                   Press(v, thbViewButton.thbViewButtonNavigation)
+                   before = centre()
+                   Drag(v, a, b)
+                   Assert.Equal(before, centre())
+                   f.Close()
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub NorthAmerica_LayersEntry_TogglesALayersVisibility()
+        Ui.Run(Sub()
+                   Dim f = NorthAmerica()
+                   Dim v = f.thbView1
+                   Dim blue As Func(Of Integer) = Function()
+                                                      Dim b = Shot(v), n = 0
+                                                      For x = 0 To b.Width - 1 Step 2
+                                                          For y = 0 To b.Height - 1 Step 2
+                                                              Dim c = b.GetPixel(x, y)
+                                                              If c.B > 200 AndAlso c.R < 80 AndAlso c.G < 80 Then n += 1
+                                                          Next
+                                                      Next
+                                                      Return n
+                                                  End Function
+                   Dim layers As Func(Of ToolStripMenuItem) = Function() Menu(v).Items.OfType(Of ToolStripMenuItem)().Single(Function(i) i.Text = "Layers")
+                   Assert.Equal(2, Menu(v).Items.OfType(Of ToolStripSeparator)().Count())
+                   Dim entries = layers().DropDownItems.OfType(Of ToolStripMenuItem)().ToArray()
+                   Assert.Equal({"Roads", "Railroad", "Political", "Populated Places", "Populated Places Label"}, entries.Select(Function(i) i.Text).ToArray())
+                   Assert.True(entries.All(Function(i) i.Checked))
+                   Assert.True(blue() > 10)
+                   entries(0).PerformClick()
+                   Assert.False(v.Layers.GetByIndex(0).Visible)
+                   Assert.Equal(0, blue())
+                   Assert.False(CType(layers().DropDownItems(0), ToolStripMenuItem).Checked)
+                   CType(layers().DropDownItems(0), ToolStripMenuItem).PerformClick()
+                   Assert.True(blue() > 10)
                    f.Close()
                End Sub)
     End Sub
