@@ -21,7 +21,7 @@ namespace THB
         THBBTN_DRAWPOINT = 6, THB_BTN_EDIT_POINT = 6,
         THBBTN_DRAWRECT = 7,
         THBBTN_DRAWELLIPSE = 8,
-        THBBTN_DRAWLINE = 9, THB_BTN_EDIT_LINE = 9,
+        THB_BTN_EDIT_LINE = 9,
         THBBTN_DRAWPOLY = 10, THB_BTN_EDIT_REGION = 10,
         THBBTN_DRAWPOLYLINE = 11,
         THBBTN_DRAWFREEHAND = 12,
@@ -35,6 +35,7 @@ namespace THB
         thbViewButtonProjects = 20,
         thbViewButtonNavigation = 21,
         thbViewButtonVectorInfo = 22, thbButtonInfo = 22,
+        THBBTN_DRAWLINE = 23,
     }
 
     public enum thbViewMenuEntry

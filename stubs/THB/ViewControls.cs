@@ -291,7 +291,7 @@ namespace THB
                 case thbViewButton.THBBTN_DRAWPOINT: return "Point";
                 case thbViewButton.THBBTN_DRAWRECT: return "Rectangle";
                 case thbViewButton.THBBTN_DRAWELLIPSE: return "Ellipse";
-                case thbViewButton.THBBTN_DRAWLINE: return "Line";
+                case thbViewButton.THBBTN_DRAWLINE: case thbViewButton.THB_BTN_EDIT_LINE: return "Line";
                 case thbViewButton.THBBTN_DRAWPOLY: return "Region";
                 case thbViewButton.THBBTN_DRAWPOLYLINE: return "Polyline";
                 case thbViewButton.THBBTN_DRAWFREEHAND: return "Freehand";

@@ -137,7 +137,10 @@ namespace THB
                 case ToolKind.Point: case ToolKind.Picture: drawing_.Add(w); Finish(); break;
                 case ToolKind.Vertex: dragVertex_ = NearestVertex(e.Location, Selected.Regions.Contains) ?? NearestVertex(e.Location); break;
                 case ToolKind.Info: ShowInfo(e.Location); break;
-                case ToolKind.Line: case ToolKind.Polygon: case ToolKind.Distance: drawing_.Add(w); break;
+                case ToolKind.Line: case ToolKind.Polygon: case ToolKind.Distance:
+                    drawing_.Add(w);
+                    if (tool_ == thbViewButton.THBBTN_DRAWLINE && drawing_.Count == 2) Finish();  // a line is one segment
+                    break;
                 default: drawing_.Clear(); drawing_.Add(w); break;
             }
             Invalidate();

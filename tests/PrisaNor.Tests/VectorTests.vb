@@ -193,7 +193,7 @@ Public Class VectorTests
     End Sub
 
     <Fact>
-    Public Sub Browser_RectangleTool_HandsTheShapeToTheForm()
+    Public Sub Browser_RectangleAndLineTools_HandTheShapeToTheForm()
         Ui.Run(Sub()
                    Dim f = Open(Function() New FormBrowser(New ViewSettings(False, True)))
                    Press(f.thbView1, thbViewButton.THBBTN_DRAWRECT)
@@ -203,6 +203,10 @@ Public Class VectorTests
                                                       Ui.Pump(20)
                                                   End Sub)
                    Assert.Equal({"For annotation please run the 'Geometry Drawing' form!"}, texts.ToArray())
+                   ' A line is one segment: its second click hands it over.
+                   Press(f.thbView1, thbViewButton.THBBTN_DRAWLINE)
+                   Assert.Empty(Ui.CaptureMessages(Sub() Click(f.thbView1, New Point(50, 80))))
+                   Assert.Single(Ui.CaptureMessages(Sub() Click(f.thbView1, New Point(120, 140))))
                    f.Close()
                End Sub)
     End Sub
