@@ -1,4 +1,5 @@
 Imports System.Collections.Generic
+Imports System.Linq
 Imports System.Threading
 
 ''' <summary>
@@ -61,5 +62,44 @@ Public Module Ui
             Thread.Sleep(5)
         Loop While DateTime.Now < until
     End Sub
+
+    Private Const Hidden As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+
+    ''' <summary>Opens a dialog as the launcher does; it must open without an error message.</summary>
+    Public Function Open(Of T As Form)(ByVal make As Func(Of T)) As T
+        Dim f As T = Nothing
+        Assert.Empty(CaptureMessages(Sub() f = make()))
+        f.Show()
+        Pump()
+        Return f
+    End Function
+
+    ''' <summary>The view as it paints now.</summary>
+    Public Function Shot(ByVal v As THB.THBView) As Bitmap
+        Dim b As New Bitmap(v.Width, v.Height)
+        Using g = Graphics.FromImage(b)
+            GetType(Control).GetMethod("OnPaint", Hidden).Invoke(v, {New PaintEventArgs(g, v.ClientRectangle)})
+        End Using
+        Return b
+    End Function
+
+    Public Sub Mouse(ByVal v As THB.THBView, ByVal name As String, ByVal p As Point, Optional ByVal clicks As Integer = 1, Optional ByVal button As MouseButtons = MouseButtons.Left)
+        GetType(Control).GetMethod(name, Hidden).Invoke(v, {New MouseEventArgs(button, clicks, p.X, p.Y, 0)})
+    End Sub
+
+    Public Sub Click(ByVal v As THB.THBView, ByVal p As Point, Optional ByVal clicks As Integer = 1)
+        Mouse(v, "OnMouseDown", p, clicks)
+        Mouse(v, "OnMouseUp", p, clicks)
+        Pump(20)
+    End Sub
+
+    ''' <summary>Presses one of the buttons the view shows.</summary>
+    Public Sub Press(ByVal v As THB.THBView, ByVal button As THB.thbViewButton)
+        v.Controls.OfType(Of Button)().First(Function(b) button.Equals(b.Tag)).PerformClick()
+    End Sub
+
+    Public Function IsWhite(ByVal c As Color) As Boolean
+        Return c.R > 245 AndAlso c.G > 245 AndAlso c.B > 245
+    End Function
 
 End Module

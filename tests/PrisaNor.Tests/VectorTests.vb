@@ -8,15 +8,6 @@ Public Class VectorTests
 
     Private Const Hidden As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
 
-    ''' <summary>The view as it paints now.</summary>
-    Private Shared Function Shot(ByVal v As THBView) As Bitmap
-        Dim b As New Bitmap(v.Width, v.Height)
-        Using g = Graphics.FromImage(b)
-            GetType(Control).GetMethod("OnPaint", Hidden).Invoke(v, {New PaintEventArgs(g, v.ClientRectangle)})
-        End Using
-        Return b
-    End Function
-
     ''' <summary>Where a world point lies in the view's client area.</summary>
     Private Shared Function At(ByVal v As THBView, ByVal x As Double, ByVal y As Double) As Point
         Dim t As ViewTransform = v.GetType().GetProperty("Transform", Hidden).GetValue(v)
@@ -25,26 +16,8 @@ Public Class VectorTests
         Return New Point(CInt(p.X) + m.X, CInt(p.Y) + m.Y)
     End Function
 
-    Private Shared Sub Mouse(ByVal v As THBView, ByVal name As String, ByVal p As Point, Optional ByVal clicks As Integer = 1, Optional ByVal button As MouseButtons = MouseButtons.Left)
-        GetType(Control).GetMethod(name, Hidden).Invoke(v, {New MouseEventArgs(button, clicks, p.X, p.Y, 0)})
-    End Sub
-
-    Private Shared Sub Click(ByVal v As THBView, ByVal p As Point, Optional ByVal clicks As Integer = 1)
-        Mouse(v, "OnMouseDown", p, clicks)
-        Mouse(v, "OnMouseUp", p, clicks)
-        Ui.Pump(20)
-    End Sub
-
-    Private Shared Sub Press(ByVal v As THBView, ByVal button As thbViewButton)
-        v.Controls.OfType(Of Button)().First(Function(b) button.Equals(b.Tag)).PerformClick()
-    End Sub
-
     Private Shared Function Items(ByVal list As CheckedListBox) As String()
         Return list.Items.Cast(Of Object)().Select(Function(i) i.ToString()).ToArray()
-    End Function
-
-    Private Shared Function IsWhite(ByVal c As Color) As Boolean
-        Return c.R > 245 AndAlso c.G > 245 AndAlso c.B > 245
     End Function
 
     ''' <summary>How many pixels (every second one) of the view's picture pass the test.</summary>
@@ -56,15 +29,6 @@ Public Class VectorTests
             Next
         Next
         Return n
-    End Function
-
-    ''' <summary>Opens a dialog as the launcher does; it must open without an error message.</summary>
-    Private Shared Function Open(Of T As Form)(ByVal make As Func(Of T)) As T
-        Dim f As T = Nothing
-        Assert.Empty(Ui.CaptureMessages(Sub() f = make()))
-        f.Show()
-        Ui.Pump()
-        Return f
     End Function
 
     ''' <summary>Geometry Drawing with Fill ticked and a triangle drawn with the region tool.</summary>

@@ -12,14 +12,6 @@ Public Class ViewTests
 
     Private Const Hidden As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
 
-    Private Shared Function Shot(ByVal v As THBView) As Bitmap
-        Dim b As New Bitmap(v.Width, v.Height)
-        Using g = Graphics.FromImage(b)
-            GetType(Control).GetMethod("OnPaint", Hidden).Invoke(v, {New PaintEventArgs(g, v.ClientRectangle)})
-        End Using
-        Return b
-    End Function
-
     Private Shared Function Main(ByVal v As THBView) As Rectangle
         Return v.GetType().GetProperty("MainRect", Hidden).GetValue(v)
     End Function
@@ -28,24 +20,10 @@ Public Class ViewTests
         Return v.PopupMenu.GetType().GetProperty("Menu", Hidden).GetValue(v.PopupMenu)
     End Function
 
-    Private Shared Sub Mouse(ByVal v As THBView, ByVal name As String, ByVal p As Point, Optional ByVal clicks As Integer = 1)
-        GetType(Control).GetMethod(name, Hidden).Invoke(v, {New MouseEventArgs(MouseButtons.Left, clicks, p.X, p.Y, 0)})
-    End Sub
-
-    Private Shared Sub Click(ByVal v As THBView, ByVal p As Point, Optional ByVal clicks As Integer = 1)
-        Mouse(v, "OnMouseDown", p, clicks)
-        Mouse(v, "OnMouseUp", p, clicks)
-        Ui.Pump(20)
-    End Sub
-
     Private Shared Sub Drag(ByVal v As THBView, ByVal a As Point, ByVal b As Point)
         Mouse(v, "OnMouseDown", a)
         Mouse(v, "OnMouseMove", b)
         Mouse(v, "OnMouseUp", b)
-    End Sub
-
-    Private Shared Sub Press(ByVal v As THBView, ByVal button As thbViewButton)
-        v.Controls.OfType(Of Button)().First(Function(b) button.Equals(b.Tag)).PerformClick()
     End Sub
 
     ''' <summary>The box of the main panel's pixels that are not white (where a picture lies on a white panel).</summary>
@@ -337,10 +315,6 @@ Public Class ViewTests
                End Sub)
     End Sub
 
-    Private Shared Function IsWhite(ByVal c As Color) As Boolean
-        Return c.R > 245 AndAlso c.G > 245 AndAlso c.B > 245
-    End Function
-
     ''' <summary>The view's file dialogs answer OK with this file (Nothing: they show again).</summary>
     Private Shared Sub Answer(ByVal file As String)
         Dim hook = GetType(THBView).GetField("AnswerFileDialog", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
@@ -349,14 +323,6 @@ Public Class ViewTests
                                                                                                     Return DialogResult.OK
                                                                                                 End Function)))
     End Sub
-
-    Private Shared Function Open(Of T As Form)(ByVal make As Func(Of T)) As T
-        Dim f As T = Nothing
-        Assert.Empty(Ui.CaptureMessages(Sub() f = make()))
-        f.Show()
-        Ui.Pump()
-        Return f
-    End Function
 
     ''' <summary>Runs body on the forms' thread with a fresh temporary folder, removed afterwards (the file dialogs show again).</summary>
     Private Shared Sub InTempDir(ByVal body As Action(Of String))
