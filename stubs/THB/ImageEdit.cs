@@ -297,10 +297,15 @@ namespace THB
         // Puts the picture on the clipboard as a bitmap and as PNG data (which Mono's X11 clipboard hands back).
         public void CopyTo()
         {
+            Put(ie_.Bmp);
+        }
+
+        internal static void Put(Bitmap b)
+        {
             var d = new System.Windows.Forms.DataObject();
             var png = new MemoryStream();
-            ie_.Bmp.Save(png, ImageFormat.Png);
-            d.SetData(System.Windows.Forms.DataFormats.Bitmap, true, THBImageStandard.Copy(ie_.Bmp));
+            b.Save(png, ImageFormat.Png);
+            d.SetData(System.Windows.Forms.DataFormats.Bitmap, true, THBImageStandard.Copy(b));
             d.SetData("PNG", false, png);
             System.Windows.Forms.Clipboard.SetDataObject(d, true);
         }

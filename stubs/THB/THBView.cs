@@ -616,15 +616,7 @@ namespace THB
         {
             try
             {
-                using (Bitmap b = Picture())
-                {
-                    var d = new DataObject();
-                    var png = new MemoryStream();
-                    b.Save(png, ImageFormat.Png);
-                    d.SetData(DataFormats.Bitmap, true, new Bitmap(b));
-                    d.SetData("PNG", false, png);
-                    Clipboard.SetDataObject(d, true);
-                }
+                using (Bitmap b = Picture()) THBImageEditClipboard.Put(b);
             }
             catch (Exception ex) { MessageBox.Show(this, "Can't copy the picture: " + ex.Message); }
         }

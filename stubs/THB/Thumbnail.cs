@@ -187,8 +187,7 @@ namespace THB
                 if (small != null) src = Image.FromStream(new MemoryStream(small));
                 else
                 {
-                    var ms = new MemoryStream(data);
-                    src = data.Length > 4 && data[0] == '8' && data[1] == 'B' && data[2] == 'P' && data[3] == 'S' ? PsdReader.ReadMerged(ms) : Image.FromStream(ms);
+                    src = THBImageStandard.Decode(data, System.IO.Path.GetExtension(t.File), 0);
                     t.PictureSize = src.Size;
                 }
                 double f = Math.Min(1.0, Math.Min((double)cell.Width / src.Width, (double)cell.Height / src.Height));

@@ -19,7 +19,7 @@ namespace THB
         internal static Color ToColor(int c, double opacity)
         {
             int a = (int)(((c >> 24) & 255) * Math.Max(0, Math.Min(100, opacity)) / 100);
-            return Color.FromArgb(a, c & 255, (c >> 8) & 255, (c >> 16) & 255);
+            return Color.FromArgb(a, THBImageStandard.FromTHBColor(c));
         }
 
         private static float Size(double v, THBGeometryStyle s, ViewTransform t)
