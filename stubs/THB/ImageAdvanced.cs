@@ -166,7 +166,7 @@ namespace THB
             var idx = new byte[p.Length];
             for (int i = 0; i < p.Length; i++) idx[i] = (byte)(THBImageStandard.Lum(p[i]) >= threshold ? 1 : 0);
             var b = THBImageStandard.FromIndices(idx, src.Width, src.Height, 1, new[] { System.Drawing.Color.Black, System.Drawing.Color.White });
-            b.SetResolution(src.Bmp.HorizontalResolution, src.Bmp.VerticalResolution);
+            b.SetResolution((float)THBImageEdit.Dpi(src.Bmp.HorizontalResolution), (float)THBImageEdit.Dpi(src.Bmp.VerticalResolution));
             a_.Ie.Bitmap = b;
         }
 

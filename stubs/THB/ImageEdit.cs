@@ -132,6 +132,7 @@ namespace THB
             b.UnlockBits(d);
             Marshal.FreeHGlobal(mem);
             Bitmap = b;
+            Mask.Mask1 = null;
         }
 
         // ---- overlays ----
@@ -209,7 +210,7 @@ namespace THB
         public void PrintPicAligned(Graphics g, Rectangle rect, THBGraphicsUnitType unit, bool keepAspect, thbPosition position, thbStretch stretch)
         {
             var b = Bmp;
-            DrawAligned(g, rect, keepAspect, position, stretch, unit.PerInch / Dpi(b.HorizontalResolution), unit.PerInch / Dpi(b.VerticalResolution), true);
+            DrawAligned(g, rect, keepAspect, position, stretch, unit.PerInch / Dpi(b.HorizontalResolution), unit.PerInch / Dpi(b.VerticalResolution));
         }
 
         // Prints the part (in pixels) of the picture into rect, as large as fits with its aspect kept.
@@ -220,7 +221,7 @@ namespace THB
             if (part.Width <= 0 || part.Height <= 0) throw new ArgumentException("The part to print lies outside the picture.");
             var dest = Place(rect, new SizeF(part.Width, part.Height), true, PositionPic, thbStretch.thbBestFit);
             if (BackColorOn) using (var br = new SolidBrush(BackColor)) g.FillRectangle(br, rect);
-            Render(g, dest, part, true);
+            Render(g, dest, part);
         }
     }
 

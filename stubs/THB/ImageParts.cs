@@ -486,8 +486,8 @@ namespace THB
         private readonly THBImageEdit ie_;
         internal THBImageEditMask(THBImageEdit ie) { ie_ = ie; }
 
-        // The 8-bit mask: 255 where the picture shows, 0 where it is transparent.
-        public THBImageEdit Mask1 { get; private set; }
+        // The 8-bit mask: 255 where the picture shows, 0 where it is transparent; dropped when the picture is replaced.
+        public THBImageEdit Mask1 { get; internal set; }
         public bool HasMask1 { get { return Mask1 != null; } }
 
         // Makes Mask1 from the pixels of the given THB colour (transparent) and all others (opaque).

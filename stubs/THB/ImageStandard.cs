@@ -72,6 +72,7 @@ namespace THB
             var sw = Stopwatch.StartNew();
             try { Bitmap = Decode(data, ext, frameIndex_); }
             finally { frameIndex_ = 0; }
+            if (this is THBImageEdit ie) ie.Mask.Mask1 = null;
             TimeToLoad = (int)sw.ElapsedMilliseconds;
         }
 
@@ -264,46 +265,36 @@ namespace THB
             return new RectangleF(x, y, w, h);
         }
 
-        // Draws the part src of the picture into dest honouring DrawMode. On a printer page libgdiplus places only
-        // DrawImage(image, RectangleF) right (the other overloads take their numbers as points there), so a page
-        // gets the whole picture scaled and placed by that one, clipped to dest.
-        internal void Render(Graphics g, RectangleF dest, RectangleF src, bool page = false)
+        // Draws the part src of the picture into dest honouring DrawMode. libgdiplus honours the interpolation mode,
+        // and places a picture right on a printer page, only in DrawImage(image, RectangleF) (the other overloads
+        // draw bilinearly and take their numbers as points on a page), so the whole picture is scaled and placed
+        // by that one, clipped to dest.
+        internal void Render(Graphics g, RectangleF dest, RectangleF src)
         {
             var b = Bmp;
             g.InterpolationMode = DrawMode == thbDrawMode.DEFAULT ? InterpolationMode.NearestNeighbor
                 : DrawMode == thbDrawMode.SMOOTH_SIMPLE ? InterpolationMode.Bilinear : InterpolationMode.HighQualityBicubic;
             g.PixelOffsetMode = PixelOffsetMode.Half;
-            using (var attr = new ImageAttributes())
-            {
-                bool key = DrawMode == thbDrawMode.THBDRAW_TRANSPARENT_BACKCOLOR;
-                if (key) attr.SetColorKey(BackColor, BackColor);
-                attr.SetWrapMode(WrapMode.TileFlipXY);
-                // libgdiplus keys no colour out of a palette picture: such a picture is drawn from a 32-bit copy.
-                Bitmap copy = key && (page || (b.PixelFormat & PixelFormat.Indexed) != 0) ? new Bitmap(b) : null;
-                if (page)
-                {
-                    if (key) copy.MakeTransparent(BackColor);
-                    float sx = dest.Width / src.Width, sy = dest.Height / src.Height;
-                    var state = g.Save();
-                    g.IntersectClip(dest);
-                    g.DrawImage(copy ?? b, new RectangleF(dest.X - src.X * sx, dest.Y - src.Y * sy, b.Width * sx, b.Height * sy));
-                    g.Restore(state);
-                }
-                else g.DrawImage(copy ?? b, new[] { dest.Location, new PointF(dest.Right, dest.Top), new PointF(dest.Left, dest.Bottom) },
-                    src, GraphicsUnit.Pixel, attr);
-                copy?.Dispose();
-            }
+            // That overload takes no colour key: a keyed picture is drawn from a 32-bit copy made transparent.
+            Bitmap copy = DrawMode == thbDrawMode.THBDRAW_TRANSPARENT_BACKCOLOR ? new Bitmap(b) : null;
+            copy?.MakeTransparent(BackColor);
+            float sx = dest.Width / src.Width, sy = dest.Height / src.Height;
+            var state = g.Save();
+            g.IntersectClip(dest);
+            g.DrawImage(copy ?? b, new RectangleF(dest.X - src.X * sx, dest.Y - src.Y * sy, b.Width * sx, b.Height * sy));
+            g.Restore(state);
+            copy?.Dispose();
         }
 
         // Draws into target on g: the back colour first (BackColorOn), then the picture placed as asked.
-        internal void DrawAligned(Graphics g, RectangleF target, bool keep, thbPosition pos, thbStretch stretch, double unitsPerPixelX, double unitsPerPixelY, bool page = false)
+        internal void DrawAligned(Graphics g, RectangleF target, bool keep, thbPosition pos, thbStretch stretch, double unitsPerPixelX, double unitsPerPixelY)
         {
             var b = Bmp;
             if (BackColorOn) using (var br = new SolidBrush(BackColor)) g.FillRectangle(br, target);
             var size = new SizeF((float)(b.Width * unitsPerPixelX), (float)(b.Height * unitsPerPixelY));
             var state = g.Save();
             g.SetClip(target);
-            Render(g, Place(target, size, keep, pos, stretch), new RectangleF(0, 0, b.Width, b.Height), page);
+            Render(g, Place(target, size, keep, pos, stretch), new RectangleF(0, 0, b.Width, b.Height));
             g.Restore(state);
         }
 

@@ -101,6 +101,9 @@ Public Class ImageTests
                    Assert.Empty(Press(f.butDropShadow))
                    Assert.Equal({42, 32}, {ie.Width, ie.Height})
                    AssertPixel(ie, 2, 22, Color.FromArgb(0, 255, 255))
+                   ' The mask of the first picture is gone with it: a second shadow falls from the grown picture.
+                   Assert.Empty(Press(f.butDropShadow))
+                   Assert.Equal({44, 34}, {ie.Width, ie.Height})
                    f.Close()
                End Sub)
     End Sub
@@ -113,6 +116,17 @@ Public Class ImageTests
                    f.thbFileListBox1.Path = dir
                    Assert.Empty(Ui.CaptureMessages(Sub() f.thbFileListBox1.SelectedIndex = 0))
                    Dim ie = ViewImage(f.thbView1)
+                   ' Zoomed to fit, Default shows hard pixel edges: only red and blue across their edge; Smooth blends them.
+                   f.thbView1.Zoom.Fit()
+                   f.thbView1.MagnificationWindow.Enabled = False
+                   For Each mode In {0, 2}
+                       f.cbSmoothDrawing.SelectedIndex = mode
+                       Using s = Ui.Shot(f.thbView1)
+                           Dim row = Enumerable.Range(0, s.Width).Select(Function(x) s.GetPixel(x, s.Height \ 2 + 40).ToArgb()).ToList()
+                           Dim across = row.Skip(row.IndexOf(Color.Red.ToArgb())).Take(row.LastIndexOf(Color.Blue.ToArgb()) - row.IndexOf(Color.Red.ToArgb()) + 1)
+                           Assert.Equal(mode = 0, across.Distinct().Count() = 2)
+                       End Using
+                   Next
                    f.tbCropRight.Text = "20"
                    f.tbCropBottom.Text = "10"
                    Assert.Empty(Press(f.butCrop))
@@ -265,6 +279,15 @@ Public Class ImageTests
                    f.cbFilter.Text = "thbFltUnknown"
                    Assert.Single(Press(f.butFilter))
                    Assert.Equal({40, 30}, {ie1.Width, ie1.Height})
+
+                   ' A BMP stores no resolution; its black-and-white picture is still made, 1 bit deep.
+                   Using b As New Bitmap(40, 30)
+                       b.Save(Path.Combine(dir, "c.bmp"), Imaging.ImageFormat.Bmp)
+                   End Using
+                   f.tbFile2.Text = Path.Combine(dir, "c.bmp")
+                   Assert.Empty(Press(f.butReloadFile2))
+                   Assert.Empty(Press(f.butConvertToBW))
+                   Assert.Equal(thbBitsPerPixel.BPP_1, ie1.BitsPerPixel)
                    f.Close()
                End Sub)
     End Sub
