@@ -46,6 +46,8 @@ Public Class FormPrint
         Dim pd As PrintDialog = New PrintDialog()
         ' Binding the document makes the printer chosen in the dialog apply to PrintDocument1.
         pd.Document = Me.PrintDocument1
+        ' A preview leaves its own print controller on the document; the dialog wraps the one it finds.
+        Me.PrintDocument1.PrintController = New StandardPrintController()
 
         Dim result As DialogResult = pd.ShowDialog()
 
@@ -58,6 +60,8 @@ Public Class FormPrint
     '-----------------------------------------------------------
     Private Sub butPrintPreview_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butPrintPreview.Click
         ' Preview runs the same PrintPage handler as printing.
+        ' A preview reuses a controller that the Print dialog left on the document, and prints through it.
+        Me.PrintDocument1.PrintController = New PreviewPrintController()
         Me.PrintPreviewDialog1.Document = Me.PrintDocument1
         Me.PrintPreviewDialog1.ShowDialog()
     End Sub

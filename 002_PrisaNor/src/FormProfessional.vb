@@ -352,6 +352,7 @@ Public Class FormProfessional
             Dim ts2 = ie.Cnv.PixelToHiMetricImg(ts)
             ' HiMetric units are 0.01 mm, so 2540 shows as 25.40mm.
             Dim strSizeHimetric As String = String.Format("{0:F}x{1:F}mm", CType(ts2.CX / 100.0, Double), CType(ts2.CY / 100.0, Double))
+            sbStatus.Text = " " + intSizePixelW.ToString + "x" + intSizePixelH.ToString + " | Size: " + strSizeHimetric + " " + strSizeDPI
 
             ''
             ''  Update the FrameCount

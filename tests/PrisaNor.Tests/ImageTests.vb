@@ -116,6 +116,7 @@ Public Class ImageTests
                    f.thbFileListBox1.Path = dir
                    Assert.Empty(Ui.CaptureMessages(Sub() f.thbFileListBox1.SelectedIndex = 0))
                    Dim ie = ViewImage(f.thbView1)
+                   Assert.StartsWith(" 40x30 | Size: ", f.sbStatus.Text)
                    ' Zoomed to fit, Default shows hard pixel edges: only red and blue across their edge; Smooth blends them.
                    f.thbView1.Zoom.Fit()
                    f.thbView1.MagnificationWindow.Enabled = False
@@ -134,6 +135,7 @@ Public Class ImageTests
                    f.tbRotate.Text = "90"
                    Assert.Empty(Press(f.butRotate))
                    Assert.Equal({10, 20}, {ie.Width, ie.Height})
+                   Assert.StartsWith(" 10x20 | Size: ", f.sbStatus.Text)
                    f.cbBpp.SelectedIndex = 0
                    Assert.Empty(Press(f.butConvertTo))
                    Assert.Equal(thbBitsPerPixel.BPP_1, ie.BitsPerPixel)
