@@ -50,14 +50,15 @@ Public Class CLayers
         Try
             cast = New THBCast
 
+            bLayersFilled_ = False
             lbLayers_.Items.Clear()
 
             For i = 0 To view_.Layers.Size - 1
                 viewLayer = view_.Layers.GetByIndex(i)
                 ' Item text is the name, a space, then the code, for example "Roads VL".
                 nIndex = lbLayers_.Items.Add(viewLayer.Name + " " + getLayerCode(viewLayer.Visible, viewLayer.Locateable, viewLayer.WorldCoordinates))
-                ' Items always start checked, whatever the layer's current Visible value.
-                lbLayers_.SetItemChecked(nIndex, True)
+                ' Each item starts checked as its layer is shown or hidden now.
+                lbLayers_.SetItemChecked(nIndex, viewLayer.Visible)
 
                 If True = cast.CanCastToTHBVector(viewLayer.InterfaceITHBObject) Then
                     vector = cast.CastToTHBVector(viewLayer.InterfaceITHBObject)
@@ -70,7 +71,7 @@ Public Class CLayers
                         Else
                             nIndex = lbLayers_.Items.Add(" " + layer.Name)
                         End If
-                        lbLayers_.SetItemChecked(nIndex, True)
+                        lbLayers_.SetItemChecked(nIndex, layer.Visible)
                     Next
                 End If
             Next
@@ -93,7 +94,7 @@ Public Class CLayers
         Try
             cast = New THBCast
 
-            ' SetItemChecked in UpdateLayers raises ItemCheck. Until a fill has completed, those
+            ' SetItemChecked in UpdateLayers raises ItemCheck. Until each fill has completed, those
             ' calls return here without touching the view.
             If False = bLayersFilled_ Then
                 Return
@@ -127,6 +128,7 @@ Public Class CLayers
         Dim i As Integer
         Dim csState As CheckState
         Dim strTest As String
+        Dim strRest As String
 
         i = 0
         While i < lbLayers_.Items.Count
@@ -139,9 +141,10 @@ Public Class CLayers
 
             strTest = lbLayers_.Items.Item(i).ToString
             If strTest.Length >= strLayerName.Length Then
-                ' Prefix match: the first item, in list order, whose text begins with the name
-                ' decides the state. Later items with the same prefix are never consulted.
-                If strTest.Substring(0, strLayerName.Length) = strLayerName Then
+                ' The first item, in list order, whose own name is this name decides the state: the
+                ' name is followed by nothing, by the count and code, or by the code.
+                strRest = strTest.Substring(strLayerName.Length)
+                If strTest.Substring(0, strLayerName.Length) = strLayerName AndAlso (strRest = "" OrElse strRest Like " (*)??" OrElse strRest Like " ??") Then
                     Return (csState = CheckState.Checked)
                 End If
             End If

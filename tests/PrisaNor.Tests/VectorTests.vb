@@ -58,6 +58,17 @@ Public Class VectorTests
                    Ui.Pump()
                    Assert.True(IsWhite(Shot(f.thbView1).GetPixel(p.X, p.Y)))
                    Assert.Empty(Ui.CaptureMessages(Sub() Click(f.thbView1, p)))
+                   ' A hidden layer is listed unticked; a name that begins a longer one listed before it keeps its own tick.
+                   Dim v = f.thbView1
+                   v.Layers.GetByIndex(0).Name = "Vector Background"
+                   v.Layers.GetByIndex(0).Visible = False
+                   CType(GetType(FormVectorViewing).GetField("layers", Hidden).GetValue(f), CLayers).UpdateLayers()
+                   Assert.Equal({"Vector Background  L", "Vector VL"}, Items(f.lbLayers).Take(2).ToArray())
+                   Assert.False(f.lbLayers.GetItemChecked(0))
+                   f.lbLayers.SetItemChecked(0, True)
+                   f.lbLayers.SetItemChecked(0, False)
+                   Assert.False(v.Layers.GetByIndex(0).Visible)
+                   Assert.True(v.Layers.GetByIndex(1).Visible)
                    f.Close()
                End Sub)
     End Sub
