@@ -73,16 +73,17 @@ Public Class FormOverlay
             Dim j As Integer
             Dim tie As THBImageEdit = Nothing
 
-            ' Each pass starts from a fresh copy of the overlay, so the blends do not build on
-            ' each other and ieOverlay itself is never changed.
+            ' Each pass starts from a fresh copy of the result picture, so the blends do not build
+            ' on each other and ie itself is never changed.
             For j = 0 To 99
-                tie = ieOverlay.Copy()
+                tie = ie.Copy()
 
                 ' Turn OFF the transparency when overlaying
                 tie.BackColorOn = False
 
-                tie.Overlay(ie, 0, 0, j, True)
+                tie.Overlay(ieOverlay, 0, 0, j, True)
                 Utils.DrawToPanel(panResult, tie)
+                tie.Dispose()
             Next
         Catch ex As Exception
             MessageBox.Show(ex.Message)
@@ -101,6 +102,7 @@ Public Class FormOverlay
             tie.OverlayWith8BitMask(ieOverlay, ieMask, 0, 0)
 
             Utils.DrawToPanel(panResult, tie)
+            tie.Dispose()
         Catch ex As Exception
             MessageBox.Show(ex.Message)
         End Try

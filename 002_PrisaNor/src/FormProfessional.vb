@@ -457,9 +457,9 @@ Public Class FormProfessional
             ' combo items were added from col.AllKeys in the same order, so both lists must be
             ' kept in step.
             Dim nValue = Integer.Parse(Me.colSaveToFile(Me.cbSaveToFile.SelectedIndex))
-            ' Settings written to ie.FileFormatSettings stay in place for later saves. Nothing
-            ' here resets them, so a later plain TIFF save still uses the compression set by an
-            ' earlier choice.
+            ' Settings written to ie.FileFormatSettings stay in place for later saves, so the TIFF
+            ' compression starts uncompressed on each save and only the choices below change it.
+            ie.FileFormatSettings.TIFFCompression = thbTIFFCompression.NONE
             If nValue = 100 Then
                 format = thbImgFormat.TIF
                 ie.FileFormatSettings.TIFFCompression = thbTIFFCompression.JPEG
@@ -469,7 +469,7 @@ Public Class FormProfessional
 
                 ' The PDF subformat follows the bit depth. 1 BPP uses a G4 fax TIFF, 8 BPP uses an
                 ' LZW TIFF, and 24 BPP uses JPEG at quality 75. Any other depth keeps the TIF
-                ' subformat with whatever TIFF compression was set last.
+                ' subformat, uncompressed.
                 If ie.BitsPerPixel() = thbBitsPerPixel.BPP_1 Then
                     ie.FileFormatSettings.PDFSubformat = thbImgFormat.TIF
                     ie.FileFormatSettings.TIFFCompression = thbTIFFCompression.CCITT_G4_FAX_2D

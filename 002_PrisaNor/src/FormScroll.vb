@@ -145,11 +145,15 @@ Public Class FormScroll
 	End Sub
 
 	Private Sub butScrollTo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butScrollTo.Click
-		' Int32.Parse throws on empty or non-numeric text, and nothing here catches it.
-		Dim x As Integer = Int32.Parse(Me.tbScrollToX.Text)
-		Dim y As Integer = Int32.Parse(Me.tbScrollToY.Text)
-		Me.thbView1.Scroll.ToWorldPos(x, y)
-		Me.thbView1.Redraw()
+		Try
+			' Int32.Parse throws on empty or non-numeric text, which is reported here.
+			Dim x As Integer = Int32.Parse(Me.tbScrollToX.Text)
+			Dim y As Integer = Int32.Parse(Me.tbScrollToY.Text)
+			Me.thbView1.Scroll.ToWorldPos(x, y)
+			Me.thbView1.Redraw()
+		Catch ex As Exception
+			System.Windows.Forms.MessageBox.Show( ex.Message )
+		End Try
 	End Sub
 
 	Private Sub scrollZoom_Scroll(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ScrollEventArgs) Handles scrollZoom.Scroll

@@ -143,7 +143,7 @@ Public Class ImageTests
                    AssertPixel(ie, 2, 10, Color.White)
                    AssertPixel(ie, 7, 10, Color.Black)
 
-                   ' The last entry saves TIFF again, now with the CCITT G4 compression that the PDF choice sets for 1 bit.
+                   ' The last entry saves plain TIFF again, after the PDF choice set CCITT G4 compression for 1 bit.
                    Dim exts = {".bmp", ".pcx", ".jpg", ".tif", ".tif", ".png", ".tga", ".gif", ".psd", ".pdf", ".tif"}
                    For i = 0 To 10
                        Dim file = Path.Combine(dir, "out" & i & exts(i))
@@ -235,11 +235,11 @@ Public Class ImageTests
                        Assert.Equal(Color.Red.ToArgb(), s.GetPixel(w \ 2 - 20, h \ 2).ToArgb())
                        Assert.Equal(Color.Blue.ToArgb(), s.GetPixel(w \ 2 + 20, h \ 2).ToArgb())
                    End Using
-                   ' The last pass draws the picture over the overlay at 99 percent.
+                   ' The last pass draws the overlay over the picture at 99 percent.
                    Assert.Empty(Press(f.butOverlay))
                    Using s = Shot(f.panResult)
                        Dim c = s.GetPixel(w \ 2, h \ 2)
-                       Assert.True(c.R <= 5 AndAlso c.B >= 250, c.ToString())
+                       Assert.True(c.R >= 250 AndAlso c.B <= 5, c.ToString())
                    End Using
                    f.Close()
                End Sub)

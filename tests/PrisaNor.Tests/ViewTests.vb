@@ -85,7 +85,7 @@ Public Class ViewTests
     End Sub
 
     <Fact>
-    Public Sub Scroll_BadZoomText_RestoresTheFactorInEffect()
+    Public Sub Scroll_BadZoomOrPositionText_KeepsTheViewAsItWas()
         Ui.Run(Sub()
                    Dim f = OpenScroll()
                    For Each bad In {"abc", "-5", "0"}
@@ -94,6 +94,11 @@ Public Class ViewTests
                        Assert.Equal("100%", f.tbZoomFactor.Text)
                    Next
                    Assert.Equal(100.0, f.thbView1.Zoom.Factor)
+                   ' An empty scroll-to position is reported and moves nothing.
+                   Dim p = Center(f.thbView1.WorldDisplayedPart)
+                   f.tbScrollToX.Text = ""
+                   Assert.Single(Ui.CaptureMessages(Sub() f.butScrollTo.PerformClick()))
+                   Assert.Equal(p, Center(f.thbView1.WorldDisplayedPart))
                    f.Close()
                End Sub)
     End Sub
