@@ -52,6 +52,7 @@ Partial Class FormCapabilities
     ''' Fill the capability listbox.
     ''' </summary>
     Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)
+        MyBase.OnLoad(e)
         Try
             ' Init must have been called before the form loads, since this uses twain; any failure
             ' is shown as a message instead of stopping the form.

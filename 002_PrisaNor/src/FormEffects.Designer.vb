@@ -174,6 +174,7 @@ Partial Class FormEffects
         'panRight
         '
         Me.panRight.Controls.Add(Me.thbView1)
+        Me.panRight.Controls.Add(Me.label1)
         Me.panRight.Dock = System.Windows.Forms.DockStyle.Left
         Me.panRight.Location = New System.Drawing.Point(139, 0)
         Me.panRight.Name = "panRight"

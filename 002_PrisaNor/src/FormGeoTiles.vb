@@ -66,13 +66,13 @@ Public Class FormGeoTiles
         Dim vecfac As New THBVectorFactory
         Dim wrfac As New THBWebRequestFactory
         ' One request object serves the skin, the watermark and the project load, and is disposed
-        ' when this block ends, after LoadProject.
+        ' when this block ends, after LoadProject. The view keeps a request of its own.
         Using wr As THBWebRequest = wrfac.CreateTHBWebRequest
 
             'Configure view
             Utils.ApplyGlobalSettingsToTHBView(ctrl, vs)
 
-            ctrl.THBWebRequest = wr
+            ctrl.THBWebRequest = wrfac.CreateTHBWebRequest
             ctrl.PopupMenu.Enabled = True
             ctrl.PopupMenu.NewStyle = True
             ctrl.PreviewScrollWindow.Enabled = True

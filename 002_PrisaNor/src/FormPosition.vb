@@ -125,6 +125,7 @@ Public Class FormPosition
 
         Catch ex As Exception
         End Try
+        gr.Dispose()
     End Sub
 
 

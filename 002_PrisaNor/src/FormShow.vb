@@ -43,9 +43,10 @@ Public Class FormShow
                Dim wf As New THB.THBWebRequestFactory
                Dim wr As THB.THBWebRequest = wf.CreateTHBWebRequest
 
-               ' The Finally disposes the request even when LoadProject throws.
+               ' The Finally disposes the request even when LoadProject throws; the view keeps a
+               ' request of its own.
                Try
-                   ThbView1.THBWebRequest = wr
+                   ThbView1.THBWebRequest = wf.CreateTHBWebRequest
                    ThbView1.LoadProject(projectfile, wr)
                Finally
                    wr.Dispose()

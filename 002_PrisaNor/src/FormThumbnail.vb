@@ -114,8 +114,8 @@ Public Class FormThumbnail
 		Try
 			' The names are joined with commas, e.g. three selected thumbs give "a.jpg, b.jpg,
 			' c.jpg".
+			lblSelected.Text = ""
 			If ThbThumbnail1.SelectedThumbs > 0 Then
-				lblSelected.Text = ""
 				Dim i As Integer
 				For i = 0 To ThbThumbnail1.SelectedThumbs - 1 Step 1
 					If i > 0 Then

@@ -48,7 +48,7 @@ Public Class FormTwain
             AddHandler twain.PageContinue, New THB.THBTwain.PageContinueHandler(AddressOf OnPageContinue)
             AddHandler twain.PageFailed, New THB.THBTwain.PageFailedHandler(AddressOf OnPageFailed)
             AddHandler twain.ProcessedDib, New THB.THBTwain.ProcessedDibHandler(AddressOf OnProcessedDib)
-            AddHandler twain.TransferDone, New THB.THBTwain.TransferDoneHandler(AddressOf OnProcessedDib)
+            AddHandler twain.TransferDone, New THB.THBTwain.TransferDoneHandler(AddressOf OnTransferDone)
             AddHandler twain.TransferReady, New THB.THBTwain.TransferReadyHandler(AddressOf OnTransferReady)
             AddHandler twain.TransferStripDone, New THB.THBTwain.TransferStripDoneHandler(AddressOf OnTransferStripDone)
             AddHandler twain.TransferStripReady, New THB.THBTwain.TransferStripReadyHandler(AddressOf OnTransferStripReady)
