@@ -123,7 +123,7 @@ Public Class FormAdvancedImgProc
     ''' </summary>
     Private Sub LoadFile(ByVal file As String, ByVal ie As THBImageEdit)
         Try
-            ie.LoadPictureFromFile(file, CType(255, thbImgFormat))
+            ie.LoadPictureFromFile(file, thbImgFormat.Automatic)
             ShowImage(ie)
         Catch ex As Exception
             MessageBox.Show("Can't load file '" + file + "'! " + ex.Message)
@@ -530,7 +530,7 @@ Public Class FormAdvancedImgProc
         ' Acts only on 1-bit images whose palette lists the light colour first. It swaps in a
         ' black/white palette and then inverts the bits, so each pixel keeps its visible shade.
         ' ie2 is changed in place.
-        If (ieBW.GetBitsPerPixel = thbBitsPerPixel.thbBitsPerPixel1) AndAlso ieBW.Palette.IsLightColFirstAndDarkColSecond Then
+        If (ieBW.GetBitsPerPixel = thbBitsPerPixel.BPP_1) AndAlso ieBW.Palette.IsLightColFirstAndDarkColSecond Then
             ieBW.Palette.ToBlackWhite()
             ieBW.AdvancedImgProc.Logic.Invert()
         End If
@@ -548,15 +548,15 @@ Public Class FormAdvancedImgProc
             ' Each format's settings are set just before its own save. The BMP is written first,
             ' then the JPEG.
             ie.FileFormatSettings.BMPUseRLE = True
-            ie.SavePictureToFile(file & ".bmp", CType(1, thbImgFormat))
+            ie.SavePictureToFile(file & ".bmp", thbImgFormat.BMP)
             ' The JPEG is written as grayscale only for 8-bit images.
-            If (ie.GetBitsPerPixel = thbBitsPerPixel.thbBitsPerPixel8) Then
+            If (ie.GetBitsPerPixel = thbBitsPerPixel.BPP_8) Then
                 ie.FileFormatSettings.JPGGrayscale = True
             Else
                 ie.FileFormatSettings.JPGGrayscale = False
             End If
             ie.FileFormatSettings.JPGQuality = 80
-            ie.SavePictureToFile(file & ".jpg", CType(4, thbImgFormat))
+            ie.SavePictureToFile(file & ".jpg", thbImgFormat.JPG)
             MessageBox.Show("Saved as '" + file + "'!")
         Catch ex As Exception
             MessageBox.Show("Can't save to file '" + file + "'! " + ex.Message)

@@ -33,15 +33,15 @@ Public Class FormBackground
 
             'Load image file
             mi = New THBImageStandard
-            mi.LoadPictureFromFile(Utils.GetPictureDir() + "THBLogo.gif", thbImgFormat.THBIMG_AUTO)
+            mi.LoadPictureFromFile(Utils.GetPictureDir() + "THBLogo.gif", thbImgFormat.Automatic)
 
 
             'Apply to background
             'Just set reference or make a copy
             c.Background.RefPic = mi
             c.Background.PicKeepAspect = True
-            c.Background.PicPosition = thbPosition.THBPOS_CENTER
-            c.Background.PicStretch = thbStretch.THBSTRETCH_NONE
+            c.Background.PicPosition = thbPosition.PICPOS_CC
+            c.Background.PicStretch = thbStretch.STRETCH_NONE
 
             'Make sure object is redrawn
             thbView1.UserInterface.Recreate()
@@ -54,14 +54,14 @@ Public Class FormBackground
 
             'Load image file
             mi = New THBImageStandard
-            mi.LoadPictureFromFile(Utils.GetPictureDir() + "2.gif", thbImgFormat.THBIMG_AUTO)
+            mi.LoadPictureFromFile(Utils.GetPictureDir() + "2.gif", thbImgFormat.Automatic)
 
 
             'Apply to background
             'Just set reference or make a copy
             c.Background.RefPic = mi
             c.Background.PicKeepAspect = True
-            c.Background.PicPosition = thbPosition.THBPOS_CENTER
+            c.Background.PicPosition = thbPosition.PICPOS_CC
             ' Panels 2 and 3 load the same picture and differ only in stretch mode. Here the
             ' picture is stretched only when it is smaller than the panel.
             c.Background.PicStretch = thbStretch.THBSTRETCH_IF_TOO_SMALL
@@ -77,15 +77,15 @@ Public Class FormBackground
 
             'Load image file
             mi = New THBImageStandard
-            mi.LoadPictureFromFile(Utils.GetPictureDir() + "2.gif", thbImgFormat.THBIMG_AUTO)
+            mi.LoadPictureFromFile(Utils.GetPictureDir() + "2.gif", thbImgFormat.Automatic)
 
 
             'Apply to background
             'Just set reference or make a copy
             c.Background.RefPic = mi
             c.Background.PicKeepAspect = True
-            c.Background.PicPosition = thbPosition.THBPOS_CENTER
-            c.Background.PicStretch = thbStretch.THBSTRETCH_STRETCH
+            c.Background.PicPosition = thbPosition.PICPOS_CC
+            c.Background.PicStretch = thbStretch.STRETCH_BOTH
 
             'Make sure object is redrawn
             thbView3.UserInterface.Recreate()
@@ -99,7 +99,7 @@ Public Class FormBackground
             mi = New THBImageStandard
             ' This panel repeats panel 1's picture and placement. The transparent draw mode and
             ' the gradient below are what set it apart.
-            mi.LoadPictureFromFile(Utils.GetPictureDir() + "THBLogo.gif", thbImgFormat.THBIMG_AUTO)
+            mi.LoadPictureFromFile(Utils.GetPictureDir() + "THBLogo.gif", thbImgFormat.Automatic)
 
             'Change draw option
             mi.DrawMode = thbDrawMode.THBDRAW_TRANSPARENT_BACKCOLOR
@@ -109,8 +109,8 @@ Public Class FormBackground
             'Just set reference or make a copy
             c.Background.RefPic = mi
             c.Background.PicKeepAspect = True
-            c.Background.PicPosition = thbPosition.THBPOS_CENTER
-            c.Background.PicStretch = thbStretch.THBSTRETCH_NONE
+            c.Background.PicPosition = thbPosition.PICPOS_CC
+            c.Background.PicStretch = thbStretch.STRETCH_NONE
 
             'Prepare gradient
             c.Background.Gradient = True

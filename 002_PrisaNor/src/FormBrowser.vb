@@ -58,7 +58,7 @@ Public Class FormBrowser
         thbView1.Style.ButtonHeight = wh
 
         'Read iconlist images
-        il.LoadFromFile(Utils.GetPictureDir() + "Wood2IL16.png", thbImgFormat.THBIMG_AUTO)
+        il.LoadFromFile(Utils.GetPictureDir() + "Wood2IL16.png", thbImgFormat.Automatic)
         il.TransparentImages = True
         il.TransparentColor = Utils.RGB(255, 255, 255)
 
@@ -68,7 +68,7 @@ Public Class FormBrowser
         With thbView1.UserInterface
             ' Zoom buttons go to the bottom-aligned strip and drawing tools to the top-aligned
             ' one.
-            Dim bonleft As thbControlAlign = thbControlAlign.THBALIGN_BOTTOM_CLIENT
+            Dim bonleft As thbControlAlign = thbControlAlign.thbAlignBottom
             Dim bonright As thbControlAlign = thbControlAlign.THBALIGN_TOP_CLIENT
 
             .Enabled = True
@@ -118,7 +118,7 @@ Public Class FormBrowser
     Private Sub thbFileListBox1_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles thbFileListBox1.SelectedIndexChanged
         Try
             Dim mi As New THBImageStandard
-            mi.LoadPictureFromFile(thbFileListBox1.FileNameAndPath, thbImgFormat.THBIMG_AUTO)
+            mi.LoadPictureFromFile(thbFileListBox1.FileNameAndPath, thbImgFormat.Automatic)
 
             Dim lay As THBViewLayer
             lay = mi.InterfaceITHBViewLayer

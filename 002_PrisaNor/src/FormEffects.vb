@@ -26,7 +26,7 @@ Public Class FormEffects
 
             ie = New THB.THBImageEdit()
 
-            Me.thbView1.Scroll.ViewAreaPosition = thbPosition.Center
+            Me.thbView1.Scroll.ViewAreaPosition = thbPosition.PICPOS_CC
             Me.thbView1.Scroll.Enabled = True
             Me.thbView1.PreviewScrollWindow.Enabled = True
             Me.thbView1.PopupMenu.Enabled = True
@@ -121,7 +121,7 @@ Public Class FormEffects
         Try
             ' fileName changes only after a load that did not throw. UpdateInfo still runs
             ' after a failure and redraws whatever image ie already holds.
-            ie.LoadPictureFromFile(file, THBImgFormat.Auto)
+            ie.LoadPictureFromFile(file, THBImgFormat.Automatic)
             fileName = file
         Catch ex As Exception
             MessageBox.Show("Can't load file '" & file & "'! " & ex.Message)
@@ -331,7 +331,7 @@ Public Class FormEffects
 
     Private Sub butConvertToRGB_Click(ByVal sender As Object, ByVal e As EventArgs) Handles butConvertToRGB.Click
         Try
-            ie.Color.ConvertToBPP(THBBitsPerPixel.Bpp24, THBDither.None, True)
+            ie.Color.ConvertToBPP(THBBitsPerPixel.BPP_24, THBDither.NO_DITHER, True)
         Catch ee As Exception
             MessageBox.Show(ee.Message)
         End Try

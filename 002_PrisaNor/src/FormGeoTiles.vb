@@ -24,7 +24,7 @@ Public Class FormGeoTiles
         Dim il As THBImageList = imgfacs.CreateTHBImageList(10, 10)
         Dim img As THBImageEdit = imgfac.CreateTHBImageEdit()
         img.UseEnterpriseEdition = True
-        img.LoadPictureFromUrl(wr, "http://webdemo.tileviewer.example/img/kopframeskin.png", thbImgFormat.thbNotDefined, 0)
+        img.LoadPictureFromUrl(wr, "http://webdemo.tileviewer.example/img/kopframeskin.png", thbImgFormat.Automatic, 0)
         ' The CType throws InvalidCastException if the edit image is not a THBImageStandard.
         il.LoadFromImage(CType(img, THBImageStandard))
 
@@ -48,12 +48,12 @@ Public Class FormGeoTiles
         'Lade Hintergrundbild welches als Wasserzeichen rechts unten eingeblendet wird
         Dim img As THBImageEdit = imgfac.CreateTHBImageEdit()
         img.UseEnterpriseEdition = True
-        img.LoadPictureFromUrl(wr, "http://webdemo.tileviewer.example/img/thblogobackground.png", thbImgFormat.thbNotDefined, 0)
+        img.LoadPictureFromUrl(wr, "http://webdemo.tileviewer.example/img/thblogobackground.png", thbImgFormat.Automatic, 0)
         With ctrl.Style.MainPanel
             .Background.Gradient = False
             .Background.RefPic = CType(img, THBImageStandard)
-            .Background.PicStretch = thbStretch.thbStretchToFitNormal
-            .Background.PicPosition = thbPosition.thbBottomRight
+            .Background.PicStretch = thbStretch.thbBestFit
+            .Background.PicPosition = thbPosition.PICPOS_RD
         End With
     End Sub
 

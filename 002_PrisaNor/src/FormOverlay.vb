@@ -44,7 +44,7 @@ Public Class FormOverlay
             ' All must have the same BPP and same size
             If Not ie.BitsPerPixel = ieOverlay.BitsPerPixel Then
                 ' The overlay sets the format and size, and only ie is adapted to it.
-                ie.Color.ConvertToBPP(ieOverlay.BitsPerPixel, thbDither.FloydSteinberg, True)
+                ie.Color.ConvertToBPP(ieOverlay.BitsPerPixel, thbDither.FLOYDSTEINBERG_DITHER, True)
             End If
             If Not (ie.Width = ieOverlay.Width) OrElse Not (ie.Height = ieOverlay.Height) Then
                 ie.ImageProcessing.Resize(ieOverlay.Width, ieOverlay.Height, True)

@@ -15,7 +15,7 @@ Public Class FormPSD
 		Try
 			' Change the behaviour of the view control
 			thbView1.Scroll.Enabled = True
-			thbView1.Scroll.ViewAreaPosition = THB.thbPosition.tbpBottom
+			thbView1.Scroll.ViewAreaPosition = THB.thbPosition.PICPOS_CD
 			thbView1.PreviewScrollWindow.Enabled = True
 			thbView1.PopupMenu.Enabled = True
 
@@ -23,7 +23,7 @@ Public Class FormPSD
 
 			' Get the original psd file
 			ie = New THB.THBImageEdit()
-			ie.LoadPictureFromFile(file, THB.thbImgFormat.ifUnknown)
+			ie.LoadPictureFromFile(file, THB.thbImgFormat.Automatic)
 
 			' Get the layers
 			Dim pl As New THB.THBPSDLayersFactory()

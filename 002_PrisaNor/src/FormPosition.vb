@@ -20,11 +20,11 @@ Public Class FormPosition
         Try
             Utils.ApplyGlobalSettingsToTHBView(thbView1, vs)
             imgstd = New THBImageStandard
-            imgstd.LoadPictureFromFile(Utils.GetPictureDir & "aircrafts000.gif", thbImgFormat.PICTURE_UNKNOWN)
+            imgstd.LoadPictureFromFile(Utils.GetPictureDir & "aircrafts000.gif", thbImgFormat.Automatic)
             ' A second copy of the picture feeds the view layer, so imgstd settings affect only
             ' the panel drawing.
             Dim img As New THBImageStandard
-            img.LoadPictureFromFile(Utils.GetPictureDir & "aircrafts000.gif", thbImgFormat.PICTURE_UNKNOWN)
+            img.LoadPictureFromFile(Utils.GetPictureDir & "aircrafts000.gif", thbImgFormat.Automatic)
             Dim layer As THBViewLayer = img.InterfaceITHBViewLayer
             layer.Name = "Layer0"
             thbView1.Layers.ClearAndAdd(layer)
@@ -116,7 +116,7 @@ Public Class FormPosition
             Try
                 With pan.ClientRectangle
                     ' ClientRectangle starts at 0,0, so a 488x152 panel is drawn into 0,0,488,152.
-                    ieImage.DrawPic(hdc.ToInt64, thbGraphicsUnit.UNIT_PIXEL, .Left, .Top, .Right, .Bottom)
+                    ieImage.DrawPic(hdc.ToInt64, thbGraphicsUnit.thbUnitPixel, .Left, .Top, .Right, .Bottom)
                 End With
             Finally
                 ' ReleaseHdc runs in Finally, so the HDC is handed back even when DrawPic throws.

@@ -25,7 +25,7 @@ Public Class FormPrint
             ie_.BackColorOn = False ' we are not interested in a background color for printing
             ie_.LoadPictureFromFile( _
                 Utils.GetPictureDir() + "strike320x200.jpg", _
-                thbImgFormat.thbUnknownFmt _
+                thbImgFormat.Automatic _
             )
 
             ' With all this code so far, we still didn't have anything in the thbView1
@@ -94,7 +94,7 @@ Public Class FormPrint
                 e.MarginBounds, _
                 THB.THBGraphicsUnitType.FromPrinterUnit(System.Drawing.Printing.PrinterUnit.Display), _
                 True, _
-                thbPosition.thbRightCenter, _
+                thbPosition.PICPOS_RC, _
                 thbStretch.thbBestFit _
                 )
         End If

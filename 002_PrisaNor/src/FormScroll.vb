@@ -28,7 +28,7 @@ Public Class FormScroll
 			'Create Bitmap
 			Dim ie As New THBImageEdit()
 			'Bitmap-Daten in Editor laden
-			ie.LoadPictureFromFile( Utils.GetPictureDir() & "bmw-z_01.jpg", thbImgFormat.Unknown )
+			ie.LoadPictureFromFile( Utils.GetPictureDir() & "bmw-z_01.jpg", thbImgFormat.Automatic )
 			'Ebene erzeugen
 			Dim layer1 As THBViewLayer = ie.InterfaceITHBViewLayer
 			layer1.Name = "Layer0"

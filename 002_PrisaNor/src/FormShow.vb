@@ -11,7 +11,7 @@ Public Class FormShow
 		InitializeComponent()
            Utils.ApplyGlobalSettingsToTHBView(ThbView1, vs)
            ThbView1.Scroll.Enabled = True
-           ThbView1.Scroll.ViewAreaPosition = thbPosition.thbBottom
+           ThbView1.Scroll.ViewAreaPosition = thbPosition.PICPOS_CD
            ThbView1.PopupMenu.Enabled = True
            ThbView1.PreviewScrollWindow.Enabled = True
 	End Sub

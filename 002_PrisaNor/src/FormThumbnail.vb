@@ -141,7 +141,7 @@ Public Class FormThumbnail
                    ' The form is registered before loading, so it is still disposed with this
                    ' form if LoadPictureFromFile throws.
                    disposeme_.Add(frm)
-                   ie.LoadPictureFromFile(gstrDisplayedFile, thbImgFormat.thbAllFormats)
+                   ie.LoadPictureFromFile(gstrDisplayedFile, thbImgFormat.Automatic)
                    ie.InterfaceITHBViewLayer.Name = "THBImage thumb"
                    frm.AssignImage(ie)
                    frm.Show()

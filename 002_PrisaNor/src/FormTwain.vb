@@ -282,7 +282,7 @@ Public Class FormTwain
             dnaImage.Size = overall
 
             Dim img As THB.THBImageEdit
-            For i = 0 To twain.NumAcquisitions - 1
+            For i = 0 To twain.GetNumAcquisitions() - 1
                 For j = 0 To twain.GetNumAcquiredImages(i) - 1
                     img = imgtwain.GetAcquiredImage(i, j)
                     ' PackBits is set on every page image before it is stored, whichever format
@@ -300,9 +300,9 @@ Public Class FormTwain
             If pdf Then
                 ' Set Metainformation. If you don't do this, strings are empty and page format has predefined values
                 Call img.FileFormatSettings.PDFSettings("THBImage", Date.Now.ToString(), "THBComponentware", "THBImage", strFile, strFile, "PDF, Picture")
-                img.SavePictureMultiToFile(dnaImage, strFile, THB.thbImgFormat.thbIMG_FORMAT_PDF, append)
+                img.SavePictureMultiToFile(dnaImage, strFile, THB.thbImgFormat.PDF, append)
             Else
-                img.SavePictureMultiToFile(dnaImage, strFile, THB.thbImgFormat.thbIMG_FORMAT_TIFF, append)
+                img.SavePictureMultiToFile(dnaImage, strFile, THB.thbImgFormat.TIF, append)
             End If
             System.Windows.Forms.MessageBox.Show("Saved " + overall.ToString() + " pictures into multipage tiff '" + strFile + "'!")
         Catch ex As System.Exception

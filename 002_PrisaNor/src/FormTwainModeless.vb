@@ -25,7 +25,7 @@ Partial Public Class FormTwainModeless
             imgtwain = New THB.THBImageTwain()
             With (imgtwain.InterfaceITHBTwain)
                 .Init()
-                .AppInfoSet("5.0", "THBComponentware", "THBImage", "Scanning", THB.thbDTWAIN_Language.DLANG_ENGLISH_USA, THB.thbDTWAIN_Country.DCTRY_USA)
+                .AppInfoSet("5.0", "THBComponentware", "THBImage", "Scanning", THB.thbDTWAIN_Language.thbLANGUAGE_ENGLISH_USA, THB.thbDTWAIN_Country.thbCOUNTRY_USA)
                 AddHandler .AcquireCancelled, AddressOf OnAcquireCancelled
                 AddHandler .AcquireDone, AddressOf OnAcquireDone
                 AddHandler .AcquireFailed, AddressOf OnAcquireFailed
@@ -71,7 +71,7 @@ Partial Public Class FormTwainModeless
                 ' wired in the constructor.
                 .MsgNotify = True
                 .TwainModeModal = False
-                .AcquireBuffered(THB.thbDTWAIN_PixelType.TWPX_RGB, -1, THB.thbDTWAIN_Compression.TWCP_NONE, True, True)
+                .AcquireBuffered(THB.thbDTWAIN_PixelType.thbPT_RGB, -1, THB.thbDTWAIN_Compression.thbCT_NONE, True, True)
             End With
         Catch ex As Exception
             MessageBox.Show(ex.Message)
@@ -150,7 +150,7 @@ Partial Public Class FormTwainModeless
         Debug.WriteLine("OnProcessedDibFinal")
         ' Each final image opens in its own viewer, which shares the ViewSettings given to this
         ' form.
-        Dim img As THB.THBImageEdit = imgtwain.CurrentAcquiredImage
+        Dim img As THB.THBImageEdit = imgtwain.GetCurrentAcquiredImage()
         frm = New FormShow(vs_)
         ' Added before AssignImage and Show, so a viewer whose setup throws is still disposed with
         ' this form. Entries are never removed, so the list holds one viewer per finished scan

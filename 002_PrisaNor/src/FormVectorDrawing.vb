@@ -25,8 +25,8 @@ Partial Public Class FormVectorDrawing
         Try
             ' Global settings go first, so the options set below override them.
             Utils.ApplyGlobalSettingsToTHBView(thbView1, vs)
-            thbView1.Options.DrawingProvider = thbDrawingProvider.THB_DRAWING_GDI_PLUS
-            thbView1.Scroll.ViewAreaPosition = thbPosition.THB_BOTTOM
+            thbView1.Options.DrawingProvider = thbDrawingProvider.thbGDIP
+            thbView1.Scroll.ViewAreaPosition = thbPosition.PICPOS_CD
             thbView1.Scroll.Enabled = True
             thbView1.PreviewScrollWindow.Enabled = True
             thbView1.PopupMenu.Enabled = True
@@ -37,15 +37,15 @@ Partial Public Class FormVectorDrawing
             '
             ' Configure some styles
             '
-            thbView1.Styles.CommandsStyle = vf.CreateTHBGeometryStyle("Command", vf.CreateTHBPenGeometryStyle(thbPenStyle.THB_PEN_SOLID, 2.0, Utils.RGB(255, 204, 51), 0), vf.CreateTHBBrushGeometryStyle1(thbFillStyle.THB_BRUSH_SOLID, Utils.RGB(255, 204, 51), thbGradientMode.THB_GM_VERTICAL_TO_CENTER, 0), vf.CreateTHBFontGeometryStyle1(10.0, "Arial"))
+            thbView1.Styles.CommandsStyle = vf.CreateTHBGeometryStyle("Command", vf.CreateTHBPenGeometryStyle(thbPenStyle.thbPenStyleSolid, 2.0, Utils.RGB(255, 204, 51), 0), vf.CreateTHBBrushGeometryStyle1(thbFillStyle.thbFillSolid, Utils.RGB(255, 204, 51), thbGradientMode.THB_GM_VERTICAL_TO_CENTER, 0), vf.CreateTHBFontGeometryStyle1(10.0, "Arial"))
             thbView1.Styles.CommandsStyle.BackgroundColor = Utils.RGB(255, 255, 255)
-            thbView1.Styles.SnapStyle = vf.CreateTHBGeometryStyle("Snap", vf.CreateTHBPenGeometryStyle(thbPenStyle.THB_PEN_SOLID, 1.0, Utils.RGB(255, 51, 0), 0), vf.CreateTHBBrushGeometryStyle1(thbFillStyle.THB_BRUSH_SOLID, Utils.RGB(255, 51, 0), thbGradientMode.THB_GM_VERTICAL_TO_CENTER, 0), vf.CreateTHBFontGeometryStyle1(10.0, "Arial"))
+            thbView1.Styles.SnapStyle = vf.CreateTHBGeometryStyle("Snap", vf.CreateTHBPenGeometryStyle(thbPenStyle.thbPenStyleSolid, 1.0, Utils.RGB(255, 51, 0), 0), vf.CreateTHBBrushGeometryStyle1(thbFillStyle.thbFillSolid, Utils.RGB(255, 51, 0), thbGradientMode.THB_GM_VERTICAL_TO_CENTER, 0), vf.CreateTHBFontGeometryStyle1(10.0, "Arial"))
             thbView1.Styles.SnapStyle.BackgroundColor = Utils.RGB(255, 255, 255)
             thbView1.Styles.SnapStyle.Opacity = 40.0
-            thbView1.Styles.SelectionStyle = vf.CreateTHBGeometryStyle("Selection", vf.CreateTHBPenGeometryStyle(thbPenStyle.THB_PEN_SOLID, 2.0, Utils.RGB(255, 179, 0), 0), vf.CreateTHBBrushGeometryStyle1(thbFillStyle.THB_BRUSH_SOLID, Utils.RGB(255, 179, 0), thbGradientMode.THB_GM_VERTICAL_TO_CENTER, 0), vf.CreateTHBFontGeometryStyle1(10.0, "Arial"))
+            thbView1.Styles.SelectionStyle = vf.CreateTHBGeometryStyle("Selection", vf.CreateTHBPenGeometryStyle(thbPenStyle.thbPenStyleSolid, 2.0, Utils.RGB(255, 179, 0), 0), vf.CreateTHBBrushGeometryStyle1(thbFillStyle.thbFillSolid, Utils.RGB(255, 179, 0), thbGradientMode.THB_GM_VERTICAL_TO_CENTER, 0), vf.CreateTHBFontGeometryStyle1(10.0, "Arial"))
             thbView1.Styles.SelectionStyle.BackgroundColor = Utils.RGB(255, 255, 255)
             thbView1.Styles.SelectionStyle.Opacity = 40.0
-            thbView1.Styles.HighlightStyle = vf.CreateTHBGeometryStyle("Highlight", vf.CreateTHBPenGeometryStyle(thbPenStyle.THB_PEN_SOLID, 10.0, Utils.RGB(204, 255, 0), 0), vf.CreateTHBBrushGeometryStyle1(thbFillStyle.THB_BRUSH_SOLID, Utils.RGB(204, 255, 0), thbGradientMode.THB_GM_VERTICAL_TO_CENTER, 0), vf.CreateTHBFontGeometryStyle1(10.0, "Arial"))
+            thbView1.Styles.HighlightStyle = vf.CreateTHBGeometryStyle("Highlight", vf.CreateTHBPenGeometryStyle(thbPenStyle.thbPenStyleSolid, 10.0, Utils.RGB(204, 255, 0), 0), vf.CreateTHBBrushGeometryStyle1(thbFillStyle.thbFillSolid, Utils.RGB(204, 255, 0), thbGradientMode.THB_GM_VERTICAL_TO_CENTER, 0), vf.CreateTHBFontGeometryStyle1(10.0, "Arial"))
             thbView1.Styles.HighlightStyle.BackgroundColor = Utils.RGB(255, 255, 255)
             thbView1.Styles.HighlightStyle.Opacity = 40.0
 
@@ -57,34 +57,34 @@ Partial Public Class FormVectorDrawing
             uif.ScrollBars = True
             uif.PreviewScrollButton = True
             uif.ProgressBar = True
-            uif.AddButton(thbViewButton.THB_BTN_DISTANCE_TOOL, thbControlAlign.THB_RIGHT)
-            uif.AddButton(thbViewButton.THB_BTN_EDIT_DELETE, thbControlAlign.THB_RIGHT)
-            uif.AddButton(thbViewButton.THB_BTN_EDIT_INSERT_PICTURE, thbControlAlign.THB_RIGHT)
-            uif.AddButton(thbViewButton.THB_BTN_EDIT_POINT, thbControlAlign.THB_RIGHT)
-            uif.AddButton(thbViewButton.THB_BTN_EDIT_REGION, thbControlAlign.THB_RIGHT)
-            uif.AddButton(thbViewButton.THB_BTN_EDIT_LINE, thbControlAlign.THB_RIGHT)
-            uif.AddButton(thbViewButton.THB_BTN_EDIT_VERTEX, thbControlAlign.THB_RIGHT)
-            uif.AddButton(thbViewButton.THB_BTN_EDIT_COPY, thbControlAlign.THB_RIGHT)
+            uif.AddButton(thbViewButton.THB_BTN_DISTANCE_TOOL, thbControlAlign.thbAlignRight)
+            uif.AddButton(thbViewButton.THB_BTN_EDIT_DELETE, thbControlAlign.thbAlignRight)
+            uif.AddButton(thbViewButton.THB_BTN_EDIT_INSERT_PICTURE, thbControlAlign.thbAlignRight)
+            uif.AddButton(thbViewButton.THBBTN_DRAWPOINT, thbControlAlign.thbAlignRight)
+            uif.AddButton(thbViewButton.THBBTN_DRAWPOLY, thbControlAlign.thbAlignRight)
+            uif.AddButton(thbViewButton.THB_BTN_EDIT_LINE, thbControlAlign.thbAlignRight)
+            uif.AddButton(thbViewButton.THB_BTN_EDIT_VERTEX, thbControlAlign.thbAlignRight)
+            uif.AddButton(thbViewButton.THB_BTN_EDIT_COPY, thbControlAlign.thbAlignRight)
             thbView1.PopupMenu.AddMenu("", thbViewMenuEntry.THB_POPUP_DISTANCE_CLEAR_ALL)
             thbView1.PopupMenu.AddMenu("", thbViewMenuEntry.THB_POPUP_DISTANCE_CLEAR)
-            uif.AddButton(thbViewButton.THB_BTN_EDIT_DISTANCE, thbControlAlign.THB_BOTTOM)
+            uif.AddButton(thbViewButton.THB_BTN_DISTANCE_TOOL, thbControlAlign.thbAlignBottom)
             ' Buttons and menu entries added above appear only after the interface is rebuilt.
             uif.Recreate()
 
             '
             ' create some styles
             '
-            styPoint_ = vf.CreateTHBGeometryStyle1("Point", vf.CreateTHBPenGeometryStyle(thbPenStyle.THB_PEN_SOLID, 10.0, Utils.RGB(128, 0, 0), 0), vf.CreateTHBBrushGeometryStyle1(thbFillStyle.THB_BRUSH_SOLID, Utils.RGB(80, 0, 0), thbGradientMode.THB_GM_HORIZONTAL_TO_LEFT, 0))
+            styPoint_ = vf.CreateTHBGeometryStyle1("Point", vf.CreateTHBPenGeometryStyle(thbPenStyle.thbPenStyleSolid, 10.0, Utils.RGB(128, 0, 0), 0), vf.CreateTHBBrushGeometryStyle1(thbFillStyle.thbFillSolid, Utils.RGB(80, 0, 0), thbGradientMode.THB_GM_HORIZONTAL_TO_LEFT, 0))
             styPoint_.BackgroundColor = Utils.RGB(255, 255, 255)
             ' Pen only, with no brush, so plain shapes are drawn as outlines.
-            styShape_ = vf.CreateTHBGeometryStyle2("Shape", vf.CreateTHBPenGeometryStyle(thbPenStyle.THB_PEN_SOLID, 2.0, Utils.RGB(224, 224, 0), 0))
+            styShape_ = vf.CreateTHBGeometryStyle2("Shape", vf.CreateTHBPenGeometryStyle(thbPenStyle.thbPenStyleSolid, 2.0, Utils.RGB(224, 224, 0), 0))
             styShape_.BackgroundColor = Utils.RGB(255, 255, 255)
-            styText_ = vf.CreateTHBGeometryStyle("Text", vf.CreateTHBPenGeometryStyle(thbPenStyle.THB_PEN_SOLID, 2.0, Utils.RGB(0, 0, 0), 0), vf.CreateTHBBrushGeometryStyle1(thbFillStyle.THB_BRUSH_SOLID, Utils.RGB(255, 255, 128), thbGradientMode.THB_GM_HORIZONTAL, 0), vf.CreateTHBFontGeometryStyle1(20.0, "Arial"))
-            styFilled_ = vf.CreateTHBGeometryStyle("Fill", vf.CreateTHBPenGeometryStyle(thbPenStyle.THB_PEN_SOLID, 2.0, Utils.RGB(102, 102, 0), 0), vf.CreateTHBBrushGeometryStyle1(thbFillStyle.THB_BRUSH_SOLID, Utils.RGB(102, 102, 0), thbGradientMode.THB_GM_HORIZONTAL_TO_LEFT, 0), vf.CreateTHBFontGeometryStyle1(10.0, "Arial"))
+            styText_ = vf.CreateTHBGeometryStyle("Text", vf.CreateTHBPenGeometryStyle(thbPenStyle.thbPenStyleSolid, 2.0, Utils.RGB(0, 0, 0), 0), vf.CreateTHBBrushGeometryStyle1(thbFillStyle.thbFillSolid, Utils.RGB(255, 255, 128), thbGradientMode.THB_GM_HORIZONTAL, 0), vf.CreateTHBFontGeometryStyle1(20.0, "Arial"))
+            styFilled_ = vf.CreateTHBGeometryStyle("Fill", vf.CreateTHBPenGeometryStyle(thbPenStyle.thbPenStyleSolid, 2.0, Utils.RGB(102, 102, 0), 0), vf.CreateTHBBrushGeometryStyle1(thbFillStyle.thbFillSolid, Utils.RGB(102, 102, 0), thbGradientMode.THB_GM_HORIZONTAL_TO_LEFT, 0), vf.CreateTHBFontGeometryStyle1(10.0, "Arial"))
             ' Hatched background in black behind the solid fill.
             styFilled_.BackgroundFillMode = thbFillBkMode.THB_FILL_BACKWARD_DIAGONAL
             styFilled_.BackgroundColor = Utils.RGB(0, 0, 0)
-            styFilledTransparent_ = vf.CreateTHBGeometryStyle1("Transparent", vf.CreateTHBPenGeometryStyle(thbPenStyle.THB_PEN_SOLID, 2.0, Utils.RGB(102, 102, 0), 0), vf.CreateTHBBrushGeometryStyle1(thbFillStyle.THB_BRUSH_SOLID, Utils.RGB(102, 102, 0), thbGradientMode.THB_GM_TRANSPARENT, 0))
+            styFilledTransparent_ = vf.CreateTHBGeometryStyle1("Transparent", vf.CreateTHBPenGeometryStyle(thbPenStyle.thbPenStyleSolid, 2.0, Utils.RGB(102, 102, 0), 0), vf.CreateTHBBrushGeometryStyle1(thbFillStyle.thbFillSolid, Utils.RGB(102, 102, 0), thbGradientMode.THB_GM_TRANSPARENT, 0))
             styFilledTransparent_.BackgroundFillMode = thbFillBkMode.THB_FILL_STANDARD
             styFilledTransparent_.BackgroundColor = Utils.RGB(0, 0, 0)
 
@@ -94,19 +94,19 @@ Partial Public Class FormVectorDrawing
             Dim img2 As THBImageStandard
             img = imgFact.CreateTHBImageStandard()
             img2 = imgFact.CreateTHBImageStandard()
-            img.LoadPictureFromFile(Utils.GetPictureDir() + "18.jpg", thbImgFormat.THB_FORMAT_UNKNOWN)
-            img2.LoadPictureFromFile(Utils.GetPictureDir() + "22.jpg", thbImgFormat.THB_FORMAT_UNKNOWN)
+            img.LoadPictureFromFile(Utils.GetPictureDir() + "18.jpg", thbImgFormat.Automatic)
+            img2.LoadPictureFromFile(Utils.GetPictureDir() + "22.jpg", thbImgFormat.Automatic)
             ' Both marker pictures keep their aspect ratio and are centred in the symbol area.
             img.KeepAspect = True
             img.StretchPic = thbStretch.THB_STRETCH_CENTER_FIT
             img2.KeepAspect = True
             img2.StretchPic = thbStretch.THB_STRETCH_CENTER_FIT
 
-            styPointSymbol_ = vf.CreateTHBGeometryStyle1("PointSymbol", vf.CreateTHBPenGeometryStyle(thbPenStyle.THB_PEN_SOLID, 30.0, Utils.RGB(128, 0, 0), 0), vf.CreateTHBBrushGeometryStyle1(thbFillStyle.THB_BRUSH_SOLID, Utils.RGB(80, 0, 0), thbGradientMode.THB_GM_HORIZONTAL_TO_LEFT, 0))
+            styPointSymbol_ = vf.CreateTHBGeometryStyle1("PointSymbol", vf.CreateTHBPenGeometryStyle(thbPenStyle.thbPenStyleSolid, 30.0, Utils.RGB(128, 0, 0), 0), vf.CreateTHBBrushGeometryStyle1(thbFillStyle.thbFillSolid, Utils.RGB(80, 0, 0), thbGradientMode.THB_GM_HORIZONTAL_TO_LEFT, 0))
             styPointSymbol_.BackgroundColor = Utils.RGB(255, 255, 255)
             ' Normal markers show 18.jpg; the highlighted style shows 22.jpg.
             styPointSymbol_.Pen.Symbol = img
-            styPointSymbolHighlighted_ = vf.CreateTHBGeometryStyle1("PointSymbolHighlight", vf.CreateTHBPenGeometryStyle(thbPenStyle.THB_PEN_SOLID, 30.0, Utils.RGB(128, 0, 0), 0), vf.CreateTHBBrushGeometryStyle1(thbFillStyle.THB_BRUSH_SOLID, Utils.RGB(80, 0, 0), thbGradientMode.THB_GM_HORIZONTAL_TO_LEFT, 0))
+            styPointSymbolHighlighted_ = vf.CreateTHBGeometryStyle1("PointSymbolHighlight", vf.CreateTHBPenGeometryStyle(thbPenStyle.thbPenStyleSolid, 30.0, Utils.RGB(128, 0, 0), 0), vf.CreateTHBBrushGeometryStyle1(thbFillStyle.thbFillSolid, Utils.RGB(80, 0, 0), thbGradientMode.THB_GM_HORIZONTAL_TO_LEFT, 0))
             styPointSymbolHighlighted_.BackgroundColor = Utils.RGB(255, 255, 255)
             styPointSymbolHighlighted_.Pen.Symbol = img2
 
@@ -137,7 +137,7 @@ Partial Public Class FormVectorDrawing
     Private Sub thbFileListBox1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles thbFileListBox1.SelectedIndexChanged
         Try
             Dim image As New THBImageEdit()
-            image.LoadPictureFromFile(thbFileListBox1.FileNameAndPath, thbImgFormat.THB_FORMAT_UNKNOWN)
+            image.LoadPictureFromFile(thbFileListBox1.FileNameAndPath, thbImgFormat.Automatic)
             Dim layer As THBViewLayer = image.InterfaceITHBViewLayer
             layer.Name = "Image"
             ' ClearAndAdd also drops the vector layer, so it is added again below; because vec_ is

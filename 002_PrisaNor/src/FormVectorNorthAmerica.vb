@@ -24,16 +24,16 @@ Partial Public Class FormVectorNorthAmerica
             thbView1.Options.DrawingProvider = thbDrawingProvider.thbDrawingProviderVectorEngine
 
             thbView1.Scroll.Enabled = True
-            thbView1.Scroll.ViewAreaPosition = thbPosition.thbPositionCenter
+            thbView1.Scroll.ViewAreaPosition = thbPosition.PICPOS_CC
             thbView1.PreviewScrollWindow.Enabled = True
             thbView1.PopupMenu.Enabled = True
             thbView1.PopupMenu.AddMenu("", thbViewMenuEntry.thbViewMenuEntrySeparator)
             thbView1.PopupMenu.Dirty = True
-            thbView1.UserInterface.AddButton(thbViewButton.thbViewButtonExtentsAll, thbControlAlign.thbControlAlignRight)
-            thbView1.UserInterface.AddButton(thbViewButton.thbViewButtonNavigation, thbControlAlign.thbControlAlignRight)
+            thbView1.UserInterface.AddButton(thbViewButton.thbViewButtonExtentsAll, thbControlAlign.thbAlignRight)
+            thbView1.UserInterface.AddButton(thbViewButton.thbViewButtonNavigation, thbControlAlign.thbAlignRight)
             thbView1.PopupMenu.AddMenu("", thbViewMenuEntry.thbViewMenuEntrySeparator)
             thbView1.PopupMenu.AddMenu("", thbViewMenuEntry.thbViewMenuEntryLayers)
-            thbView1.UserInterface.AddButton(thbViewButton.thbViewButtonVectorInfo, thbControlAlign.thbControlAlignRight)
+            thbView1.UserInterface.AddButton(thbViewButton.thbViewButtonVectorInfo, thbControlAlign.thbAlignRight)
             ' Recreate is called once, after all AddButton calls.
             thbView1.UserInterface.Recreate()
             ' A click within 20 screen pixels of a shape counts as a hit.
@@ -105,7 +105,7 @@ Partial Public Class FormVectorNorthAmerica
             ' One style object serves both the point and the text drawing of the label layer.
             Vector.DefaultStyles.TextStyle = LineStyle
             Vector.FileFormatSettings.SHPTextColumn = "NAME"
-            Vector.FileFormatSettings.SHPTextAlignment = thbPosition.thbPositionCenter
+            Vector.FileFormatSettings.SHPTextAlignment = thbPosition.PICPOS_CC
             ' This file is also loaded for the point layer above. The second copy draws the
             ' NAME column as centred text, so points and labels can be switched separately.
             Vector.LoadFromFile(GetPictureDir() & "NorthAmerica\Populated Places\pop_pnt.shp", thbVectorFormat.thbVectorFormatAutoDetect)

@@ -11,57 +11,57 @@ Public Class FormVectorViewing
             ' from vs.UseGdiPlus, so this form always draws with GDI+ whatever the setting says.
             Me.thbView1.Options.DrawingProvider = THB.thbDrawingProvider.thbGDIP
             Me.thbView1.Scroll.Enabled = True
-            Me.thbView1.Scroll.ViewAreaPosition = THB.thbPosition.thbPosCenterMiddle
+            Me.thbView1.Scroll.ViewAreaPosition = THB.thbPosition.PICPOS_CC
             Me.thbView1.PreviewScrollWindow.Enabled = True
             Me.thbView1.PopupMenu.Enabled = True
             ' A 20-pixel tolerance lets a click just outside a small region, such as Rhode Island
             ' or Delaware, still hit it.
             Me.thbView1.Selected.HitToleranceInScreenPixels = 20
-            Me.thbView1.UserInterface.AddButton(THB.thbViewButton.thbButtonZoomFit, THB.thbControlAlign.thbAlignRight)
+            Me.thbView1.UserInterface.AddButton(THB.thbViewButton.THBBTN_ZOOMFIT, THB.thbControlAlign.thbAlignRight)
             Me.thbView1.PopupMenu.AddMenu("", THB.thbViewMenuEntry.thbMenuNone)
             Me.thbView1.PopupMenu.AddMenu("", THB.thbViewMenuEntry.thbMenuEditGeometry)
-            Me.thbView1.UserInterface.AddButton(THB.thbViewButton.thbButtonInfo, THB.thbControlAlign.thbAlignBottom)
+            Me.thbView1.UserInterface.AddButton(THB.thbViewButton.thbViewButtonVectorInfo, THB.thbControlAlign.thbAlignBottom)
 
             ' Some global style information for commands and selection
             Me.thbView1.Styles.CommandsStyle = vf.CreateTHBGeometryStyle("Command", _
-                                                vf.CreateTHBPenGeometryStyle(THB.thbPenStyle.thbPenSolid, 2, Utils.RGB(0, 0, 255), 0), _
+                                                vf.CreateTHBPenGeometryStyle(THB.thbPenStyle.thbPenStyleSolid, 2, Utils.RGB(0, 0, 255), 0), _
                                                 vf.CreateTHBBrushGeometryStyle(Utils.RGB(0, 0, 0)), _
                                                 vf.CreateTHBFontGeometryStyle1(10.0, "Arial"))
             Me.thbView1.Styles.SelectionStyle = vf.CreateTHBGeometryStyle("Selection", _
-                                                vf.CreateTHBPenGeometryStyle(THB.thbPenStyle.thbPenSolid, 4, Utils.RGB(255, 102, 51), 0), _
-                                                vf.CreateTHBBrushGeometryStyle1(THB.thbFillStyle.thbFillSolid, Utils.RGB(255, 102, 51), THB.thbGradientMode.thbGradLinear, 0), _
+                                                vf.CreateTHBPenGeometryStyle(THB.thbPenStyle.thbPenStyleSolid, 4, Utils.RGB(255, 102, 51), 0), _
+                                                vf.CreateTHBBrushGeometryStyle1(THB.thbFillStyle.thbFillSolid, Utils.RGB(255, 102, 51), THB.thbGradientMode.THB_GM_HORIZONTAL, 0), _
                                                 vf.CreateTHBFontGeometryStyle1(10.0, "Arial"))
             Me.thbView1.Styles.SelectionStyle.BackgroundFillMode = THB.thbFillBkMode.thbFillBkForeground
             Me.thbView1.Styles.SelectionStyle.Opacity = 50
 
             ' Set default style
             styLabel = vf.CreateTHBGeometryStyle("Label", _
-                    vf.CreateTHBPenGeometryStyle(THB.thbPenStyle.thbPenSolid, 8, Utils.RGB(0, 0, 220), 0), _
+                    vf.CreateTHBPenGeometryStyle(THB.thbPenStyle.thbPenStyleSolid, 8, Utils.RGB(0, 0, 220), 0), _
                         vf.CreateTHBBrushGeometryStyle(Utils.RGB(254, 255, 255)), _
                             vf.CreateTHBFontGeometryStyle1(15, "Arial"))
 
             ' Set highlighting style
             styHighlightLabel = vf.CreateTHBGeometryStyle("HighLabel", _
-                    vf.CreateTHBPenGeometryStyle(THB.thbPenStyle.thbPenSolid, 1, Utils.RGB(0, 0, 255), 0), _
+                    vf.CreateTHBPenGeometryStyle(THB.thbPenStyle.thbPenStyleSolid, 1, Utils.RGB(0, 0, 255), 0), _
                         vf.CreateTHBBrushGeometryStyle(Utils.RGB(254, 255, 255)), _
                             vf.CreateTHBFontGeometryStyle1(15, "Arial"))
 
             ' Set default style
             styState = vf.CreateTHBGeometryStyle1("State", _
-                        vf.CreateTHBPenGeometryStyle(THB.thbPenStyle.thbPenSolid, 2, Utils.RGB(184, 138, 0), 0), _
-                            vf.CreateTHBBrushGeometryStyle1(THB.thbFillStyle.thbFillSolidOrHatchGradient, Utils.RGB(205, 204, 51), THB.thbGradientMode.thbGradHorizontal, 0))
+                        vf.CreateTHBPenGeometryStyle(THB.thbPenStyle.thbPenStyleSolid, 2, Utils.RGB(184, 138, 0), 0), _
+                            vf.CreateTHBBrushGeometryStyle1(THB.thbFillStyle.thbFillSolid, Utils.RGB(205, 204, 51), THB.thbGradientMode.THB_GM_HORIZONTAL, 0))
             styState.BackgroundColor = Utils.RGB(254, 255, 255)
             styState.Opacity = 50
 
             ' Set highlighting style
             styHighlightState = vf.CreateTHBGeometryStyle2("HighState", _
-            vf.CreateTHBPenGeometryStyle(THB.thbPenStyle.thbPenSolid, 10, Utils.RGB(184, 138, 0), 0))
+            vf.CreateTHBPenGeometryStyle(THB.thbPenStyle.thbPenStyleSolid, 10, Utils.RGB(184, 138, 0), 0))
 
             ' Create some Layers
             ' Some global image as background
             Dim lImage As THB.THBImageEdit
             lImage = New THB.THBImageEdit()
-            lImage.LoadPictureFromFile(Utils.GetPictureDir + "USSmall.jpg", THB.thbImgFormat.thbImgGuess)
+            lImage.LoadPictureFromFile(Utils.GetPictureDir + "USSmall.jpg", THB.thbImgFormat.Automatic)
             Dim lBackLayer As THB.THBViewLayer
             lBackLayer = lImage.InterfaceITHBViewLayer
             lBackLayer.Name = "Layer0"
@@ -135,7 +135,7 @@ Public Class FormVectorViewing
     ''' </summary>
     Private Sub AddOneStateLabel(ByVal layer As THB.THBLayer, ByVal text As String, ByVal coord As String)
         Dim lpts As THB.THBCoords3D = uf.CreateTHBCoords3D1(coord)
-        Dim lgeo As THB.THBGeometry = vf.CreateTHBTextGeometry3(lpts, text, THB.thbPosition.thbPosCenterMiddle, 0, Me.styLabel, regionNextId, "")
+        Dim lgeo As THB.THBGeometry = vf.CreateTHBTextGeometry3(lpts, text, THB.thbPosition.PICPOS_CC, 0, Me.styLabel, regionNextId, "")
         Dim lRegion As THB.THBRegion = vf.CreateTHBRegionGeometry1(lgeo, styHighlightLabel)
         regionNextId = regionNextId + 1
 
@@ -289,7 +289,7 @@ Public Class FormVectorViewing
         If (region.StringData <> "") Then
             MessageBox.Show(region.StringData + " clicked!")
         Else
-            If (region.Geometry.GeometryType = THB.thbGeometryType.thbTextGeometry) Then
+            If (region.Geometry.GeometryType = THB.thbGeometryType.THB_GEOMETRY_TEXT) Then
                 If (region.Geometry.Text <> "") Then
                     MessageBox.Show(region.Geometry.Text + " clicked!")
                 End If

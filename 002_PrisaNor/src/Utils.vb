@@ -132,7 +132,7 @@ Public Class Utils
                 Try
                     With pan.ClientRectangle
                         ieImage.DrawPicAligned(lHdc.ToInt64, THB.thbGraphicsUnit.thbUnitPixel, _
-                            .Left, .Top, .Right, .Bottom, True, THB.thbPosition.thbPosCenterMiddle, THB.thbStretch.thbStretchResize)
+                            .Left, .Top, .Right, .Bottom, True, THB.thbPosition.PICPOS_CC, THB.thbStretch.STRETCH_BOTH)
                     End With
                 Finally
                     lGraphics.ReleaseHdc(lHdc)
@@ -168,7 +168,7 @@ Public Class Utils
 
         Dim lImageList As THB.THBImageList
         lImageList = lImageStd.CreateTHBImageList(16, 16)
-        lImageList.LoadFromFile(GetPictureDir() + "EasyFrameSkin.png", THB.thbImgFormat.thbImgPNG)
+        lImageList.LoadFromFile(GetPictureDir() + "EasyFrameSkin.png", THB.thbImgFormat.PNG)
         lImageList.LoadCustomSizeMapFromFile(GetPictureDir() + "EasyFrameSkinMap.txt")
         view.UserInterface.SkinImageList = lImageList
 

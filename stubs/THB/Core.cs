@@ -141,22 +141,22 @@ namespace THB
     {
         PICPOS_LU = 0,
         PICPOS_CU = 1,
-        PICPOS_RU = 2, thbRightTop = 2,
+        PICPOS_RU = 2,
         PICPOS_LC = 3,
-        PICPOS_CC = 4, THBPOS_CENTER = 4, thbPosCenterMiddle = 4, thbPositionCenter = 4, Center = 4,
-        PICPOS_RC = 5, thbRightCenter = 5,
+        PICPOS_CC = 4,
+        PICPOS_RC = 5,
         PICPOS_LD = 6,
-        PICPOS_CD = 7, thbBottom = 7, THB_BOTTOM = 7, tbpBottom = 7,
-        PICPOS_RD = 8, thbBottomRight = 8,
+        PICPOS_CD = 7,
+        PICPOS_RD = 8,
     }
 
     public enum thbStretch
     {
-        STRETCH_NONE = 0, THBSTRETCH_NONE = 0,
+        STRETCH_NONE = 0,
         STRETCH_HORIZ = 1,
         STRETCH_VERT = 2,
-        STRETCH_BOTH = 3, THBSTRETCH_STRETCH = 3, thbStretchResize = 3,
-        thbBestFit = 4, thbStretchToFitNormal = 4,
+        STRETCH_BOTH = 3,
+        thbBestFit = 4,
         THBSTRETCH_IF_TOO_SMALL = 5,
         THB_STRETCH_CENTER_FIT = 6,
     }
@@ -173,14 +173,14 @@ namespace THB
 
     public enum thbControlAlign
     {
-        thbAlignBottom = 0, THB_BOTTOM = 0, THBALIGN_BOTTOM_CLIENT = 0,
-        thbAlignRight = 1, THB_RIGHT = 1, thbControlAlignRight = 1,
+        thbAlignBottom = 0,
+        thbAlignRight = 1,
         THBALIGN_TOP_CLIENT = 2, thbRightTop = 3,
     }
 
     public enum thbGraphicsUnit
     {
-        thbUnitPixel = 0, UNIT_PIXEL = 0,
+        thbUnitPixel = 0,
     }
 
     /// <summary>Maps world coordinates of the view to screen pixels and back.</summary>

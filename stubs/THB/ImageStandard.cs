@@ -61,7 +61,7 @@ namespace THB
 
         // ---- loading ----
 
-        public void LoadPictureFromFile(string file, thbImgFormat format = thbImgFormat.Auto, int flags = 0)
+        public void LoadPictureFromFile(string file, thbImgFormat format = thbImgFormat.Automatic, int flags = 0)
         {
             LoadFromBytes(File.ReadAllBytes(Paths.Fix(file)), Path.GetExtension(Paths.Fix(file)));
         }

@@ -11,27 +11,26 @@ namespace THB
         GIF = 2,
         PCX = 3,
         JPG = 4,
-        TIF = 5, thbIMG_FORMAT_TIFF = 5,
-        PNG = 6, thbImgPNG = 6,
+        TIF = 5,
+        PNG = 6,
         TGA = 7,
         PSD = 8,
-        PDF = 9, thbIMG_FORMAT_PDF = 9,
-        Auto = 255, Automatic = 255, THBIMG_AUTO = 255, PICTURE_UNKNOWN = 255, THB_FORMAT_UNKNOWN = 255, Unknown = 255,
-        ifUnknown = 255, thbAllFormats = 255, thbImgGuess = 255, thbNotDefined = 255, thbUnknownFmt = 255,
+        PDF = 9,
+        Automatic = 255,
     }
 
     public enum thbBitsPerPixel
     {
-        BPP_1 = 1, thbBitsPerPixel1 = 1,
-        BPP_8 = 8, thbBitsPerPixel8 = 8,
-        BPP_24 = 24, Bpp24 = 24,
+        BPP_1 = 1,
+        BPP_8 = 8,
+        BPP_24 = 24,
     }
 
     public enum thbDither
     {
-        NO_DITHER = 0, None = 0,
+        NO_DITHER = 0,
         ORDERED_DITHER = 1,
-        FLOYDSTEINBERG_DITHER = 2, FloydSteinberg = 2,
+        FLOYDSTEINBERG_DITHER = 2,
     }
 
     public enum thbTIFFCompression { NONE = 0, LZW = 1, JPEG = 2, CCITT_G4_FAX_2D = 3, thbTIFF_CT_PACKBITS = 4 }

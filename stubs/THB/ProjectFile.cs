@@ -10,8 +10,8 @@ namespace THB
         internal THBViewLayer CreateLayer(string name, string source, THBWebRequest wr, THBRectd world)
         {
             var image = new THBImageEdit();
-            if (wr != null) image.LoadPictureFromUrl(wr, source, thbImgFormat.thbNotDefined, 0);
-            else image.LoadPictureFromFile(source, thbImgFormat.thbNotDefined, 0);
+            if (wr != null) image.LoadPictureFromUrl(wr, source, thbImgFormat.Automatic, 0);
+            else image.LoadPictureFromFile(source, thbImgFormat.Automatic, 0);
             THBViewLayer layer = image.InterfaceITHBViewLayer;
             layer.Name = name;
             layer.WorldCoordinates = world;

@@ -14,27 +14,27 @@ namespace THB
     {
         THBBTN_ZOOMIN = 0,
         THBBTN_ZOOMOUT = 1,
-        THBBTN_ZOOMFIT = 2, thbButtonZoomFit = 2,
+        THBBTN_ZOOMFIT = 2,
         THBBTN_ZOOMACTUAL = 3,
         THBBTN_FULLSCREEN = 4,
         thbViewButtonExtentsAll = 5,
-        THBBTN_DRAWPOINT = 6, THB_BTN_EDIT_POINT = 6,
+        THBBTN_DRAWPOINT = 6,
         THBBTN_DRAWRECT = 7,
         THBBTN_DRAWELLIPSE = 8,
         THB_BTN_EDIT_LINE = 9,
-        THBBTN_DRAWPOLY = 10, THB_BTN_EDIT_REGION = 10,
+        THBBTN_DRAWPOLY = 10,
         THBBTN_DRAWPOLYLINE = 11,
         THBBTN_DRAWFREEHAND = 12,
         THB_BTN_EDIT_DELETE = 13,
         THB_BTN_EDIT_COPY = 14,
         THB_BTN_EDIT_VERTEX = 15,
         THB_BTN_EDIT_INSERT_PICTURE = 16,
-        THB_BTN_DISTANCE_TOOL = 17, THB_BTN_EDIT_DISTANCE = 17,
+        THB_BTN_DISTANCE_TOOL = 17,
         thbCapture = 18,
         thbSaveAs = 19,
         thbViewButtonProjects = 20,
         thbViewButtonNavigation = 21,
-        thbViewButtonVectorInfo = 22, thbButtonInfo = 22,
+        thbViewButtonVectorInfo = 22,
         THBBTN_DRAWLINE = 23,
     }
 
@@ -52,7 +52,7 @@ namespace THB
 
     public enum thbHardwareProvider { thbGDI = 0, thbDirectX = 1 }
 
-    public enum thbDrawingProvider { thbAPI = 0, thbGDIP = 1, THB_DRAWING_GDI_PLUS = 1, thbDrawingProviderVectorEngine = 2 }
+    public enum thbDrawingProvider { thbAPI = 0, thbGDIP = 1, thbDrawingProviderVectorEngine = 2 }
 
     /// <summary>The Windows MK_ flags of the mouse buttons and keys held: 1 left, 2 right, 4 Shift, 8 Ctrl, 16 middle.</summary>
     [Flags]

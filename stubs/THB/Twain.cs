@@ -174,7 +174,6 @@ namespace THB
 
         /// <summary>Acquisitions of the last acquire call (one per scan started from the source).</summary>
         public int GetNumAcquisitions() { return acquisitions_.Count; }
-        public int NumAcquisitions { get { return GetNumAcquisitions(); } }
         public int GetNumAcquiredImages(int acquisition) { return Acquisition(acquisition).Count; }
 
         /// <summary>The values of the page in transfer (from TransferReady to TransferDone).</summary>
@@ -491,7 +490,6 @@ namespace THB
         public THBTwain InterfaceITHBTwain { get { return twain_; } }
         public THBImageEdit GetAcquiredImage(int acquisition, int page) { return Picture(twain_.Acquired(acquisition, page)); }
         public THBImageEdit GetCurrentAcquiredImage() { return Picture(twain_.Current); }
-        public THBImageEdit CurrentAcquiredImage { get { return GetCurrentAcquiredImage(); } }
         /// <summary>Stops the pages of a modeless acquisition that have not arrived yet.</summary>
         public override void Dispose() { twain_.Stop(); }
         private static THBImageEdit Picture(Bitmap page) { return new THBImageEdit { Bitmap = (Bitmap)page.Clone() }; }

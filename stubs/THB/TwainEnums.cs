@@ -3,16 +3,16 @@ using System;
 
 namespace THB
 {
-    public enum thbDTWAIN_Language { thbLANGUAGE_ENGLISH_USA = 13, DLANG_ENGLISH_USA = 13 }
+    public enum thbDTWAIN_Language { thbLANGUAGE_ENGLISH_USA = 13 }
 
-    public enum thbDTWAIN_Country { thbCOUNTRY_USA = 1, DCTRY_USA = 1 }
+    public enum thbDTWAIN_Country { thbCOUNTRY_USA = 1 }
 
     public enum thbDTWAIN_Area { thbAREA_INCH = 0 }
 
     /// <summary>TWAIN pixel types; DEFAULT takes the source's current ICAP_PIXELTYPE.</summary>
-    public enum thbDTWAIN_PixelType { thbPT_DEFAULT = 1000, thbPT_BW = 0, thbPT_GRAY = 1, thbPT_RGB = 2, TWPX_RGB = 2 }
+    public enum thbDTWAIN_PixelType { thbPT_DEFAULT = 1000, thbPT_BW = 0, thbPT_GRAY = 1, thbPT_RGB = 2 }
 
-    public enum thbDTWAIN_Compression { thbCT_NONE = 0, TWCP_NONE = 0 }
+    public enum thbDTWAIN_Compression { thbCT_NONE = 0 }
 
     public enum thbDTWAIN_Filetransfer { thbFT_TARGA = 9 }
 

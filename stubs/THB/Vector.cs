@@ -77,7 +77,7 @@ namespace THB
     {
         /// <summary>When set, each point of a shapefile becomes the text of this attribute column.</summary>
         public string SHPTextColumn { get; set; } = "";
-        public thbPosition SHPTextAlignment { get; set; } = thbPosition.thbPosCenterMiddle;
+        public thbPosition SHPTextAlignment { get; set; } = thbPosition.PICPOS_CC;
     }
 
     /// <summary>A vector drawing: layers of geometries in world coordinates.</summary>

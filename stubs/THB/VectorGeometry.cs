@@ -7,7 +7,7 @@ namespace THB
 {
     public enum thbPenStyle
     {
-        THB_PEN_SOLID = 0, thbPenSolid = 0, thbPenStyleSolid = 0,
+        thbPenStyleSolid = 0,
         thbPenStyleDot = 1,
         thbPenStyleNull = 2,
     }
@@ -15,7 +15,7 @@ namespace THB
     public enum thbFillStyle
     {
         /// <summary>A fill: solid, hatched or a gradient as the style's gradient mode and background fill mode say.</summary>
-        THB_BRUSH_SOLID = 0, thbFillSolid = 0, thbFillSolidOrHatchGradient = 0,
+        thbFillSolid = 0,
         thbFillStyleTransparent = 1,
     }
 
@@ -23,7 +23,7 @@ namespace THB
     public enum thbGradientMode
     {
         thbGradientModeNoGradient = 0,
-        THB_GM_HORIZONTAL = 1, thbGradHorizontal = 1, thbGradLinear = 1,
+        THB_GM_HORIZONTAL = 1,
         THB_GM_HORIZONTAL_TO_LEFT = 2,
         THB_GM_VERTICAL_TO_CENTER = 3,
         THB_GM_TRANSPARENT = 4,
@@ -41,7 +41,7 @@ namespace THB
         THB_GEOMETRY_POINT = 1,
         THB_GEOMETRY_LINE = 2,
         THB_GEOMETRY_POLYGON = 3,
-        THB_GEOMETRY_TEXT = 4, thbTextGeometry = 4,
+        THB_GEOMETRY_TEXT = 4,
         THB_GEOMETRY_REGION = 5,
     }
 
@@ -57,7 +57,7 @@ namespace THB
     public class THBGeometry : THBObject
     {
         internal readonly List<THBCoords3D> Parts = new List<THBCoords3D>();
-        internal thbPosition Alignment = thbPosition.thbPosCenterMiddle;
+        internal thbPosition Alignment = thbPosition.PICPOS_CC;
         internal double Angle;
 
         internal THBGeometry(thbGeometryType type) { GeometryType = type; }
@@ -172,7 +172,7 @@ namespace THB
 
         public THBBrushGeometryStyle CreateTHBBrushGeometryStyle(int color)
         {
-            return CreateTHBBrushGeometryStyle1(thbFillStyle.THB_BRUSH_SOLID, color, thbGradientMode.thbGradientModeNoGradient, 0);
+            return CreateTHBBrushGeometryStyle1(thbFillStyle.thbFillSolid, color, thbGradientMode.thbGradientModeNoGradient, 0);
         }
 
         public THBBrushGeometryStyle CreateTHBBrushGeometryStyle1(thbFillStyle fill, int color, thbGradientMode gradient, int angle)

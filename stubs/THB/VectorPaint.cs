@@ -10,7 +10,7 @@ namespace THB
         /// <summary>A black line, no fill: for geometries without any style.</summary>
         internal static readonly THBGeometryStyle Plain = new THBGeometryStyle
         {
-            Pen = new THBPenGeometryStyle { Style = thbPenStyle.THB_PEN_SOLID, Width = 1, Color = unchecked((int)0xFF000000) },
+            Pen = new THBPenGeometryStyle { Style = thbPenStyle.thbPenStyleSolid, Width = 1, Color = unchecked((int)0xFF000000) },
         };
 
         private static readonly Graphics measure_ = Graphics.FromImage(new Bitmap(1, 1));

@@ -36,12 +36,12 @@ Public Class VectorTests
         Dim f = Open(Function() New FormVectorDrawing(New ViewSettings(False, True)))
         f.cbFill.Checked = True
         f.tbRegionUrl.Text = url
-        Press(f.thbView1, thbViewButton.THB_BTN_EDIT_REGION)
+        Press(f.thbView1, thbViewButton.THBBTN_DRAWPOLY)
         For Each p In {New Point(40, 40), New Point(200, 40), New Point(120, 200)}
             Click(f.thbView1, p)
         Next
         Click(f.thbView1, New Point(120, 200), 2)
-        Press(f.thbView1, thbViewButton.THB_BTN_EDIT_REGION)
+        Press(f.thbView1, thbViewButton.THBBTN_DRAWPOLY)
         Return f
     End Function
 
@@ -100,7 +100,7 @@ Public Class VectorTests
     Public Sub Viewing_InfoTool_NamesTheShapeUnderTheMouse()
         Ui.Run(Sub()
                    Dim f = Open(Function() New FormVectorViewing(New ViewSettings(False, True)))
-                   Press(f.thbView1, thbViewButton.thbButtonInfo)
+                   Press(f.thbView1, thbViewButton.thbViewButtonVectorInfo)
                    Dim texts = Ui.CaptureMessages(Sub() Click(f.thbView1, At(f.thbView1, 600, -700)))
                    Assert.Equal({"Layer 'States': polygon 40 'Texas'"}, texts.ToArray())
                    f.Close()
@@ -158,7 +158,7 @@ Public Class VectorTests
         Ui.Run(Sub()
                    Dim f = Open(Function() New FormVectorDrawing(New ViewSettings(False, True)))
                    f.cbUseMarkerImage.Checked = True
-                   Press(f.thbView1, thbViewButton.THB_BTN_EDIT_POINT)
+                   Press(f.thbView1, thbViewButton.THBBTN_DRAWPOINT)
                    Click(f.thbView1, New Point(100, 100))
                    ' 18.jpg is plain orange.
                    Dim c = Shot(f.thbView1).GetPixel(100, 100)

@@ -182,7 +182,7 @@ Public Class ViewTests
                    Dim f = Open(Function() New FormBrowser(New ViewSettings(False, True)))
                    Dim v = f.thbView1
                    Dim img As New THBImageEdit()
-                   img.LoadPictureFromFile(Utils.GetPictureDir() & "bmw-z_01.jpg", thbImgFormat.Unknown)
+                   img.LoadPictureFromFile(Utils.GetPictureDir() & "bmw-z_01.jpg", thbImgFormat.Automatic)
                    v.Layers.ClearAndAdd(img.InterfaceITHBViewLayer)
                    v.Zoom.Factor = 100
                    Press(v, thbViewButton.THBBTN_ZOOMIN)
@@ -355,12 +355,12 @@ Public Class ViewTests
         Dim f = Open(Function() New FormVectorDrawing(New ViewSettings(False, True)))
         f.cbFill.Checked = True
         Dim v = f.thbView1
-        Press(v, thbViewButton.THB_BTN_EDIT_REGION)
+        Press(v, thbViewButton.THBBTN_DRAWPOLY)
         For Each p In {New Point(40, 40), New Point(200, 40), New Point(120, 200)}
             Click(v, p)
         Next
         Click(v, New Point(120, 200), 2)
-        Press(v, thbViewButton.THB_BTN_EDIT_REGION)
+        Press(v, thbViewButton.THBBTN_DRAWPOLY)
         Return f
     End Function
 
