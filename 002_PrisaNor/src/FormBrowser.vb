@@ -68,8 +68,8 @@ Public Class FormBrowser
         With thbView1.UserInterface
             ' Zoom buttons go to the bottom-aligned strip and drawing tools to the top-aligned
             ' one.
-            Dim bonleft As thbControlAlign = thbControlAlign.thbAlignBottom
-            Dim bonright As thbControlAlign = thbControlAlign.THBALIGN_TOP_CLIENT
+            Dim alignBottom As thbControlAlign = thbControlAlign.thbAlignBottom
+            Dim alignTop As thbControlAlign = thbControlAlign.thbAlignTop
 
             .Enabled = True
             .OverlapImage = False
@@ -77,19 +77,19 @@ Public Class FormBrowser
             ' Clearing first leaves the strip with exactly the buttons added below.
             .Clear()
 
-            .AddButton(thbViewButton.THBBTN_ZOOMIN, bonleft) 'In left
-            .AddButton(thbViewButton.THBBTN_ZOOMOUT, bonleft) 'In left
-            .AddButton(thbViewButton.THBBTN_ZOOMFIT, bonleft) 'In left
-            .AddButton(thbViewButton.THBBTN_ZOOMACTUAL, bonleft) 'In left
-            .AddButton(thbViewButton.THBBTN_FULLSCREEN, bonleft) 'In left
+            .AddButton(thbViewButton.THBBTN_ZOOMIN, alignBottom)
+            .AddButton(thbViewButton.THBBTN_ZOOMOUT, alignBottom)
+            .AddButton(thbViewButton.THBBTN_ZOOMFIT, alignBottom)
+            .AddButton(thbViewButton.THBBTN_ZOOMACTUAL, alignBottom)
+            .AddButton(thbViewButton.THBBTN_FULLSCREEN, alignBottom)
 
-            .AddButton(thbViewButton.THBBTN_DRAWPOINT, bonright) 'In right
-            .AddButton(thbViewButton.THBBTN_DRAWRECT, bonright) 'In right
-            .AddButton(thbViewButton.THBBTN_DRAWELLIPSE, bonright) 'In right
-            .AddButton(thbViewButton.THBBTN_DRAWLINE, bonright) 'In right
-            .AddButton(thbViewButton.THBBTN_DRAWPOLY, bonright) 'In right
-            .AddButton(thbViewButton.THBBTN_DRAWPOLYLINE, bonright) 'In right
-            .AddButton(thbViewButton.THBBTN_DRAWFREEHAND, bonright) 'In right
+            .AddButton(thbViewButton.THBBTN_DRAWPOINT, alignTop)
+            .AddButton(thbViewButton.THBBTN_DRAWRECT, alignTop)
+            .AddButton(thbViewButton.THBBTN_DRAWELLIPSE, alignTop)
+            .AddButton(thbViewButton.THBBTN_DRAWLINE, alignTop)
+            .AddButton(thbViewButton.THBBTN_DRAWPOLY, alignTop)
+            .AddButton(thbViewButton.THBBTN_DRAWPOLYLINE, alignTop)
+            .AddButton(thbViewButton.THBBTN_DRAWFREEHAND, alignTop)
 
             .RecreateIfRequired()
         End With

@@ -37,8 +37,8 @@ Public Class FormShow
                End If
                ThbView1.PopupMenu.AddMenu("", thbViewMenuEntry.thbMenuCapture)
                ThbView1.PopupMenu.AddMenu("", thbViewMenuEntry.thbMenuWebCapture)
-               ThbView1.UserInterface.AddButton(thbViewButton.thbCapture, thbControlAlign.thbRightTop)
-               ThbView1.UserInterface.AddButton(thbViewButton.thbSaveAs, thbControlAlign.thbRightTop)
+               ThbView1.UserInterface.AddButton(thbViewButton.thbCapture, thbControlAlign.thbAlignRightTop)
+               ThbView1.UserInterface.AddButton(thbViewButton.thbSaveAs, thbControlAlign.thbAlignRightTop)
                ThbView1.UserInterface.Recreate()
                Dim wf As New THB.THBWebRequestFactory
                Dim wr As THB.THBWebRequest = wf.CreateTHBWebRequest

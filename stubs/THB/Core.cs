@@ -175,7 +175,7 @@ namespace THB
     {
         thbAlignBottom = 0,
         thbAlignRight = 1,
-        THBALIGN_TOP_CLIENT = 2, thbRightTop = 3,
+        thbAlignTop = 2, thbAlignRightTop = 3,
     }
 
     public enum thbGraphicsUnit

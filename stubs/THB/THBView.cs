@@ -189,7 +189,7 @@ namespace THB
                 Rectangle r = ClientRectangle;
                 if (UserInterface.Enabled && !UserInterface.OverlapImage)
                 {
-                    r = Rectangle.FromLTRB(r.Left, r.Top + UserInterface.Strip(thbControlAlign.THBALIGN_TOP_CLIENT),
+                    r = Rectangle.FromLTRB(r.Left, r.Top + UserInterface.Strip(thbControlAlign.thbAlignTop),
                         r.Right - UserInterface.Strip(thbControlAlign.thbAlignRight), r.Bottom - UserInterface.Strip(thbControlAlign.thbAlignBottom));
                 }
                 r.Width = Math.Max(1, r.Width);

@@ -199,7 +199,7 @@ namespace THB
             return strips_.TryGetValue(side, out size) ? size : 0;
         }
 
-        private static thbControlAlign Side(thbControlAlign a) { return a == thbControlAlign.thbRightTop ? thbControlAlign.thbAlignRight : a; }
+        private static thbControlAlign Side(thbControlAlign a) { return a == thbControlAlign.thbAlignRightTop ? thbControlAlign.thbAlignRight : a; }
 
         internal int ProgressHeight { get { return progress_ && ProgressBarControl.InterfaceITHBControl.Visible ? ProgressBarHeight : 0; } }
 
@@ -227,12 +227,12 @@ namespace THB
             }
             Rectangle c = view_.ClientRectangle;
             Func<thbControlAlign, List<Button>> on = side => controls_.Where((b, i) => Side(buttons_[i].Value) == side).ToList();
-            List<Button> top = on(thbControlAlign.THBALIGN_TOP_CLIENT), bottom = on(thbControlAlign.thbAlignBottom), right = on(thbControlAlign.thbAlignRight);
+            List<Button> top = on(thbControlAlign.thbAlignTop), bottom = on(thbControlAlign.thbAlignBottom), right = on(thbControlAlign.thbAlignRight);
             int t = Flow(top, c.Width, true, Point.Empty), bo = Flow(bottom, c.Width, true, Point.Empty);
             Flow(bottom, c.Width, true, new Point(0, c.Bottom - bo));
             int r = Flow(right, c.Height - t - bo, false, Point.Empty);
             Flow(right, c.Height - t - bo, false, new Point(c.Right - r, t));
-            strips_[thbControlAlign.THBALIGN_TOP_CLIENT] = t;
+            strips_[thbControlAlign.thbAlignTop] = t;
             strips_[thbControlAlign.thbAlignBottom] = bo;
             strips_[thbControlAlign.thbAlignRight] = r;
             foreach (Button b in controls_) b.Visible = enabled_;
