@@ -717,9 +717,9 @@ namespace THBImageDemoCs
         {
             try
             {
-                using (FormTwainModeless formPageTwainNonModal = new FormTwainModeless(GetViewSettings()))
+                using (FormTwainModeless formTwainModeless = new FormTwainModeless(GetViewSettings()))
                 {
-                    formPageTwainNonModal.ShowDialog();
+                    formTwainModeless.ShowDialog();
                 }
             }
             catch (Exception ex)
@@ -828,9 +828,9 @@ namespace THBImageDemoCs
                 this.Cursor = System.Windows.Forms.Cursors.WaitCursor;
                 try
                 {
-                    string listboxString = this.lbProjectFiles.SelectedItem.ToString();
+                    string projectFileName = this.lbProjectFiles.SelectedItem.ToString();
 
-                    using (FormShow formShow = new FormShow(Utils.GetPictureDir() + listboxString, Utils.GetApplicationDir() + "Log.txt"))
+                    using (FormShow formShow = new FormShow(Utils.GetPictureDir() + projectFileName, Utils.GetApplicationDir() + "Log.txt"))
                     {
                         formShow.ShowDialog();
                     }

@@ -63,9 +63,9 @@ Public Class FormAdvancedImgProc
             ' Same culture round trip as the shear default.
             tbLookUpVal.Text = (0.5).ToString
             Dim oCol As New Collections.Specialized.NameValueCollection()
-            oCol.Add("Default", (0).ToString)
-            oCol.Add("SmoothSimple", (4).ToString)
-            oCol.Add("Smooth", (1).ToString)
+            oCol.Add("Default", CInt(thbDrawMode.DEFAULT).ToString)
+            oCol.Add("SmoothSimple", CInt(thbDrawMode.SMOOTH_SIMPLE).ToString)
+            oCol.Add("Smooth", CInt(thbDrawMode.SMOOTH).ToString)
             ' colDrawMode must be assigned before the combo is filled, because setting
             ' SelectedIndex below raises SelectedIndexChanged, and that handler reads colDrawMode
             ' and ie1..ie3.
@@ -142,8 +142,6 @@ Public Class FormAdvancedImgProc
             Dim szTwips As THB.THBSize = ie.Cnv.PixelToTwipsImg(szImg)
             ' 1440 twips make an inch. For example, 4800 twips give 3.33 inch.
             Dim szInch As String = System.String.Format("{0:F}x{1:F}inch", szTwips.CX / 1440, szTwips.CY / 1440)
-            Dim iWidth As Integer = ie.Width
-            Dim iHeight As Integer = ie.Height
             Dim szHiMetric As THB.THBSize = ie.Cnv.PixelToHiMetricImg(szImg)
             ' HiMetric units are 0.01 mm, so 8467 HiMetric give 84.67 mm.
             Dim szMM As String = System.String.Format("{0:F}x{1:F}mm", szHiMetric.CX / 100, szHiMetric.CY / 100)
@@ -333,8 +331,8 @@ Public Class FormAdvancedImgProc
         Try
             ' Same rule as the interpolation combo: the text must be an exact thbFilterFunctions
             ' name.
-            Dim objFlt As THB.thbFilterFunctions = [Enum].Parse(GetType(THB.thbFilterFunctions), cbFilter.Text)
-            ie1.AdvancedImgProc.Filter.FilterIE(objFlt, ie2)
+            Dim flt As THB.thbFilterFunctions = [Enum].Parse(GetType(THB.thbFilterFunctions), cbFilter.Text)
+            ie1.AdvancedImgProc.Filter.FilterIE(flt, ie2)
         Catch ex As Exception
             MessageBox.Show(ex.Message)
         End Try
@@ -378,11 +376,11 @@ Public Class FormAdvancedImgProc
 
     Private Sub butThreshold_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butThreshold.Click
         Try
-            Dim iT1 As Integer = Integer.Parse(tbThresholdLT.Text)
-            Dim iT2 As Integer = Integer.Parse(tbThresholdGT.Text)
+            Dim iLowerThreshold As Integer = Integer.Parse(tbThresholdLT.Text)
+            Dim iUpperThreshold As Integer = Integer.Parse(tbThresholdGT.Text)
             ' Each limit is paired with its replacement value: the lower one with 0, the upper one
             ' with 255.
-            ie1.AdvancedImgProc.Thresholding.LessThanValGreaterThanVal(iT1, 0, iT2, 255)
+            ie1.AdvancedImgProc.Thresholding.LessThanValGreaterThanVal(iLowerThreshold, 0, iUpperThreshold, 255)
         Catch ex As Exception
             MessageBox.Show(ex.Message)
         End Try

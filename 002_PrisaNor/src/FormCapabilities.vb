@@ -126,7 +126,7 @@ Partial Class FormCapabilities
             Case thbArrayDataType.thbTwainArrayDouble ' 1 double
                 tbValue.Text = current.GetDoubleAt(0).ToString()
             Case thbArrayDataType.thbTwainArrayString ' 1 string
-                tbValue.Text = current.GetStringAt(0).ToString()
+                tbValue.Text = current.GetStringAt(0)
         End Select
     End Sub
 
@@ -138,16 +138,16 @@ Partial Class FormCapabilities
         Dim supportedop As thbDTWAIN_CapType
         Dim defaultOP As thbDTWAIN_CapType
         Dim currentValues As THBArrayAny
-        Dim rng1, rng2 As THBTwainRangeLong
-        Dim rng3 As THBTwainRangeDouble
+        Dim rngByte, rngLong As THBTwainRangeLong
+        Dim rngDouble As THBTwainRangeDouble
         Dim allValues As THBArrayAny
 
 
         ' Get all the 'GET type' operations supported by the capability
         supportedop = twain.GetCapOperations(cap.Id)
-        ' The operation chosen here decides what the Value box shows: with bit 2 set the current
-        ' value is read, otherwise the first element that a plain Get returns.
-        If ((supportedop And 2) = 2) Then
+        ' The operation chosen here decides what the Value box shows: with CAPGETCURRENT supported
+        ' the current value is read, otherwise the first element that a plain Get returns.
+        If ((supportedop And thbDTWAIN_CapType.thbDTWAIN_CAPGETCURRENT) = thbDTWAIN_CapType.thbDTWAIN_CAPGETCURRENT) Then
             defaultOP = thbDTWAIN_CapType.thbDTWAIN_CAPGETCURRENT
         Else
             defaultOP = thbDTWAIN_CapType.thbDTWAIN_CAPGET
@@ -163,17 +163,17 @@ Partial Class FormCapabilities
             currentValues = twain.CapValuesGet(cap.Id, thbDTWAIN_CapType.thbDTWAIN_CAPGET, thbDTWAIN_ContainerType.thbDTWAIN_CONTNONE)
             Select Case currentValues.DataType
                 Case thbArrayDataType.thbTwainArrayByte ' 1 byte
-                    rng1 = New THBTwainRangeLong()
-                    rng1.FromArray(currentValues.ArrayLong)
-                    FillFromRange(rng1)
+                    rngByte = New THBTwainRangeLong()
+                    rngByte.FromArray(currentValues.ArrayLong)
+                    FillFromRange(rngByte)
                 Case thbArrayDataType.thbTwainArrayLong ' 1 long
-                    rng2 = New THBTwainRangeLong()
-                    rng2.FromArray(currentValues.ArrayLong)
-                    FillFromRange(rng2)
+                    rngLong = New THBTwainRangeLong()
+                    rngLong.FromArray(currentValues.ArrayLong)
+                    FillFromRange(rngLong)
                 Case thbArrayDataType.thbTwainArrayDouble ' 1 double
-                    rng3 = New THBTwainRangeDouble()
-                    rng3.FromArray(currentValues.ArrayDouble)
-                    FillFromRange(rng3)
+                    rngDouble = New THBTwainRangeDouble()
+                    rngDouble.FromArray(currentValues.ArrayDouble)
+                    FillFromRange(rngDouble)
                 Case thbArrayDataType.thbTwainArrayString ' 1 string
                     ' Strings cannot form a range; this exception ends up in the message box of
                     ' lbCapabilities_SelectedIndexChanged.

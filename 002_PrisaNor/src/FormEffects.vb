@@ -140,14 +140,14 @@ Public Class FormEffects
             Dim sizeTwipsInch As THBSize = ie.Cnv.PixelToTwipsImg(size)
             ' A twip is 1/1440 inch, so 2880 twips gives "2.00inch". The F format shows two
             ' decimals.
-            widthHIInchAsString = String.Format("{0:F}x{1:F}inch", CType(sizeTwipsInch.CX / 1440.0, Double), CType(sizeTwipsInch.CY / 1440.0, Double))
+            widthHIInchAsString = String.Format("{0:F}x{1:F}inch", sizeTwipsInch.CX / 1440.0, sizeTwipsInch.CY / 1440.0)
 
             widthInPixel = ie.Width
             heightInPixel = ie.Height
 
             sizeHiMetricMM = ie.Cnv.PixelToHiMetricImg(size)
             ' HiMetric units are 0.01 mm, so 2540 gives "25.40mm".
-            widthHIMillimeterAsString = String.Format("{0:F}x{1:F}mm", CType(sizeHiMetricMM.CX / 100.0, Double), CType(sizeHiMetricMM.CY / 100.0, Double))
+            widthHIMillimeterAsString = String.Format("{0:F}x{1:F}mm", sizeHiMetricMM.CX / 100.0, sizeHiMetricMM.CY / 100.0)
 
             thbView1.Redraw()
         Catch e As Exception
@@ -176,8 +176,8 @@ Public Class FormEffects
         Try
             ' Double.Parse uses the current culture, so the decimal separator the user must
             ' type depends on the system settings.
-            Dim iPower As Double = Double.Parse(tbSharpen.Text)
-            ie.Filter.Sharpen(iPower)
+            Dim dbPower As Double = Double.Parse(tbSharpen.Text)
+            ie.Filter.Sharpen(dbPower)
         Catch ee As Exception
             MessageBox.Show(ee.Message)
         End Try
@@ -186,8 +186,8 @@ Public Class FormEffects
 
     Private Sub butBlur_Click(ByVal sender As Object, ByVal e As EventArgs) Handles butBlur.Click
         Try
-            Dim iPower As Double = Double.Parse(tbBlur.Text)
-            ie.Filter.Blur(iPower)
+            Dim dbPower As Double = Double.Parse(tbBlur.Text)
+            ie.Filter.Blur(dbPower)
         Catch ee As Exception
             MessageBox.Show(ee.Message)
         End Try
@@ -280,12 +280,12 @@ Public Class FormEffects
                 ie.Shadow.Distance = nDistance
                 ie.Shadow.Size = nSize
                 ie.Shadow.Mask = ie.Mask.Mask1
-                Dim impX As THB.THBImageEdit = ie.Shadow.Result
-                Dim nImageSizeInBytes As Integer = impX.ImageSizeInBytes
+                Dim ieShadow As THB.THBImageEdit = ie.Shadow.Result
+                Dim nImageSizeInBytes As Integer = ieShadow.ImageSizeInBytes
                 ' ImageSizeInBytes is read into a local before ImageMemoryDetach is called, so
                 ' the byte count passed here describes the block as it was before detaching.
                 ' ie is then rebuilt from the shadow result's width, height and bit depth.
-                ie.CreateFromMemory(impX.ImageMemoryDetach(), nImageSizeInBytes, impX.Width, impX.Height, impX.BitsPerPixel)
+                ie.CreateFromMemory(ieShadow.ImageMemoryDetach(), nImageSizeInBytes, ieShadow.Width, ieShadow.Height, ieShadow.BitsPerPixel)
             End If
         Catch ee As Exception
             MessageBox.Show(ee.Message)
@@ -367,7 +367,7 @@ Public Class FormEffects
 
     Private Sub FormEffects_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles MyBase.KeyPress
         ' This only requests a stop. The running operation reads ProgressCancel.
-        If e.KeyChar = Chr(CType(Keys.Escape, Integer)) Then
+        If e.KeyChar = Chr(Keys.Escape) Then
             ie.ProgressCancel = True
         End If
     End Sub

@@ -19,14 +19,13 @@ Public Class FormGeoTiles
     End Sub
 
     Private Sub SetSkin(ByVal imgfac As THBImageFactory, ByVal utilfac As THBUtilsFactory, ByVal ctrl As THBView, ByVal wr As THBWebRequest)
-        Dim imgfacs As New THBImageStandardFactory
+        Dim imgStdFac As New THBImageStandardFactory
         'Lade Skin-Grafik in Imagelist und lade Layoutdefinitionsdatei
-        Dim il As THBImageList = imgfacs.CreateTHBImageList(10, 10)
+        Dim il As THBImageList = imgStdFac.CreateTHBImageList(10, 10)
         Dim img As THBImageEdit = imgfac.CreateTHBImageEdit()
         img.UseEnterpriseEdition = True
         img.LoadPictureFromUrl(wr, "http://webdemo.tileviewer.example/img/kopframeskin.png", thbImgFormat.Automatic, 0)
-        ' The CType throws InvalidCastException if the edit image is not a THBImageStandard.
-        il.LoadFromImage(CType(img, THBImageStandard))
+        il.LoadFromImage(img)
 
         wr.URL = "http://webdemo.tileviewer.example/img/kopframeskinmap.txt"
         wr.Start()
@@ -51,7 +50,7 @@ Public Class FormGeoTiles
         img.LoadPictureFromUrl(wr, "http://webdemo.tileviewer.example/img/thblogobackground.png", thbImgFormat.Automatic, 0)
         With ctrl.Style.MainPanel
             .Background.Gradient = False
-            .Background.RefPic = CType(img, THBImageStandard)
+            .Background.RefPic = img
             .Background.PicStretch = thbStretch.thbBestFit
             .Background.PicPosition = thbPosition.PICPOS_RD
         End With

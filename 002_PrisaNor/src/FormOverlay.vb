@@ -14,11 +14,6 @@ Public Class FormOverlay
     Private ieMask As THBImageEdit
     Private ieOverlay As THBImageEdit
 
-    ' Used for HighQualityMono8BitToMono1BitConvert:
-    Private colForeColor As Color
-    Private colBackColor As Color
-    Private colTransColor As Color
-
     Public Sub New(ByVal vs As ViewSettings)
         MyBase.New()
         'This call is required by the Windows Form Designer.
@@ -29,10 +24,6 @@ Public Class FormOverlay
             ie = New THBImageEdit
             ieMask = New THBImageEdit
             ieOverlay = New THBImageEdit
-
-            colForeColor = Color.Black
-            colBackColor = Color.White
-            colTransColor = Color.White
 
             ie.LoadPictureFromFile(Utils.GetPictureDir() + "eye320x200.jpg", thbImgFormat.Automatic)
             ieMask.LoadPictureFromFile(Utils.GetPictureDir() + "maskellipse320x200.bmp", thbImgFormat.Automatic)
@@ -70,18 +61,18 @@ Public Class FormOverlay
     ' Overlays image with opacity from 0 to 100
     Private Sub butOverlay_Click(ByVal sender As Object, ByVal e As EventArgs) Handles butOverlay.Click
         Try
-            Dim j As Integer
+            Dim nOpacity As Integer
             Dim tie As THBImageEdit = Nothing
 
             ' Each pass starts from a fresh copy of the result picture, so the blends do not build
             ' on each other and ie itself is never changed.
-            For j = 0 To 99
+            For nOpacity = 0 To 99
                 tie = ie.Copy()
 
                 ' Turn OFF the transparency when overlaying
                 tie.BackColorOn = False
 
-                tie.Overlay(ieOverlay, 0, 0, j, True)
+                tie.Overlay(ieOverlay, 0, 0, nOpacity, True)
                 Utils.DrawToPanel(panResult, tie)
                 tie.Dispose()
             Next

@@ -3,7 +3,6 @@ Public Class FormPSD
 
 	Private ie As THB.THBImageEdit
 	Private psdlayers As THB.THBPSDLayers
-	Private uf As New THB.THBUtilsFactory()
 
 
 	Public Sub New(ByVal vs As ViewSettings)

@@ -9,8 +9,6 @@ Public Class FormProfessional
     Private nImgFormatIJpeg As Integer = 0
     Private nImgFormatJpeg2000 As Integer = 0
     Private nImgFormatJbig2 As Integer = 0
-    Private nImgFormatExr As Integer = 0
-    Private nImgFormatMag As Integer = 0
     Private fileName As String = ""
     Private colSaveToFile As System.Collections.Specialized.NameValueCollection
     Private colDrawMode As System.Collections.Specialized.NameValueCollection
@@ -343,16 +341,16 @@ Public Class FormProfessional
         ''  Update Info
         ''
         Try
-            Dim ts = uf_.CreateTHBSize(ie.Width, ie.Height)
-            Dim ts1 = ie.Cnv.PixelToTwipsImg(ts)
+            Dim szImg = uf_.CreateTHBSize(ie.Width, ie.Height)
+            Dim szTwips = ie.Cnv.PixelToTwipsImg(szImg)
             ' A twip is 1/1440 inch, so 2880 twips shows as 2.00inch.
-            Dim strSizeDPI As String = String.Format("{0:F}x{1:F}inch", CType(ts1.CX / 1440.0, Double), CType(ts1.CY / 1440.0, Double))
+            Dim strSizeInch As String = String.Format("{0:F}x{1:F}inch", szTwips.CX / 1440.0, szTwips.CY / 1440.0)
             Dim intSizePixelW As Integer = ie.Width
             Dim intSizePixelH As Integer = ie.Height
-            Dim ts2 = ie.Cnv.PixelToHiMetricImg(ts)
+            Dim szHiMetric = ie.Cnv.PixelToHiMetricImg(szImg)
             ' HiMetric units are 0.01 mm, so 2540 shows as 25.40mm.
-            Dim strSizeHimetric As String = String.Format("{0:F}x{1:F}mm", CType(ts2.CX / 100.0, Double), CType(ts2.CY / 100.0, Double))
-            sbStatus.Text = " " + intSizePixelW.ToString + "x" + intSizePixelH.ToString + " | Size: " + strSizeHimetric + " " + strSizeDPI
+            Dim strSizeHimetric As String = String.Format("{0:F}x{1:F}mm", szHiMetric.CX / 100.0, szHiMetric.CY / 100.0)
+            sbStatus.Text = " " + intSizePixelW.ToString + "x" + intSizePixelH.ToString + " | Size: " + strSizeHimetric + " " + strSizeInch
 
             ''
             ''  Update the FrameCount

@@ -23,9 +23,9 @@ Public Class FormThumbnail
 		Try
 			vs_ = vs
 			uf = New THBUtilsFactory
-			Dim fo As THBFont = uf.CreateTHBFont("Arial", 20)
-			fo.Bold = True
-			fo.Underline = True
+			Dim foCaption As THBFont = uf.CreateTHBFont("Arial", 20)
+			foCaption.Bold = True
+			foCaption.Underline = True
 			Dim foName As THBFont = uf.CreateTHBFont("Tahoma", 12)
 			foName.Italic = True
 			Dim foSize As THBFont = uf.CreateTHBFont("Courier New", 14)
@@ -52,7 +52,7 @@ Public Class FormThumbnail
 			End With
 			With ThbThumbnail1.ThumbStyle.Caption.InterfaceITHBControl
 				.ForeColor = Utils.RGB(0, 0, 0)
-				.Font = fo
+				.Font = foCaption
 			End With
 			With ThbThumbnail1.ThumbStyle.Name.InterfaceITHBControl
 				.ForeColor = Utils.RGB(0, 0, 0)

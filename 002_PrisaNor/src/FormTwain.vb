@@ -256,7 +256,7 @@ Public Class FormTwain
         Dim overall As Integer = 0
         Dim j As Integer = 0
         Dim i As Integer = 0
-        Dim param As Integer = 0
+        Dim slot As Integer = 0
         Dim append As Boolean = False
         ' pdf picks both the file extension and the save format below, so change them together or
         ' a .tif path would receive PDF data.
@@ -276,7 +276,7 @@ Public Class FormTwain
             Next
 
             Dim dnaImage As THB.THBArrayObject = New THB.THBArrayObject()
-            ' The array is sized to the page total before it is filled, and param walks it
+            ' The array is sized to the page total before it is filled, and slot walks it
             ' acquisition by acquisition, then page by page. With two acquisitions of 3 and 2
             ' pages, overall is 5 and page j of the second acquisition lands in slot 3 + j.
             dnaImage.Size = overall
@@ -290,9 +290,9 @@ Public Class FormTwain
                     img.FileFormatSettings.TIFFCompression = THB.thbTIFFCompression.thbTIFF_CT_PACKBITS
                     ' guarantees destruction of the objects created by THB_AcquiredImageGet at the for-loop end
                     Using obj As THB.THBObject = img.InterfaceITHBObject
-                        dnaImage.SetAt(param, obj)
+                        dnaImage.SetAt(slot, obj)
                     End Using
-                    param += 1
+                    slot += 1
                 Next
             Next
 
@@ -372,15 +372,13 @@ Public Class FormTwain
 
         Debug.WriteLine("OnTransferReady")
         Try
-            ' Option Strict On requires the explicit CType from the factory result to
-            ' THBArrayLong.
-            Dim ary As THB.THBArrayLong = CType(uf.CreateTHBArrayLong(), THB.THBArrayLong)
+            Dim arInfo As THB.THBArrayLong = uf.CreateTHBArrayLong()
             Dim xRes As Double
-            Dim y As Double
-            Dim x As Integer
-            Dim z As Integer
-            Dim z2 As Integer
-            Dim i As Integer
+            Dim yRes As Double
+            Dim width As Integer
+            Dim height As Integer
+            Dim samples As Integer
+            Dim bpp As Integer
             Dim planar As Boolean
             Dim pType As THB.thbDTWAIN_PixelType
             Dim comp As THB.thbDTWAIN_Compression
@@ -388,12 +386,12 @@ Public Class FormTwain
 
             ' Every argument is filled by reference. The log below labels them in the same order,
             ' so keep both in step when adding fields.
-            imgtwain.InterfaceITHBTwain.ImageInfoGet(xRes, y, x, z, z2, ary, i, planar, pType, comp)
+            imgtwain.InterfaceITHBTwain.ImageInfoGet(xRes, yRes, width, height, samples, arInfo, bpp, planar, pType, comp)
             Debug.WriteLine("XResolution: " + xRes.ToString() + _
-                   " YResolution: " + y.ToString() + _
-                   " Size: " + x.ToString() + "x" + z.ToString() + _
-                   " Samples: " + z2.ToString() + _
-                   " Bpp: " + i.ToString() + _
+                   " YResolution: " + yRes.ToString() + _
+                   " Size: " + width.ToString() + "x" + height.ToString() + _
+                   " Samples: " + samples.ToString() + _
+                   " Bpp: " + bpp.ToString() + _
                    " Planar: " + planar.ToString() + _
                    " PixelType: " + pType.ToString() + _
                    " Compression: " + comp.ToString())

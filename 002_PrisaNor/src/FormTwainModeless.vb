@@ -1,7 +1,6 @@
 Partial Public Class FormTwainModeless
 
     Dim imgtwain As THB.THBImageTwain
-    Dim twainevents As THB.THBTwain
     Dim uf As THB.THBUtilsFactory
     Dim vs_ As ViewSettings
     Dim disposeme_ As ArrayList

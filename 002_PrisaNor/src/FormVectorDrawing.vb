@@ -88,36 +88,35 @@ Partial Public Class FormVectorDrawing
             styFilledTransparent_.BackgroundFillMode = thbFillBkMode.THB_FILL_STANDARD
             styFilledTransparent_.BackgroundColor = Utils.RGB(0, 0, 0)
 
-            Dim utilsFact As THBUtilsFactory = New THBUtilsFactory()
             Dim imgFact As THBImageStandardFactory = New THBImageStandardFactory()
-            Dim img As THBImageStandard
-            Dim img2 As THBImageStandard
-            img = imgFact.CreateTHBImageStandard()
-            img2 = imgFact.CreateTHBImageStandard()
-            img.LoadPictureFromFile(Utils.GetPictureDir() + "18.jpg", thbImgFormat.Automatic)
-            img2.LoadPictureFromFile(Utils.GetPictureDir() + "22.jpg", thbImgFormat.Automatic)
+            Dim imgMarker As THBImageStandard
+            Dim imgMarkerHighlighted As THBImageStandard
+            imgMarker = imgFact.CreateTHBImageStandard()
+            imgMarkerHighlighted = imgFact.CreateTHBImageStandard()
+            imgMarker.LoadPictureFromFile(Utils.GetPictureDir() + "18.jpg", thbImgFormat.Automatic)
+            imgMarkerHighlighted.LoadPictureFromFile(Utils.GetPictureDir() + "22.jpg", thbImgFormat.Automatic)
             ' Both marker pictures keep their aspect ratio and are centred in the symbol area.
-            img.KeepAspect = True
-            img.StretchPic = thbStretch.THB_STRETCH_CENTER_FIT
-            img2.KeepAspect = True
-            img2.StretchPic = thbStretch.THB_STRETCH_CENTER_FIT
+            imgMarker.KeepAspect = True
+            imgMarker.StretchPic = thbStretch.THB_STRETCH_CENTER_FIT
+            imgMarkerHighlighted.KeepAspect = True
+            imgMarkerHighlighted.StretchPic = thbStretch.THB_STRETCH_CENTER_FIT
 
             styPointSymbol_ = vf.CreateTHBGeometryStyle1("PointSymbol", vf.CreateTHBPenGeometryStyle(thbPenStyle.thbPenStyleSolid, 30.0, Utils.RGB(128, 0, 0), 0), vf.CreateTHBBrushGeometryStyle1(thbFillStyle.thbFillSolid, Utils.RGB(80, 0, 0), thbGradientMode.THB_GM_HORIZONTAL_TO_LEFT, 0))
             styPointSymbol_.BackgroundColor = Utils.RGB(255, 255, 255)
             ' Normal markers show 18.jpg; the highlighted style shows 22.jpg.
-            styPointSymbol_.Pen.Symbol = img
+            styPointSymbol_.Pen.Symbol = imgMarker
             styPointSymbolHighlighted_ = vf.CreateTHBGeometryStyle1("PointSymbolHighlight", vf.CreateTHBPenGeometryStyle(thbPenStyle.thbPenStyleSolid, 30.0, Utils.RGB(128, 0, 0), 0), vf.CreateTHBBrushGeometryStyle1(thbFillStyle.thbFillSolid, Utils.RGB(80, 0, 0), thbGradientMode.THB_GM_HORIZONTAL_TO_LEFT, 0))
             styPointSymbolHighlighted_.BackgroundColor = Utils.RGB(255, 255, 255)
-            styPointSymbolHighlighted_.Pen.Symbol = img2
+            styPointSymbolHighlighted_.Pen.Symbol = imgMarkerHighlighted
 
             '
             ' create the vector layer
             '
             vec_ = New THBVector()
-            Dim vecLayer_ As THBViewLayer
-            vecLayer_ = vec_.InterfaceITHBViewLayer
-            vecLayer_.Name = "Vector"
-            thbView1.Layers.Add(vecLayer_)
+            Dim vecLayer As THBViewLayer
+            vecLayer = vec_.InterfaceITHBViewLayer
+            vecLayer.Name = "Vector"
+            thbView1.Layers.Add(vecLayer)
         Catch ex As Exception
             MessageBox.Show(ex.Message)
         End Try

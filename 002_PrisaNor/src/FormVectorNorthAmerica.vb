@@ -42,14 +42,14 @@ Partial Public Class FormVectorNorthAmerica
 
             ' add layers
             Dim Vector As THBVector
-            Dim LineStyle As THBGeometryStyle
+            Dim LayerStyle As THBGeometryStyle
             Dim ViewLayer As THBViewLayer
 
             ' RoadsStyle
             Vector = New THBVector
-            LineStyle = vf.CreateTHBGeometryStyle("Roads", vf.CreateTHBPenGeometryStyle(thbPenStyle.thbPenStyleSolid, 0.1, Utils.RGB(0, 0, 255), 0), vf.CreateTHBBrushGeometryStyle(Utils.RGB(255, 255, 255)), vf.CreateTHBFontGeometryStyle1(15, "Arial"))
-            LineStyle.ScaledStyle = True
-            Vector.DefaultStyles.LineStyle = LineStyle
+            LayerStyle = vf.CreateTHBGeometryStyle("Roads", vf.CreateTHBPenGeometryStyle(thbPenStyle.thbPenStyleSolid, 0.1, Utils.RGB(0, 0, 255), 0), vf.CreateTHBBrushGeometryStyle(Utils.RGB(255, 255, 255)), vf.CreateTHBFontGeometryStyle1(15, "Arial"))
+            LayerStyle.ScaledStyle = True
+            Vector.DefaultStyles.LineStyle = LayerStyle
             ' GetPictureDir() is joined with no separator, so it must end with a backslash,
             ' e.g. "C:\Pics\" + "NorthAmerica\..." and not "C:\PicsNorthAmerica\...".
             Vector.LoadFromFile(GetPictureDir() & "NorthAmerica\Roads\road_l.shp", thbVectorFormat.thbVectorFormatAutoDetect)
@@ -86,9 +86,9 @@ Partial Public Class FormVectorNorthAmerica
 
             ' Populate Place Style
             Vector = New THBVector
-            LineStyle = vf.CreateTHBGeometryStyle("Populated", vf.CreateTHBPenGeometryStyle(thbPenStyle.thbPenStyleSolid, 0.2, Utils.RGB(255, 120, 100), 0), vf.CreateTHBBrushGeometryStyle(Utils.RGB(255, 255, 255)), vf.CreateTHBFontGeometryStyle1(15, "Arial"))
-            LineStyle.ScaledStyle = True
-            Vector.DefaultStyles.PointStyle = LineStyle
+            LayerStyle = vf.CreateTHBGeometryStyle("Populated", vf.CreateTHBPenGeometryStyle(thbPenStyle.thbPenStyleSolid, 0.2, Utils.RGB(255, 120, 100), 0), vf.CreateTHBBrushGeometryStyle(Utils.RGB(255, 255, 255)), vf.CreateTHBFontGeometryStyle1(15, "Arial"))
+            LayerStyle.ScaledStyle = True
+            Vector.DefaultStyles.PointStyle = LayerStyle
             Vector.LoadFromFile(GetPictureDir() & "NorthAmerica\Populated Places\pop_pnt.shp", thbVectorFormat.thbVectorFormatAutoDetect)
             AssignTHBVectorSettings(thbView1, Vector)
             ViewLayer = Vector.InterfaceITHBViewLayer
@@ -99,11 +99,11 @@ Partial Public Class FormVectorNorthAmerica
 
             ' Populate Place Style label
             Vector = New THBVector
-            LineStyle = vf.CreateTHBGeometryStyle("PopLabel", vf.CreateTHBPenGeometryStyle(thbPenStyle.thbPenStyleNull, 0.2, Utils.RGB(255, 255, 255), 0), vf.CreateTHBBrushGeometryStyle(Utils.RGB(255, 255, 255)), vf.CreateTHBFontGeometryStyle1(0.2, "Arial"))
-            LineStyle.ScaledStyle = True
-            Vector.DefaultStyles.PointStyle = LineStyle
+            LayerStyle = vf.CreateTHBGeometryStyle("PopLabel", vf.CreateTHBPenGeometryStyle(thbPenStyle.thbPenStyleNull, 0.2, Utils.RGB(255, 255, 255), 0), vf.CreateTHBBrushGeometryStyle(Utils.RGB(255, 255, 255)), vf.CreateTHBFontGeometryStyle1(0.2, "Arial"))
+            LayerStyle.ScaledStyle = True
+            Vector.DefaultStyles.PointStyle = LayerStyle
             ' One style object serves both the point and the text drawing of the label layer.
-            Vector.DefaultStyles.TextStyle = LineStyle
+            Vector.DefaultStyles.TextStyle = LayerStyle
             Vector.FileFormatSettings.SHPTextColumn = "NAME"
             Vector.FileFormatSettings.SHPTextAlignment = thbPosition.PICPOS_CC
             ' This file is also loaded for the point layer above. The second copy draws the

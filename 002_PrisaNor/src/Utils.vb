@@ -142,7 +142,7 @@ Public Class Utils
         End Using
     End Sub
 
-    Shared Function MousePosToString(ByVal THBView1 As THB.THBView, ByVal x As Integer, ByVal y As Integer) As String
+    Shared Function MousePosToString(ByVal view As THB.THBView, ByVal x As Integer, ByVal y As Integer) As String
         Dim lFac As THB.THBUtilsFactory = New THB.THBUtilsFactory()
         Dim lRet As String
 
@@ -151,18 +151,14 @@ Public Class Utils
         Dim lWorld As THB.THBSized
 
         lScreen = lFac.CreateTHBSize(x, y)
-        lWorld = THBView1.Cnv.ScreenPosToWorldPosSi(lScreen)
+        lWorld = view.Cnv.ScreenPosToWorldPosSi(lScreen)
         Return lRet + " WorldPos: " + String.Format("{0:G}/{1:G}", lWorld.CX, lWorld.CY)
 
     End Function
 
     Shared Sub ApplyGlobalSettingsToTHBView(ByVal view As THB.THBView, ByVal vs As ViewSettings)
-        Dim lUtils As THB.THBUtilsFactory
         Dim lImageStd As THB.THBImageStandardFactory
-        lUtils = New THB.THBUtilsFactory()
         lImageStd = New THB.THBImageStandardFactory()
-        Dim lCast As THB.THBCast
-        lCast = lUtils.CreateTHBCast()
 
         view.LogFile = GetApplicationDir() + "Log.txt"
 
