@@ -491,14 +491,14 @@ Public Class FormProfessional
                 format = thbImgFormat.PDF
                 ie.FileFormatSettings.PDFSubformat = nImgFormatJbig2
 
-                ie.FileFormatSettings.JBIG2Settings(False, thbJbig2ExportFormat.PDF, thbJbig2BitmapCoder.JBIG2, thbJbig2GenericTemplate.JBIG2Template0, thbJbig2SymbolTemplate.JBIG2StdSymbolTemplate0, False, thbJbig2SymbolMatch.HamminDistance, 5)
+                ie.FileFormatSettings.JBIG2Settings(False, thbJbig2ExportFormat.PDF, thbJbig2BitmapCoder.JBIG2, thbJbig2GenericTemplate.JBIG2Template0, thbJbig2SymbolTemplate.JBIG2StdSymbolTemplate0, False, thbJbig2SymbolMatch.HammingDistance, 5)
             ElseIf nValue = 104 Then
                 ' The id returned by ImportExportDllAdd is used directly as the save format.
                 format = CType(nImgFormatJpeg2000, thbImgFormat)
                 ie.FileFormatSettings.JPEG2000Settings(thbJpeg2000FileFormat.J2K, 1, thbJpeg2000WaveletFilter.Reversible5x3, thbJpeg2000Progression.LRCP, thbJpeg2000QualityStyle.LayerResolution, 0, 0, 0, 0, 10, 0, 0)
             ElseIf nValue = 105 Then
                 format = CType(nImgFormatJbig2, thbImgFormat)
-                ie.FileFormatSettings.JBIG2Settings(False, thbJbig2ExportFormat.JB2, thbJbig2BitmapCoder.JBIG2, thbJbig2GenericTemplate.JBIG2Template0, thbJbig2SymbolTemplate.JBIG2StdSymbolTemplate0, False, thbJbig2SymbolMatch.HamminDistance, 5)
+                ie.FileFormatSettings.JBIG2Settings(False, thbJbig2ExportFormat.JB2, thbJbig2BitmapCoder.JBIG2, thbJbig2GenericTemplate.JBIG2Template0, thbJbig2SymbolTemplate.JBIG2StdSymbolTemplate0, False, thbJbig2SymbolMatch.HammingDistance, 5)
             Else
                 format = CType(nValue, thbImgFormat)
             End If

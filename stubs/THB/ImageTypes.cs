@@ -44,7 +44,7 @@ namespace THB
     public enum thbJbig2BitmapCoder { JBIG2 = 0 }
     public enum thbJbig2GenericTemplate { JBIG2Template0 = 0 }
     public enum thbJbig2SymbolTemplate { JBIG2StdSymbolTemplate0 = 0 }
-    public enum thbJbig2SymbolMatch { HamminDistance = 0 }
+    public enum thbJbig2SymbolMatch { HammingDistance = 0 }
 
     public enum thbInterpolation { thbIntNormal = 0, thbIntLinear = 1, thbIntCubic = 2, thbIntNearestNeighbour = 3, thbIntSuperSampling = 4 }
 
