@@ -126,9 +126,15 @@ Public Class FormOverlay
         DrawResult()
     End Sub
 
-    Private Sub panels_Paint(ByVal sender As Object, ByVal e As PaintEventArgs) Handles panMask.Paint, panOverlay.Paint, panResult.Paint
+    Private Sub panMask_Paint(ByVal sender As Object, ByVal e As PaintEventArgs) Handles panMask.Paint
         DrawMask()
+    End Sub
+
+    Private Sub panOverlay_Paint(ByVal sender As Object, ByVal e As PaintEventArgs) Handles panOverlay.Paint
         DrawOverlay()
+    End Sub
+
+    Private Sub panResult_Paint(ByVal sender As Object, ByVal e As PaintEventArgs) Handles panResult.Paint
         DrawResult()
     End Sub
 #End Region

@@ -71,9 +71,9 @@ namespace THB
 
         private static ToolKind? KindOf(thbViewButton b)
         {
-            if (b == thbViewButton.THBBTN_DRAWPOINT || b == thbViewButton.THBBTN_DRAWPOINT) return ToolKind.Point;
+            if (b == thbViewButton.THBBTN_DRAWPOINT) return ToolKind.Point;
             if (b == thbViewButton.THB_BTN_EDIT_LINE || b == thbViewButton.THBBTN_DRAWLINE || b == thbViewButton.THBBTN_DRAWPOLYLINE) return ToolKind.Line;
-            if (b == thbViewButton.THBBTN_DRAWPOLY || b == thbViewButton.THBBTN_DRAWPOLY) return ToolKind.Polygon;
+            if (b == thbViewButton.THBBTN_DRAWPOLY) return ToolKind.Polygon;
             if (b == thbViewButton.THBBTN_DRAWRECT) return ToolKind.Rectangle;
             if (b == thbViewButton.THBBTN_DRAWELLIPSE) return ToolKind.Ellipse;
             if (b == thbViewButton.THBBTN_DRAWFREEHAND) return ToolKind.Freehand;
